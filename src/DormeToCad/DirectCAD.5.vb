@@ -1,0 +1,305 @@
+Imports System.Drawing.Drawing2D
+Imports System.Math
+Imports Dormeto.xDirectCad.DormeToCad.Elements
+Imports Dormeto.xDirectCad.DormeToCad.Objects
+
+Namespace DormeToCad
+Partial Public Class DirectCAD
+
+#Region "Variables Globali"
+
+#Region "File"
+
+
+    ''' <summary>
+    ''' Returns False if the dialog is cancelled or the file fails to load; the existing layers and
+    ''' objects are kept in either case.
+    ''' </summary>
+    Public Function DXFImport() As Boolean
+        Dim r As Integer
+        Dim g As Integer
+        Dim b As Integer
+        Dim myRet As Boolean = False
+        Dim fd As New OpenFileDialog With {
+                .Filter = cDIRECTCAD009
+        }
+        If fd.ShowDialog() <> DialogResult.OK Then Exit Function
+
+        Dim cDXF As New ClassDXF2
+
+        If Not cDXF.LoadDXF(fd.FileName) Then Exit Function
+        _layers = New List(Of DormetoCad.Elements.GCadLayer)
+        ' Layers are read from index 1 up to LayerCount, and the old layer list is replaced before
+        ' any elements are read.
+        For i As Integer = 1 To cDXF.LayerCount
+            Dim l As New GCadLayer(cDXF.Layers(i).Name)
+            l.Visible = cDXF.Layers(i).Visible
+            l._AcadColor = cDXF.Layers(i).AcadColor
+            l.Color = ClassDXF2.AcadToRGB(cDXF.Layers(i).AcadColor)
+
+            _layers.Add(l)
+            ' Each layer pushes its colour changes to the objects on it through
+            ' Layer_ColorChanged.
+            AddHandler l.ColorChanged, AddressOf Layer_ColorChanged
+
+        Next
+
+        _objects = New List(Of Objects.GCadObjBase)
+        Dim dxfe As ClassDXF2.DXFElem
+        ' The upper bound is CountElements itself, so the loop visits CountElements + 1 items.
+        For i As Int32 = 0 To cDXF.CountElements
+            dxfe = cDXF.Item(i)
+            Call UnpackRgb(dxfe.Color, r, g, b)
+            Select Case dxfe.Tipo
+                Case ClassDXF2.EnumTipo.ELine
+                    Dim l = Me.AddLine(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.Vert(1).X, dxfe.Vert(1).Y,
+                                  Color.FromArgb(dxfe.Color))
+                    l.LayerName = dxfe.Layer
+                    l.ColorByLayer = dxfe.ColorByLayer
+                Case ClassDXF2.EnumTipo.EText
+                    Dim TextDXF As String = ""
+                    ' Each pass takes the text after the first ";" as the displayed text, then
+                    ' removes a prefix of the form f<font>|b<bool>|i<bool>|c<bool>; built from the
+                    ' values just parsed.
+                    If InStr(dxfe.Text, "\f") Then
+                        dxfe.Text = dxfe.Text.Replace("\f", "")
+                        While dxfe.Text.Contains(";")
+                            Dim Str1() As String = dxfe.Text.Split(";")
+                            Dim str2() As String = Str1(0).Split("|")
+                            Dim FontName As String = str2(0).Replace("f", "")
+                            Dim b4 As Boolean = CBool(str2(1).Replace("b", ""))
+                            Dim i4 As Boolean = CBool(str2(2).Replace("i", ""))
+                            Dim c As Boolean = CBool(str2(3).Replace("c", ""))
+                            TextDXF = Str1(1)
+                            dxfe.Text = dxfe.Text.Replace("\f" & FontName & "|b" & b4 & "|i" & i4 & "|c" & c & ";", "")
+                        End While
+                    Else
+                        TextDXF = dxfe.Text
+                    End If
+
+                    Dim Ang As Double = 0.0F
+                    _currentStyle.Color = Color.FromArgb(dxfe.Color)
+
+
+                    ' With a second vertex, its X is taken as the cosine of the text direction,
+                    ' for example 0.5 gives 60 degrees. Acos only returns 0 to 180 degrees, so a
+                    ' downward direction gives the same angle as the matching upward one.
+                    If UBound(dxfe.Vert) > 0 Then
+                        Ang = Acos(dxfe.Vert(1).X) * 180 / PI
+                    Else
+                        Ang = dxfe.Angle
+                    End If
+
+                    Dim t = Me.AddText(TextDXF, dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.TextHeight, Ang,
+                                 Color.FromArgb(dxfe.Color), cStandardFont)
+                    t.LayerName = dxfe.Layer
+                    t.ColorByLayer = dxfe.ColorByLayer
+
+                Case ClassDXF2.EnumTipo.Arc, ClassDXF2.EnumTipo.EArcc
+                    Dim startarc As Double
+                    ' This makes the sweep positive when the arc crosses 0 degrees. For example,
+                    ' start 350 and end 10 gives 10 + 360 - 350 = 20, so the end passed on is 370.
+                    If dxfe.Angle2 < dxfe.Angle Then
+                        startarc = Abs(dxfe.Angle2 + 360 - dxfe.Angle)
+                    Else
+                        startarc = Abs(dxfe.Angle2 - dxfe.Angle)
+                    End If
+                    ' The arc radius is carried in the TextHeight field.
+                    Dim ar = Me.AddArc(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.TextHeight, dxfe.Angle,
+                                  dxfe.Angle + startarc, Color.FromArgb(dxfe.Color))
+                    ar.LayerName = dxfe.Layer
+                    ar.ColorByLayer = dxfe.ColorByLayer
+                Case ClassDXF2.EnumTipo.ECircle
+                    ' The circle radius is also carried in TextHeight.
+                    Dim ci = Me.AddCircle(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.TextHeight,
+                                     Color.FromArgb(dxfe.Color))
+                    ci.LayerName = dxfe.Layer
+                    ci.ColorByLayer = dxfe.ColorByLayer
+                Case ClassDXF2.EnumTipo.EPolyLine
+                    Dim Vx(0 To dxfe.Vert.Count - 1) As Double
+                    Dim Vy(0 To dxfe.Vert.Count - 1) As Double
+
+                    'inserisco tutti i punti in array
+                    For j As Int32 = 0 To UBound(dxfe.Vert)
+                        Vx(j) = dxfe.Vert(j).X
+                        Vy(j) = dxfe.Vert(j).Y
+                    Next
+                    ' A TextHeight of 1 marks the polyline as closed, so the first vertex is added
+                    ' again at the end.
+                    If dxfe.TextHeight = 1 Then 'close poly costante per definire la poligonale close
+                        'leggo il primo punto e lo inserisco anche come ultimo
+                        ReDim Preserve Vx(0 To UBound(Vx) + 1)
+                        ReDim Preserve Vy(0 To UBound(Vy) + 1)
+
+                        Vx(UBound(Vx)) = dxfe.Vert(0).X
+                        Vy(UBound(Vy)) = dxfe.Vert(0).Y
+                        ' Polylines take their colour from the unpacked r, g, b values, while the
+                        ' other entity types use the full packed colour value.
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b), Color.FromArgb(r, g, b))
+                        pol.LayerName = dxfe.Layer
+                        pol.ColorByLayer = dxfe.ColorByLayer
+                    Else
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b))
+                        pol.LayerName = dxfe.Layer
+                        pol.ColorByLayer = dxfe.ColorByLayer
+                    End If
+
+            End Select
+        Next
+        ' Redraw first, then zoom to extents so the whole imported drawing is in view.
+        DrawAll()
+        Call Me.Zoom(CmdViewing.VIEW_ZOOM_EXTENTS)
+
+
+        myRet = True
+        Return myRet
+    End Function
+
+    Public Sub ShowLog()
+        AppUtilities.Logger.Info(FileNameLogC)
+        System.Diagnostics.Process.Start(StrFileName, AppUtilities.Logger.FileName)
+    End Sub
+
+    Public Sub ShowObjectsProperties(parent As Form)
+        Dim ObjInfo As New ObjectsInfo
+        ObjInfo.Objects = Me.getAllObjects
+        ObjInfo.canvas = DrawingCanvas
+        ObjInfo.ShowDialog(parent)
+    End Sub
+
+#End Region
+
+    Public Property ActiveLAyer As String
+        Get
+            Return CurrentLayer.LayerName
+        End Get
+        Set(value As String)
+            ' Names are compared without regard to case. If no layer matches, the current layer
+            ' stays as it was; if several match, the last one wins.
+            For Each ly As DormetoCad.Elements.GCadLayer In _layers
+                If ly.LayerName.ToUpper = value.ToUpper Then
+                    CurrentLayer = ly
+                End If
+            Next
+        End Set
+    End Property
+
+    Public ReadOnly Property Layers As List(Of DormetoCad.Elements.GCadLayer)
+        Get
+            Return _layers
+        End Get
+    End Property
+
+    Public Sub AddLayer(LayerName As String)
+        Dim l As New DormetoCad.Elements.GCadLayer(LayerName)
+        ' DXFImport creates the layer list. A duplicate name is added as a separate layer.
+        Me._layers.Add(l)
+        AddHandler l.ColorChanged, AddressOf Layer_ColorChanged
+    End Sub
+
+    Public Sub Layer_ColorChanged(sender As Object, e As EventArgs)
+        Dim l As GCadLayer = DirectCast(sender, GCadLayer)
+        ' Objects are matched to the layer by name. Points, arrows and images are left unchanged,
+        ' and the canvas is redrawn once after the loop.
+        For Each obj As GCadObjBase In _objects
+            If obj.LayerName = l.LayerName Then
+                Select Case obj.Type
+                    Case ClassEnum.EnumObjectType.EArc
+                        DirectCast(obj, DormetoCad.Objects.GCadArc).BorderColor = l.Color
+                    Case ClassEnum.EnumObjectType.ECircle
+                        DirectCast(obj, DormetoCad.Objects.GCadCircle).BorderColor = l.Color
+                    Case ClassEnum.EnumObjectType.EDim
+                        DirectCast(obj, DormetoCad.Objects.GCadDim).Color = l.Color
+                    Case ClassEnum.EnumObjectType.ELine
+                        DirectCast(obj, DormetoCad.Objects.GCadLine).Colore = l.Color
+                    Case ClassEnum.EnumObjectType.EPolygon
+                        DirectCast(obj, DormetoCad.Objects.GCadPoligon).BorderColor = l.Color
+                    Case ClassEnum.EnumObjectType.ERectangle
+                        DirectCast(obj, DormetoCad.Objects.GCadRectangle).BorderColor = l.Color
+                    Case ClassEnum.EnumObjectType.EText
+                        DirectCast(obj, DormetoCad.Objects.GCadText).Color = l.Color
+                    Case ClassEnum.EnumObjectType.EPoint
+                    Case ClassEnum.EnumObjectType.EArrow
+                    Case ClassEnum.EnumObjectType.EImage
+
+                End Select
+            End If
+        Next
+        DrawAll()
+    End Sub
+
+#End Region
+
+    Public Sub DrawLineDistance(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, ByRef d As Single,
+                              ByRef Angle As Single)
+        ' The copy lets the dashed line show for a single paint. BMP is then put back to its
+        ' earlier content, so the line is not kept.
+        Dim B As Bitmap = CType(BMP.Clone(), Bitmap)
+        Dim p As Pen
+        Dim gr As Graphics
+        Dim p1 As New PointF
+        Dim p2 As New PointF
+        Dim p3 As New PointF
+        Dim x As Single
+        gr = Graphics.FromImage(BMP)
+        p = New Pen(Brushes.Black) With {
+                .DashStyle = DashStyle.Dash
+            }
+        gr.DrawLine(p, x1, y1, x2, y2)
+        RaisePaintComplete(Me, EventArgs.Empty)
+        BMP = CType(B.Clone(), Bitmap)
+        B.Dispose()
+        x = x1
+        p1.X = xPixToPt(x)
+        x1 = x
+        p1.Y = yPixToPt(y1)
+        x = x2
+        p2.X = xPixToPt(x)
+        x2 = x
+        p2.Y = yPixToPt(y2)
+        p3.X = p2.X
+        p3.Y = p1.Y
+        Angle = GeoMath.TriangleArea(p1, p2, p3) - 180
+        ' The distance is in drawing units, since both points have been converted from pixels.
+        d = Math.Sqrt(Math.Pow(p2.X - p1.X, 2) + Math.Pow(p2.Y - p1.Y, 2))
+    End Sub
+
+#Region "Objects"
+
+    Public Function GetEntityByID(id As Integer) As GCadObjBase
+        ' Returns Nothing when no object has this id.
+        Return _objects.Find(Function(x) x.ObjectID = id)
+    End Function
+
+    Public Function GetEntityByIndex(idx As Integer) As GCadObjBase
+        Return _objects.Item(idx)
+    End Function
+
+    Public Function GetEntityFromTag(tag As Object) As GCadObjBase
+        ' Tags are compared by reference, not by value.
+        Dim query = From obj In _objects Where obj.Tag Is tag Select obj
+        Dim o() = query.ToArray
+        If o.Count = 0 Then Return Nothing
+        Return o(0)
+    End Function
+
+    Public Function GetEntityFromName(Name As String) As GCadObjBase
+        ' Returns the first object with this name, or Nothing if there is none.
+        Dim query = From obj In _objects Where obj.ObjName = Name Select obj
+        Dim o() = query.ToArray
+        If o.Count = 0 Then Return Nothing
+        Return o(0)
+    End Function
+
+    Public Function GetEntityFromLabel(Label As String) As GCadObjBase
+        Dim query = From obj In _objects Where obj.Label = Label Select obj
+        Dim o() = query.ToArray
+        If o.Count = 0 Then Return Nothing
+        Return o(0)
+    End Function
+
+#End Region
+
+
+End Class
+End Namespace

@@ -1,0 +1,48 @@
+Imports Dormeto.xDirectCad.DormeToCad.Objects
+Imports Dormeto.xDirectCad.DormeToCad
+
+Public Class InsertText
+    Public TextObj As GCadText
+
+    ''' <summary>
+    ''' TextObj must be assigned before the form is shown.
+    ''' </summary>
+    Private Sub InsertText_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        TextInput.Font = TextObj.Font
+        TextObj.Tag = "INSERTING"
+    End Sub
+
+    Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles OkButton.Click
+        TextObj.Text = TextInput.Text
+        ' Val reads only the leading number, always with a period as the decimal separator, so
+        ' "12.5abc" gives 12.5 and an empty box gives 0.
+        TextObj.Angle = Val(AngleTextBox.Text)
+        TextObj.Tag = ""
+        Me.Close()
+    End Sub
+
+    Private Sub btnOrdinaPunti_Click(sender As System.Object, e As System.EventArgs) Handles CancelButton.Click
+        ' This leaves Tag as "INSERTING" and does not change Text or Angle.
+        Me.Close()
+    End Sub
+
+    Private Sub btnClear_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle1Button.Click
+        AngleTextBox.Text = "→"
+    End Sub
+
+    Private Sub btnS_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle2Button.Click
+        AngleTextBox.Text = "↓"
+    End Sub
+
+    Private Sub btnK_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle3Button.Click
+        AngleTextBox.Text = "↑"
+    End Sub
+
+    Private Sub btnL_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle4Button.Click
+        AngleTextBox.Text = "←"
+    End Sub
+
+    Private Sub QuickAngle5Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle5Button.Click
+        AngleTextBox.Text = "↗"
+    End Sub
+End Class
