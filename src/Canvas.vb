@@ -687,10 +687,10 @@ Public Class Canvas
                     Dim line1 As New DormeToCad.Objects.GCadLine
                     m1.AddVertex(realPoint)
                     With line1
-                        .StartPoint.x = m1.Vertex(0).x
-                        .StartPoint.y = m1.Vertex(0).y
-                        .EndPoint.x = m1.Vertex(1).x
-                        .EndPoint.y = m1.Vertex(1).y
+                        .P0.x = m1.Vertex(0).x
+                        .P0.y = m1.Vertex(0).y
+                        .P1.x = m1.Vertex(1).x
+                        .P1.y = m1.Vertex(1).y
                         .Colore = DrawColor
                         .LineWidth = ActiveDocument.PenWidth
                         .DashStyle = ActiveDocument.DashStyle
@@ -1180,8 +1180,8 @@ Public Class Canvas
                 Dim entity As DormeToCad.Objects.GCadObjBase = ActiveDocument.GetEntityByIndex(_selectedObjIndex)
                 If entity.Type = DormeToCad.Objects.ClassEnum.EnumObjectType.ELine Then
                     Dim line As DormeToCad.Objects.GCadLine = CType(entity, DormeToCad.Objects.GCadLine)
-                    Dim startPt As DormeToCad.Objects.GCadPoint = line.StartPoint
-                    If line.EndPoint.y - startPt.y = 0 Then
+                    Dim startPt As DormeToCad.Objects.GCadPoint = line.P0
+                    If line.P1.y - startPt.y = 0 Then
                         Console.WriteLine("")
                     End If
                     Console.WriteLine("" & _selectedVertexIndex & "" & startPt.x & "" & startPt.y & "" & newPos.X & "" & newPos.Y)
@@ -1265,8 +1265,8 @@ Public Class Canvas
         endPt = eReal
         cad.Traslate(-center.x, -center.y)
         line = New DormeToCad.Objects.GCadLine
-        line.StartPoint = m1.Vertici(0)
-        line.EndPoint = endPt
+        line.P0 = m1.Vertici(0)
+        line.P1 = endPt
         angle = cad.GCadMath.GetAngle(line)
         cad.Rotate(angle)
         cad.Traslate(center.x, center.y)
@@ -1520,7 +1520,7 @@ Public Class Canvas
         p.Width = 1
         p.DashStyle = DashStyle.Dash
         For Each line1 As DormeToCad.Objects.GCadLine In l
-            G.DrawLine(p, line1.StartPoint.xPix, line1.StartPoint.yPix, line1.EndPoint.xPix, line1.EndPoint.yPix)
+            G.DrawLine(p, line1.P0.xPix, line1.P0.yPix, line1.P1.xPix, line1.P1.yPix)
         Next
         PresentDrawSurface()
     End Sub
@@ -1570,7 +1570,7 @@ Public Class Canvas
                 End If
             Case GetType(DormeToCad.Objects.GCadLine)
                 Dim li As DormeToCad.Objects.GCadLine = obj
-                G.DrawLine(Me.p, CSng(li.StartPoint.xPix), CSng(li.StartPoint.yPix), CSng(li.EndPoint.xPix), CSng(li.EndPoint.yPix))
+                G.DrawLine(Me.p, CSng(li.P0.xPix), CSng(li.P0.yPix), CSng(li.P1.xPix), CSng(li.P1.yPix))
 
             Case GetType(DormeToCad.Objects.GCadCircle)
                 Dim c As DormeToCad.Objects.GCadCircle = obj
@@ -1632,8 +1632,8 @@ Public Class Canvas
         If ActiveDocument.ShowRulers Then
             ' This relies on Click carrying MouseEventArgs, as mouse-raised clicks do. It is only
             ' reached when rulers are shown, and the constructor turns them off.
-            If ActiveDocument.GridAndRulers.IsInsideRuler(DirectCast(e, MouseEventArgs).Location) Then
-                ActiveDocument.GridAndRulers.RulerClick(Me, DirectCast(e, MouseEventArgs))
+            If ActiveDocument.GridAndRulers.IsPointOnRuler(DirectCast(e, MouseEventArgs).Location) Then
+                ActiveDocument.GridAndRulers.HandleRulerMouseDown(Me, DirectCast(e, MouseEventArgs))
             End If
         End If
         MyBase.OnClick(e)

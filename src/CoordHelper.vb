@@ -17,6 +17,11 @@ Module CoordHelper
         Return CSng(a * 100.0F / 25.4)
     End Function
 
+    Public Function InchHundredthsToMm(a As Single) As Single
+        ' 100 gives 25.4 mm.
+        Return CSng(a * 25.4 / 100.0F)
+    End Function
+
     Public Function Cm2Inc(a As Single) As Single
         Return a * 0.254!
     End Function
@@ -240,6 +245,17 @@ Module CoordHelper
 
         Stop
     End Sub
+    ' An ear: the corner at b is convex in the orientation GTriangulate gives (negative signed
+    ' area, so a negative cross product) and no other vertex lies inside the triangle a-b-c.
+    Private Function FormsEar(pts() As PointF, a As Integer, b As Integer, c As Integer) As Boolean
+        If GCrossProductLength(pts(a).X, pts(a).Y, pts(b).X, pts(b).Y, pts(c).X, pts(c).Y) >= 0 Then Return False
+        Dim triangle() As PointF = {pts(a), pts(b), pts(c)}
+        For i As Integer = 0 To pts.Length - 1
+            If i <> a AndAlso i <> b AndAlso i <> c AndAlso IsPointInsideGPolygon(triangle, pts(i).X, pts(i).Y) Then Return False
+        Next
+        Return True
+    End Function
+
     ' Delete the vertex with index b from the array.
     Private Sub GPolygonDeleteVertex(ByRef pts() As PointF, b As Integer)
         ' Move the entries after this down into

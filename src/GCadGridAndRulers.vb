@@ -1,6 +1,5 @@
 Imports System.Runtime.Versioning
 
-<SupportedOSPlatform("Windows")>
 Public Class GCadGridAndRulers
     Private _Cad As DormeToCad.DirectCAD
     Private _Font As New Font("Arial", 9)

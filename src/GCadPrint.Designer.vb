@@ -628,7 +628,7 @@ Partial Class GCadPrint
         Me.PreviewCanvas.Cursor = System.Windows.Forms.Cursors.Cross
         Me.PreviewCanvas.DrawColor = System.Drawing.Color.Black
         Me.PreviewCanvas.DrawSmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
-        Me.PreviewCanvas.DrawStyle = Dormeto.xDirectCad.Canvas.drawStyle.Normal
+        Me.PreviewCanvas.DrawStyle = 0
         Me.PreviewCanvas.ForeColor = System.Drawing.Color.Black
         Me.PreviewCanvas.GuideLines = False
         Me.PreviewCanvas.License = ""

@@ -1114,7 +1114,7 @@ Partial Public Class GCadPrint
         Me._codePage.Clear()
         ' Parts keep their typed order and duplicates are kept, so the same page can be queued
         ' twice. An empty part, as from a trailing separator, fails in ParseSinglePage.
-        parts = value.Split(ResourceStrings.GetString(2810), StringSplitOptions.None)
+        parts = value.Split(New String() {ResourceStrings.GetString(2810)}, StringSplitOptions.None)
         For i = 0 To parts.Length - 1
             part = parts(i)
             If part.Contains(ResourceStrings.GetString(2800)) Then
@@ -1136,7 +1136,7 @@ Partial Public Class GCadPrint
         Dim last As Short
         Dim stepValue As Short
         Dim index As Short
-        Dim parts As String() = value.Split(ResourceStrings.GetString(2756), StringSplitOptions.None)
+        Dim parts As String() = value.Split(New String() {ResourceStrings.GetString(2756)}, StringSplitOptions.None)
 
         If parts.Length <> 2 Then Return False
         If Not Short.TryParse(parts(0), first) Then Return False

@@ -266,8 +266,8 @@ Public Class ObjectsInfo
                 piano = SetDropDown(piano, "Start Cap", List, lin.StartCap.ToString, True) + 1
                 piano = SetDropDown(piano, "End Cap", List, lin.EndCap.ToString, True) + 1
                 piano = SetText(piano, "Length", lin.LineAngle, True) + 1
-                piano = AddPropVert(piano, lin.StartPoint, "P0") + 1
-                piano = AddPropVert(piano, lin.EndPoint, "P1") + 1
+                piano = AddPropVert(piano, lin.P0, "P0") + 1
+                piano = AddPropVert(piano, lin.P1, "P1") + 1
                 piano = SetButtonColor(piano, piano, "Color", lin.Colore) + 1
             Case ClassEnum.EnumObjectType.EPoint
                 Dim pt As GCadPoint = obj

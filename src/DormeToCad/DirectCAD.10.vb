@@ -118,10 +118,10 @@ Partial Public Class DirectCAD
     Public Function AddLine(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal Color As Color) As GCadLine
 
         Dim g = New GCadLine
-        g.StartPoint.x = x1
-        g.StartPoint.y = y1
-        g.EndPoint.x = x2
-        g.EndPoint.y = y2
+        g.P0.x = x1
+        g.P0.y = y1
+        g.P1.x = x2
+        g.P1.y = y2
         g.Colore = Color
         g.LineWidth = DefaultBorderWidth
         g.DashStyle = DashStyle
@@ -147,10 +147,10 @@ Partial Public Class DirectCAD
     ''' </summary>
     Public Sub DrawLine(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal Color As Color)
         Dim g = New GCadLine
-        g.StartPoint.x = x1
-        g.StartPoint.y = y1
-        g.EndPoint.x = x2
-        g.EndPoint.y = y2
+        g.P0.x = x1
+        g.P0.y = y1
+        g.P1.x = x2
+        g.P1.y = y2
         g.Colore = Color
         g.LineWidth = DefaultBorderWidth
         g.LayerName = CurrentLayer.LayerName

@@ -8,60 +8,13 @@ Imports Dormeto.xDirectCad.Primitives
 Namespace DormeToCad
     Partial Public Class DirectCAD
 
-        ''' <summary>
-        ''' Shared: every DirectCAD instance reads and writes the same extents.
-        ''' </summary>
-        Protected Friend Shared Extends As ExtentBounds
-
 #Region "Memo"
-
-        Public ManageZoom As ClassUndoZoom
-
-        Public ClipToExtents As Boolean
 
         ''' <summary>
         ''' Scala autocad
         ''' </summary>
         ''' <remarks></remarks>
         Public mScala As Double
-
-        Private ViewReady As Boolean
-
-        Private PixelBox As RectangleF
-
-        Private PreviousPixelBox As RectangleF
-
-        Private PanActive As Boolean
-
-        Friend _viewRect As RectangleF
-
-        Private PanOrigin As Coord
-
-        Private SavedWindowBox As RectangleF
-
-        Friend PixelRect As RectangleF
-
-        Public PEye As Coord
-
-        Public Eye As Double
-
-        Private DrawingBounds As RectangleF
-
-        Public LocalClipBox As RectangleF
-
-        Private ClipBoxPoints As RectangleF
-
-        Private _objects As List(Of GCadObjBase)
-
-        Public PrintPreviewPage As RectangleF
-
-        Public PrinterScaleUser As Single
-
-        ' Declare at the class level
-        Friend PrintDrawingPosition As PrintValues.DrawingPosition
-
-        ' Declare at the class level
-        Friend PrintOrientation As PrintValues.PageOrientation
 
 #End Region
 

@@ -8,6 +8,20 @@ Partial Public Class DirectCAD
 
 #Region "Variables Globali"
 
+    ''' <summary>
+    ''' Filter of the DXF file dialogs.
+    ''' </summary>
+    Private Const cDIRECTCAD009 As String = "DXF (*.dxf)|*.dxf"
+    ''' <summary>
+    ''' Font of imported DXF texts: the DXF standard style, drawn with the stroke font.
+    ''' </summary>
+    Private Const cStandardFont As String = "Standard"
+    Private Const FileNameLogC As String = "Log file opened"
+    ''' <summary>
+    ''' Program that shows the log file.
+    ''' </summary>
+    Private Const StrFileName As String = "notepad.exe"
+
 #Region "File"
 
 
@@ -155,6 +169,37 @@ Partial Public Class DirectCAD
         Return myRet
     End Function
 
+    ''' <summary>
+    ''' Writes the drawing to a DXF file; an empty name asks for one. The objects are written
+    ''' through DrawAll in DXF mode. Returns the file name, or "" when the dialog is cancelled.
+    ''' </summary>
+    Public Function DXFExportGUI(ByVal fileName As String) As String
+        If String.IsNullOrEmpty(fileName) Then
+            Using fd As New SaveFileDialog With {.Filter = cDIRECTCAD009}
+                If fd.ShowDialog() <> DialogResult.OK Then Return ""
+                fileName = fd.FileName
+            End Using
+        End If
+        ComputeExtents()
+        _dxfWriter.OpenForOutput(fileName)
+        Try
+            _dxfWriter.ClearLayers()
+            If _layers IsNot Nothing Then
+                For Each l As GCadLayer In _layers
+                    _dxfWriter.AddLayer(l.LayerName, ClassDXF2.RGBToAcad(l.Color))
+                Next
+            End If
+            _dxfWriter.WriteHeader(CDbl(Extends.Xmin), CDbl(Extends.Ymin), 0, CDbl(Extends.XMax), CDbl(Extends.YMax), 0)
+            _dxfMode = True
+            DrawAll()
+            _dxfWriter.WriteEOF()
+        Finally
+            _dxfMode = False
+            _dxfWriter.CloseFile()
+        End Try
+        Return fileName
+    End Function
+
     Public Sub ShowLog()
         AppUtilities.Logger.Info(FileNameLogC)
         System.Diagnostics.Process.Start(StrFileName, AppUtilities.Logger.FileName)
@@ -246,7 +291,7 @@ Partial Public Class DirectCAD
                 .DashStyle = DashStyle.Dash
             }
         gr.DrawLine(p, x1, y1, x2, y2)
-        RaisePaintComplete(Me, EventArgs.Empty)
+        OnObjectInvalidated(Me, EventArgs.Empty)
         BMP = CType(B.Clone(), Bitmap)
         B.Dispose()
         x = x1
@@ -268,7 +313,7 @@ Partial Public Class DirectCAD
 
     Public Function GetEntityByID(id As Integer) As GCadObjBase
         ' Returns Nothing when no object has this id.
-        Return _objects.Find(Function(x) x.ObjectID = id)
+        Return _objects.Find(Function(x) x.ID = id)
     End Function
 
     Public Function GetEntityByIndex(idx As Integer) As GCadObjBase
@@ -285,7 +330,7 @@ Partial Public Class DirectCAD
 
     Public Function GetEntityFromName(Name As String) As GCadObjBase
         ' Returns the first object with this name, or Nothing if there is none.
-        Dim query = From obj In _objects Where obj.ObjName = Name Select obj
+        Dim query = From obj In _objects Where obj.Name = Name Select obj
         Dim o() = query.ToArray
         If o.Count = 0 Then Return Nothing
         Return o(0)

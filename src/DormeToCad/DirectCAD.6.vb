@@ -32,7 +32,7 @@ Namespace DormeToCad
                     If Not isVisibile Then
                         ' If several layers share a name, only the first match decides. A layer
                         ' name with no matching layer counts as visible.
-                        Dim l As GCadLayer = Me._layers.Where(Function(m As GCadLayer) m.Name = n.LayerName).FirstOrDefault
+                        Dim l As GCadLayer = Me._layers.Where(Function(m As GCadLayer) m.LayerName = n.LayerName).FirstOrDefault
                         If l Is Nothing Then
                             isVisibile = True
                         Else
@@ -52,7 +52,7 @@ Namespace DormeToCad
                         isVisibile = True
                     End If
                     If Not isVisibile Then
-                        Dim l As GCadLayer = Me._layers.Where(Function(m As GCadLayer) m.Name = n.LayerName).FirstOrDefault
+                        Dim l As GCadLayer = Me._layers.Where(Function(m As GCadLayer) m.LayerName = n.LayerName).FirstOrDefault
                         If l Is Nothing Then
                             isVisibile = True
                         Else

@@ -39,11 +39,11 @@ Partial Public Class DirectCAD
 
                 Case Objects.ClassEnum.EnumObjectType.ELine
                     If iv = 0 Then
-                        DirectCast(Ett, Objects.GCadLine).StartPoint.x = DX
-                        DirectCast(Ett, Objects.GCadLine).StartPoint.y = DY
+                        DirectCast(Ett, Objects.GCadLine).P0.x = DX
+                        DirectCast(Ett, Objects.GCadLine).P0.y = DY
                     Else
-                        DirectCast(Ett, Objects.GCadLine).EndPoint.x = DX
-                        DirectCast(Ett, Objects.GCadLine).EndPoint.y = DY
+                        DirectCast(Ett, Objects.GCadLine).P1.x = DX
+                        DirectCast(Ett, Objects.GCadLine).P1.y = DY
                     End If
 
                 Case Objects.ClassEnum.EnumObjectType.EPoint

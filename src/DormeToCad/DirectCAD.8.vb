@@ -98,10 +98,10 @@ Partial Public Class DirectCAD
             .Colore = Color
             .DashStyle = dashstyle
             .LineWidth = Me._borderWidth
-            .StartPoint.X = x1
-            .StartPoint.Y = y1
-            .EndPoint.X = x2
-            .EndPoint.Y = y2
+            .P0.X = x1
+            .P0.Y = y1
+            .P1.X = x2
+            .P1.Y = y2
         End With
         If (Me.UseBuffer OrElse Me._bufferPaused) AndAlso Not Me._drawImmediately Then
             _objects.Add(l)

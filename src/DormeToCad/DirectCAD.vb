@@ -56,7 +56,6 @@ Namespace DormeToCad
         Public ShowExtents As Boolean
 
 		Public ClipToExtents As Boolean
-        Public mScala As Double
         Private _bufferPaused As Boolean
         Private _xorRegion As RectXOR
         Public OnDraw As Boolean
@@ -439,6 +438,28 @@ Namespace DormeToCad
             FontDefault = AppUtilities.CreateFont(GCadRS.GetResource(270, "GCADENGINE"), 10, False, False, False)
         End Sub
         ''' <summary>
+        ''' Document bound to a canvas: the client size from bounds, the background colour, the
+        ''' rulers, a default layer as current layer, drawing enabled, this document as the one the
+        ''' objects take, and the view ready.
+        ''' </summary>
+        Public Sub New(ByVal _License As String, ByVal canvas As Canvas, ByVal bounds As Rectangle, ByVal backColor As Color, ByVal showRulers As Boolean)
+            Me.New(_License)
+            DrawingCanvas = canvas
+            _clientWidth = Math.Max(bounds.Width, 1)
+            _clientHeight = Math.Max(bounds.Height, 1)
+            Me.BackColor = backColor
+            Me.ShowRulers = showRulers
+            _layers = New List(Of GCadLayer)
+            AddLayer(Globals.Costanti.LAYER_0)
+            CurrentLayer = _layers(0)
+            ' Lines and guide lines take this width; zero would leave them undrawn.
+            PenWidth = 1
+            Enabled = True
+            SetAsDefaultCad()
+            Init()
+        End Sub
+
+        ''' <summary>
         ''' Change Font used as default
         ''' </summary>
         ''' <param name="Name">name of font in system</param>
@@ -590,7 +611,7 @@ Namespace DormeToCad
                         isVisible = True
                     End If
                     If Not isVisible Then
-                        layer = _layers.Where(Function(item As GCadLayer) item.Name = obj.LayerName).FirstOrDefault()
+                        layer = _layers.Where(Function(item As GCadLayer) item.LayerName = obj.LayerName).FirstOrDefault()
                         If layer Is Nothing Then
                             isVisible = True
                         Else

@@ -6,8 +6,6 @@ Imports Dormeto.xDirectCad.DormeToCad.Elements
 Namespace DormeToCad
     Partial Public Class DirectCAD
 
-        Friend Property IsDirty As Boolean
-
         ''' <summary>
         ''' Both indexes are inclusive. An object is drawn, or written to DXF, only if its layer is
         ''' visible and its rectangle intersects visibleRange.
@@ -69,7 +67,7 @@ Namespace DormeToCad
 
         End Sub
 
-        Private Sub RaisePaintComplete(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnObjectInvalidated(ByVal sender As Object, ByVal e As EventArgs)
             ' The bitmap passed is the live BMP, not a copy, and RecreateBitmap disposes it.
             RaiseEvent PaintComplete(Me, BMP)
         End Sub
@@ -290,7 +288,7 @@ Namespace DormeToCad
                                 Case 3
 
                                     'upside down
-                                    _img_.RotateFlip(RotateFlipType.RotateFlipXY)
+                                    _img_.RotateFlip(RotateFlipType.Rotate180FlipNone)
                                     Exit For
 
                             End Select

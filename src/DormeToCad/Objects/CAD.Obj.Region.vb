@@ -117,7 +117,7 @@ Namespace DormeToCad.Objects
                 gr = Me.CAD.PrintGr
             Else
                 gr = Graphics.FromImage(Me.CAD.BMP)
-                gr.SmoothingMode = Me.CAD.ba.DrawSmoothingMode
+                gr.SmoothingMode = Me.CAD.DrawingCanvas.DrawSmoothingMode
             End If
 
             Using b As New SolidBrush(Me.fillColor)

@@ -101,7 +101,7 @@ Public Class GCadArc
             V1 = CAD.CoordSwap(CAD.GCadPointToCoord(Vertex(0)))
             V2 = CAD.CoordSwap(CAD.GCadPointToCoord(Vertex(1)))
             V3 = CAD.CoordSwap(CAD.GCadPointToCoord(Vertex(2)))
-            GeoMath.Draw3PointsArc(g, V1, V2, V3)
+            GeoMath.Draw3PointsArc(g, pendraw, V1, V2, V3)
         Else
             Dim x, y, r As Single
             x = Me.Center.xPix

@@ -529,6 +529,21 @@ segV:
 
     End Sub
 
+    ''' <summary>
+    ''' Segment given in pixels: drawn on eq, or written as a DXF LINE in drawing units, with y
+    ''' negated when AppUtilities.IsActive as in the other writers.
+    ''' </summary>
+    Private Sub DisegnaLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, isDXF As Boolean)
+        If isDXF Then
+            Dim sign As Integer = If(AppUtilities.IsActive, -1, 1)
+            tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, tmpACAD)
+        Else
+            Using pen As New Pen(Me.Color, Me.Width)
+                eq.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
+            End Using
+        End If
+    End Sub
+
 #End Region
 
     ''' <summary>
@@ -618,8 +633,8 @@ segV:
                     GeoMath.bz(P0.x, P0.y, P1.x, P1.y, P2.x, P2.y)
 
                     baseLine = New GCadLine
-                    baseLine.StartPoint = P0
-                    baseLine.EndPoint = P1
+                    baseLine.P0 = P0
+                    baseLine.P1 = P1
 
                     P2 = baseLine.MidLine()
                 End If
@@ -1109,7 +1124,7 @@ segV:
             MoveOrigine = New Coord With {.X = P1.X, .Y = P0.Y}
 
             ' MoveOrigine is the corner that has P1's x and P0's y.
-            WriteAngle = -GeoMath.s(P0, P1, MoveOrigine)
+            WriteAngle = -GeoMath.AngleAtVertex(P0, P1, MoveOrigine)
 
             ' Both ends are shifted so the lower corner of their box is the origin and rotated by
             ' WriteAngle. The far end is pulled back by the text length, and by two text heights
@@ -1243,7 +1258,7 @@ segV:
         G.X = P3.X
         G.Y = C.Y
 
-        Ang = GeoMath.s(C, P3, G)
+        Ang = GeoMath.AngleAtVertex(C, P3, G)
 
         C = GeoMath.RotateCoord(C, -Ang)
         P3 = GeoMath.RotateCoord(P3, -Ang)

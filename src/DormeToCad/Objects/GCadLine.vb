@@ -107,11 +107,11 @@ Namespace DormeToCad.Objects
         End Function
         Public Function LineAngle() As Single
             Dim O As Coord, pEnd As Coord, pRef As Coord
-            O = CoordHelper.ToCoord(Me.P0)
+            O = CoordHelper.GCadPntToCoord(Me.P0)
 
-            pEnd = CoordHelper.ToCoord(Me.P1)
+            pEnd = CoordHelper.GCadPntToCoord(Me.P1)
 
-            pRef = CoordHelper.ToCoord(Me.P0)
+            pRef = CoordHelper.GCadPntToCoord(Me.P0)
 
             ' pRef takes P1's x and P0's y, so the angle is measured at P0 against the horizontal.
             ' For P0 = (0,0), P1 = (1,1), pRef is (1,0).

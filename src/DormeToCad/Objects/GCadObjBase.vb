@@ -159,7 +159,7 @@ Namespace DormeToCad.Objects
                     p(k).X = PerimeterPoits(k).x
                     p(k).Y = PerimeterPoits(k).y
                 Next
-                Return CoordHelper.IsInPolygon(p, x, y)
+                Return CoordHelper.IsPointInsideGPolygon(p, x, y)
             Else
                 'Per gestire part tratteggiate o VISIBILI
                 For k As Integer = 0 To PerimeterPoits.Length - 2

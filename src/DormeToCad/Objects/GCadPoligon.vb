@@ -307,6 +307,67 @@ Namespace DormeToCad.Objects
         End Sub
 
 
+        ''' <summary>
+        ''' Disegna il poligono: curva, polilinea aperta o poligono chiuso riempito secondo FillMode.
+        ''' </summary>
+        Public Overrides Sub Draw()
+            If _Vertici Is Nothing OrElse _Vertici.Length < 2 Then Exit Sub
+            Dim g As Graphics
+            Dim pen As New Pen(BorderColor, BorderWidth) With {.DashStyle = BorderStyle}
+            ' In print preview the Graphics belongs to CAD and is not disposed here.
+            If CAD.PrintPreview Then
+                g = CAD.PrintGr
+                pen.Width = pen.Width / g.DpiX * CAD.PrinterScaleUser
+            Else
+                g = Graphics.FromImage(CAD.BMP)
+                g.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
+            End If
+
+            If IsBezier Then
+                DrawBezier(g)
+            Else
+                Dim pts(_Vertici.Length - 1) As PointF
+                For i As Integer = 0 To _Vertici.Length - 1
+                    pts(i) = New PointF(_Vertici(i).xPix, _Vertici(i).yPix)
+                Next
+                If IsPolyLine Then
+                    g.DrawLines(pen, pts)
+                Else
+                    Dim brush As Brush = Nothing
+                    Select Case FillMode
+                        Case EnumFill.Color
+                            brush = New SolidBrush(Color.FromArgb(CInt(Transparency * 2.55), FillColor))
+                        Case EnumFill.Gradient
+                            Dim r As RectangleF = RectangleDrawn()
+                            If r.Width > 0 AndAlso r.Height > 0 Then
+                                brush = New LinearGradientBrush(r, Color.FromArgb(CInt(Transparency * 2.55), GradientColor1), Color.FromArgb(CInt(Transparency * 2.55), GradientColor2), GradientMode)
+                            End If
+                        Case EnumFill.Bitmap
+                            ' The texture is anchored at the first vertex, so it moves with the polygon.
+                            Using texture As New Bitmap(FillTexture)
+                                Dim tb As New TextureBrush(texture, WrapMode.Tile)
+                                tb.TranslateTransform(pts(0).X, pts(0).Y)
+                                brush = tb
+                            End Using
+                    End Select
+                    If brush IsNot Nothing Then
+                        g.FillPolygon(brush, pts)
+                        brush.Dispose()
+                    End If
+                    g.DrawPolygon(pen, pts)
+                End If
+            End If
+
+            If ShowGrips Then
+                For Each v As GCadPoint In _Vertici
+                    v.Color = Color.Black
+                    v.DrawGrip()
+                Next
+            End If
+            pen.Dispose()
+            If Not CAD.PrintPreview Then g.Dispose()
+        End Sub
+
         Public Sub DrawBezier(ByVal gr As Graphics)
 
             Dim n As Integer = _Vertici.Length

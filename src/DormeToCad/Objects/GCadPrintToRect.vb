@@ -394,11 +394,11 @@ Namespace DormeToCad.Objects
             If Not AppUtilities.IsActive Then
                 ' Only CRLF pairs become the DXF "\P" paragraph break; a lone LF or CR is written
                 ' through as is.
-                DXFTarget.WriteText(XLeft, YTop, Text.Replace(vbCrLf, "\P"), Font.Size, LayerName, c, Nothing)
+                DXFTarget.WriteText(CDbl(XLeft), CDbl(YTop), Text.Replace(vbCrLf, "\P"), CDbl(Font.Size), 0.0, LayerName, c)
             Else
                 ' This reduces to -YBottom: with YTop = 10 and YBottom = 30 it gives -10 - 20 =
                 ' -30, so the anchor Y is the negated bottom edge rather than YTop.
-                DXFTarget.WriteText(XLeft, (-YTop - (YBottom - YTop)), Text.Replace(vbCrLf, "\P"), Font.Size, LayerName, c, Nothing)
+                DXFTarget.WriteText(CDbl(XLeft), CDbl(-YTop - (YBottom - YTop)), Text.Replace(vbCrLf, "\P"), CDbl(Font.Size), 0.0, LayerName, c)
             End If
 
 

@@ -586,6 +586,14 @@ Namespace DormeToCad.Objects
 
         End Sub
         ''' <summary>
+        ''' Scale of texture and hatch tiles on the print page: screen DPI over printer DPI, times
+        ''' the user print scale.
+        ''' </summary>
+        Private Function PSU(ByVal cad As DirectCAD, ByVal g As Graphics) As Single
+            Return cad.GetDpiX() / g.DpiX * cad.PrinterScaleUser
+        End Function
+
+        ''' <summary>
         ''' Disegna linee di debug ... su richiesta
         ''' </summary>
         ''' <param name="Gr"></param>
@@ -760,7 +768,7 @@ Namespace DormeToCad.Objects
             C = 0
             ' Colour 0 is written when the colour follows the layer.
             If ColorByLayer = False Then
-                C = RGBToAcad(Me.BorderColor)
+                C = ClassDXF2.RGBToAcad(Me.BorderColor)
             Else
                 C = 0
             End If

@@ -150,8 +150,61 @@ Namespace DormeToCad.Objects
             End If
         End Sub
 
-        Private Sub DrawText(ByVal grf As System.Drawing.Graphics)
+        ''' <summary>
+        ''' Disegna il testo, le maniglie e, in debug, il perimetro
+        ''' </summary>
+        Public Overrides Sub Draw()
+            Dim g As Graphics = GetGraphics()
+            DrawText(g)
+            If ShowGrips Then
+                For Each v As GCadPoint In Vertex
+                    v.Color = Color.Black
+                    v.DrawGrip()
+                Next
+            End If
+            If CAD.DebugOn Then DrawPerimeter(g)
+            If CAD.PrintPreview = False Then g.Dispose()
+        End Sub
 
+        ''' <summary>
+        ''' Writes Text at InsertPoint, turned by Angle: with the GDI font, or character by
+        ''' character with the stroke font when VectorialFont. The insert point is the bottom left
+        ''' corner, the top left one when AppUtilities.IsActive, as in Rectangle.
+        ''' </summary>
+        Private Sub DrawText(ByVal grf As System.Drawing.Graphics)
+            Dim fnt As Font = GetFontToShow(grf)
+            If fnt Is Nothing OrElse String.IsNullOrEmpty(Me.Text) Then Exit Sub
+            Dim x As Single = Me.InsertPoint.xPix
+            Dim y As Single = Me.InsertPoint.yPix
+            Dim h As Single = fnt.Size
+            Dim rad As Double = GeoMath.DegreesToRadians(Me.Angle)
+            If Me.VectorialFont Then
+                ' The stroke font turns each glyph about the top left corner of the text.
+                Dim xs As Integer = CInt(x), ys As Integer = CInt(y)
+                Dim ang As Single = Me.Angle
+                If Not AppUtilities.IsActive Then
+                    xs = CInt(x - h * Math.Sin(rad))
+                    ys = CInt(y - h * Math.Cos(rad))
+                    ang = -Me.Angle
+                End If
+                For i As Integer = 0 To Me.Text.Length - 1
+                    DrawText(grf, Me.Text.Substring(i, 1), xs, ys, i * 120, 0, h, ang)
+                Next
+            Else
+                Dim state As Drawing2D.GraphicsState = grf.Save()
+                grf.TranslateTransform(x, y)
+                Using brush As New SolidBrush(Me.Color)
+                    If AppUtilities.IsActive Then
+                        grf.RotateTransform(Me.Angle)
+                        grf.DrawString(Me.Text, fnt, brush, 0, 0)
+                    Else
+                        grf.RotateTransform(-Me.Angle)
+                        grf.DrawString(Me.Text, fnt, brush, 0, -grf.MeasureString(Me.Text, fnt).Height)
+                    End If
+                End Using
+                grf.Restore(state)
+            End If
+            fnt.Dispose()
         End Sub
 
         ''' <summary>
@@ -483,11 +536,11 @@ Namespace DormeToCad.Objects
                 clrValue = ClassDXF2.RGBToAcad(Me.Color)
             End If
             If Not AppUtilities.IsActive Then
-                DXFTarget.WriteText(Me.InsertPoint.x, Me.InsertPoint.y, Me.Text, Me.Height, Me.Angle, Me.LayerName, clrValue)
+                DXFTarget.WriteText(CDbl(Me.InsertPoint.x), CDbl(Me.InsertPoint.y), Me.Text, CDbl(Me.Height), CDbl(Me.Angle), Me.LayerName, clrValue)
             Else
                 ' Here Y is negated and moved down by the height, and the angle negated; insert Y
                 ' 10 with height 2 is written as -12.
-                DXFTarget.WriteText(Me.InsertPoint.x, -Me.InsertPoint.y - Me.Height, Me.Text, Me.Height, -Me.Angle, Me.LayerName, clrValue)
+                DXFTarget.WriteText(CDbl(Me.InsertPoint.x), CDbl(-Me.InsertPoint.y - Me.Height), Me.Text, CDbl(Me.Height), CDbl(-Me.Angle), Me.LayerName, clrValue)
             End If
         End Sub
 

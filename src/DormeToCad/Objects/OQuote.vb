@@ -11,6 +11,16 @@ Namespace DormeToCad.Objects
     End Enum
 
     ''' <summary>
+    ''' End symbol of a dimension line.
+    ''' </summary>
+    Public Enum EnumQuoteSymbol
+        ENone
+        EArrow
+        ECircle
+        ELine
+    End Enum
+
+    ''' <summary>
     ''' Kinds of dimension annotation.
     ''' </summary>
     Public Enum EnumQuoteType

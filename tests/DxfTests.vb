@@ -1,0 +1,86 @@
+Public Class DxfTests
+
+    ''' <summary>
+    ''' Writes the records of a DXF file, one code and one value per line.
+    ''' </summary>
+    Friend Shared Function WriteDxf(ParamArray records() As String) As String
+        Dim path As String = IO.Path.GetTempFileName()
+        File.WriteAllLines(path, records)
+        Return path
+    End Function
+
+    Friend Shared ReadOnly Sample As String() = {
+        "0", "SECTION", "2", "TABLES", "0", "TABLE", "2", "LAYER",
+        "0", "LAYER", "2", "0", "70", "0", "62", "7",
+        "0", "LAYER", "2", "TERRENO", "70", "0", "62", "-1",
+        "0", "ENDTAB", "0", "ENDSEC",
+        "0", "SECTION", "2", "ENTITIES",
+        "0", "LINE", "8", "0", "62", "1", "10", "1.5", "20", "2", "30", "0", "11", "10", "21", "20", "31", "0",
+        "0", "CIRCLE", "8", "TERRENO", "10", "5", "20", "6", "40", "2.5",
+        "0", "ARC", "8", "0", "62", "3", "10", "0", "20", "0", "40", "4", "50", "30", "51", "120",
+        "0", "TEXT", "8", "0", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
+        "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "Two ", "1", "parts", "11", "0", "21", "-1",
+        "0", "POLYLINE", "8", "0", "66", "1", "70", "1",
+        "0", "VERTEX", "8", "0", "10", "0", "20", "0",
+        "0", "VERTEX", "8", "0", "10", "10", "20", "0",
+        "0", "VERTEX", "8", "0", "10", "10", "20", "10",
+        "0", "SEQEND",
+        "0", "POLYLINE", "8", "0", "66", "1", "70", "0",
+        "0", "VERTEX", "8", "0", "10", "0", "20", "5",
+        "0", "VERTEX", "8", "0", "10", "3", "20", "5",
+        "0", "SEQEND",
+        "0", "LWPOLYLINE", "8", "0", "62", "5", "90", "3", "70", "1", "10", "1", "20", "1", "10", "2", "20", "1", "10", "2", "20", "2",
+        "0", "ENDSEC", "0", "EOF"}
+
+    <Fact>
+    Public Sub LoadDXFReadsLayersAndEntities()
+        Dim dxf As New ClassDXF2()
+        Assert.True(dxf.LoadDXF(WriteDxf(Sample)))
+
+        Assert.Equal(2, dxf.LayerCount)
+        Assert.Equal("TERRENO", dxf.Layers(2).Name)
+        Assert.False(dxf.Layers(2).Visible)
+        Assert.Equal(1, dxf.Layers(2).AcadColor)
+
+        Assert.Equal(8, dxf.CountElements)
+        Dim line = dxf.Item(1)
+        Assert.Equal(ClassDXF2.EnumTipo.ELine, line.Tipo)
+        Assert.Equal(1.5, line.Vert(0).X)
+        Assert.Equal(20.0, line.Vert(1).Y)
+        Assert.Equal(Color.Red.ToArgb(), CInt(line.Color))
+        Assert.False(line.ColorByLayer)
+
+        Dim circle = dxf.Item(2)
+        Assert.Equal(ClassDXF2.EnumTipo.ECircle, circle.Tipo)
+        Assert.Equal(2.5F, circle.TextHeight)
+        Assert.True(circle.ColorByLayer)
+        Assert.Equal(Color.Red.ToArgb(), CInt(circle.Color))
+
+        Dim arc = dxf.Item(3)
+        Assert.Equal(ClassDXF2.EnumTipo.Arc, arc.Tipo)
+        Assert.Equal({4.0F, 30.0F, 120.0F}, {arc.TextHeight, arc.Angle, arc.Angle2})
+
+        Dim text = dxf.Item(4)
+        Assert.Equal({"Hello", "45", "3"}, {text.Text, CStr(text.Angle), CStr(text.TextHeight)})
+        Assert.Equal(0, UBound(text.Vert))
+
+        Dim mtext = dxf.Item(5)
+        Assert.Equal("Two parts", mtext.Text)
+        Assert.Equal(-1.0, mtext.Vert(1).Y)
+
+        Dim closed = dxf.Item(6), open = dxf.Item(7), lw = dxf.Item(8)
+        Assert.Equal({3, 1}, {closed.Vert.Length, CInt(closed.TextHeight)})
+        Assert.Equal({2, 0}, {open.Vert.Length, CInt(open.TextHeight)})
+        Assert.Equal({3, 1}, {lw.Vert.Length, CInt(lw.TextHeight)})
+        Assert.Equal(2.0, lw.Vert(2).Y)
+    End Sub
+
+    <Fact>
+    Public Sub LoadDXFRefusesAFileThatIsNotADxfOrBreaksOff()
+        Dim dxf As New ClassDXF2()
+        Assert.False(dxf.LoadDXF(WriteDxf("hello", "world")))
+        Assert.False(dxf.LoadDXF(WriteDxf("0", "SECTION", "2", "ENTITIES", "0", "LINE", "10")))
+        Assert.False(dxf.LoadDXF(IO.Path.Combine(IO.Path.GetTempPath(), "missing.dxf")))
+    End Sub
+
+End Class
