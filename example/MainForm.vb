@@ -56,6 +56,8 @@ Public Class MainForm
     <STAThread>
     Public Shared Sub Main()
         Application.EnableVisualStyles()
+        ' A refused step (the licence check) ends in an exception: show it and go on.
+        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message)
         Application.Run(New MainForm())
     End Sub
 

@@ -160,7 +160,13 @@ Public Class Canvas
 #End Region
 
 #Region "TOOLS"
+    ''' <summary>
+    ''' Ends the drawing state that the next tool would trip on. With no vertices the shape in
+    ''' progress is dropped and the document's shape is closed; a shape with vertices stays open.
+    ''' </summary>
     Friend Sub ResetDrawState(Optional ByVal vertexCount As Integer = 0)
+        If vertexCount = 0 Then m1 = New DormeToCad.Objects.GCadPoligon
+        If cad IsNot Nothing Then cad.ShapeOpen = vertexCount > 0
     End Sub
 
     <Obsolete("Do not use")> <EditorBrowsable(EditorBrowsableState.Never)> _
@@ -424,7 +430,7 @@ Public Class Canvas
     End Sub
 
     Private Sub HandleBackspace(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
-        If Control.ModifierKeys = Keys.Cancel Then
+        If e.KeyChar = ControlChars.Back Then
             ActiveDocument.RemoveSelectedObjects()
         End If
     End Sub
@@ -811,9 +817,9 @@ Public Class Canvas
 
                     ' ShapeOpen marks the drag as active. HandleMouseMove then moves the vertex
                     ' live and the next click ends it.
-                    ActiveDocument.ShapeOpen = True
                     Me.Tool = DirectCAD.EnumTool.EMoveVert
                     ResetDrawState()
+                    ActiveDocument.ShapeOpen = True
                     Exit Sub
                 End If
 
@@ -821,7 +827,7 @@ Public Class Canvas
                 ' first.
                 If Control.ModifierKeys <> Keys.Control Then ActiveDocument.ObjectsDeselect()
                 _selectedEntity = ActiveDocument.GetEntityFromPoint(CInt(PointReal.X), CInt(PointReal.Y), DormeToCad.Objects.ClassEnum.EnumObjectType.EArc)
-                If Not (_selectedEntity Is Nothing) Then _selectedEntity.Selected = True
+                If Not (_selectedEntity Is Nothing) Then _selectedEntity.ShowGrips = True
 
                 ActiveDocument.DrawAll()
 
@@ -874,7 +880,7 @@ Public Class Canvas
             Case DirectCAD.EnumTool.EDelete
                 _selectedEntity = ActiveDocument.GetEntityFromPoint(CInt(PointReal.X), CInt(PointReal.Y), DormeToCad.Objects.ClassEnum.EnumObjectType.EArc)
                 If _selectedEntity IsNot Nothing Then
-                    _selectedEntity.Selected = True
+                    _selectedEntity.ShowGrips = True
                     ActiveDocument.RemoveSelectedObjects()
                     ActiveDocument.DrawAll()
                 End If
@@ -897,14 +903,18 @@ Public Class Canvas
                 m1 = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
-            Case DirectCAD.EnumTool.EDim
+            Case DirectCAD.EnumTool.EDim, DirectCAD.EnumTool.EDimAlign
                 ' First click: a dimension is created with all three points on the click. The
-                ' second click sets P1 and the third sets P2 and adds it.
+                ' second click sets P1 and the third sets P2 and adds it. EDimAlign makes it aligned.
                 If Not cad.ShapeOpen Then
                     _startX = PointReal.X : _startY = PointReal.Y
                     m1.AddVertex(realPoint)
                     dimObj = New DormeToCad.Objects.GCadDim
-                    dimObj.AddDim(realPoint.x, realPoint.y, realPoint.x, realPoint.y, realPoint.x, realPoint.y, ActiveDocument.DefaultDimType, 0, 1, 0, ForeColor, ActiveDocument.DrawWidth)
+                    If Me.Tool = DirectCAD.EnumTool.EDimAlign Then
+                        dimObj.AddDimAligned(realPoint.x, realPoint.y, realPoint.x, realPoint.y, realPoint.x, realPoint.y, 0, 1, ForeColor, ActiveDocument.DrawWidth)
+                    Else
+                        dimObj.AddDim(realPoint.x, realPoint.y, realPoint.x, realPoint.y, realPoint.x, realPoint.y, ActiveDocument.DefaultDimType, 0, 1, 0, ForeColor, ActiveDocument.DrawWidth)
+                    End If
                     With dimObj
                         .SymbolType = DormeToCad.Objects.EnumQuoteSymbol.EArrow
                         .DimSymbolPos = DormeToCad.Objects.EnumSymbolPos.EBoth
@@ -954,7 +964,7 @@ Public Class Canvas
     End Sub
 
     Public Sub HandleMouseMove(sender As Object, e As MouseEventArgs)
-        Dim objIdx As Integer
+        Dim objIdx As Integer = -1
         Dim mouseDownCtrl As Boolean
         Dim mouse As New PointF(e.X, e.Y)
         Dim p0 As PointF
@@ -976,6 +986,15 @@ Public Class Canvas
         End If
 
         Dim MousePtReal = ActiveDocument.PointFPixToGCadPoint(mouse)
+
+        ' Mouse position guide lines across the whole control.
+        If GuideLines Then
+            CreateDrawSurface()
+            p.DashStyle = DashStyle.Dot
+            G.DrawLine(p, 0, mouse.Y, Width, mouse.Y)
+            G.DrawLine(p, mouse.X, 0, mouse.X, Height)
+            PresentDrawSurface()
+        End If
 
         If Me.Tool = DirectCAD.EnumTool.ENone Then Exit Sub
 
@@ -1133,7 +1152,7 @@ Public Class Canvas
                 ' MISURA
                 '--------------------------------------------------
                 If e.Button = MouseButtons.Left Then
-                    cad.DrawLineDistance(CInt(mouse.X), CInt(mouse.Y), CInt(_startX), CInt(_startY), Me.ango_x, Me.dist_y)
+                    cad.DrawLineDistance(CInt(mouse.X), CInt(mouse.Y), CInt(_startX), CInt(_startY), Me.dist_y, Me.ango_x)
                 End If
 
             Case DirectCAD.EnumTool.ECircle
@@ -1612,12 +1631,12 @@ Public Class Canvas
                 Dim p_ As DormeToCad.Objects.GCadArc
 
                 p_ = LArc
-                radius = CSng(Math.Abs(ActiveDocument.xPixToPt(p_.Radius) - ActiveDocument.xPixToPt(0)))
+                radius = Math.Abs(ActiveDocument.xToPix(p_.Radius) - ActiveDocument.xToPix(0))
 
                 G.DrawArc(p, p_.Center.xPix - radius, _
                              p_.Center.yPix - radius, _
-                             (p_.Center.xPix + radius * 2), _
-                             (p_.Center.yPix + radius * 2), _
+                             radius * 2, _
+                             radius * 2, _
                              -LArc.StartAngle, -LArc.SweepAngle)
                 p_ = Nothing
 

@@ -27,22 +27,22 @@ Public Class InsertText
     End Sub
 
     Private Sub btnClear_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle1Button.Click
-        AngleTextBox.Text = "→"
+        AngleTextBox.Text = "0"
     End Sub
 
     Private Sub btnS_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle2Button.Click
-        AngleTextBox.Text = "↓"
+        AngleTextBox.Text = "270"
     End Sub
 
     Private Sub btnK_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle3Button.Click
-        AngleTextBox.Text = "↑"
+        AngleTextBox.Text = "90"
     End Sub
 
     Private Sub btnL_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle4Button.Click
-        AngleTextBox.Text = "←"
+        AngleTextBox.Text = "180"
     End Sub
 
     Private Sub QuickAngle5Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle5Button.Click
-        AngleTextBox.Text = "↗"
+        AngleTextBox.Text = "45"
     End Sub
 End Class

@@ -36,6 +36,71 @@ Friend NotInheritable Class Host
         Return Pixels(Function(c) c.R > c.G + 60 AndAlso c.R > c.B + 60)
     End Function
 
+    ''' <summary>
+    ''' Runs a step that ends in modal dialogs (the licence prompt and its error), answering each
+    ''' as a user would: answer handles a form it knows and returns True, any other is closed.
+    ''' Returns what the step threw.
+    ''' </summary>
+    Public Shared Function AnswerDialogs(action As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As Exception
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.Modal AndAlso Not (answer IsNot Nothing AndAlso answer(f)) Then f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            Return Record.Exception(action)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Coordinates rounded to the thousandth, as the pixel round trip leaves them.
+    ''' </summary>
+    Public Shared Function Round(ParamArray v() As Single) As Double()
+        Return v.Select(Function(x) Math.Round(CDbl(x), 3)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Pixel of a world point in the current view.
+    ''' </summary>
+    Public Function Pix(x As Double, y As Double) As Point
+        Return New Point(CInt(Doc.xToPix(x)), CInt(Doc.yToPix(y)))
+    End Function
+
+    ''' <summary>
+    ''' A mouse press at the pixel, as the control passes it on.
+    ''' </summary>
+    Public Sub Click(p As Point, Optional button As MouseButtons = MouseButtons.Left)
+        Canvas.HandleMouseDown(Canvas, New MouseEventArgs(button, 1, p.X, p.Y, 0))
+    End Sub
+
+    Public Sub Move(p As Point, Optional button As MouseButtons = MouseButtons.None)
+        Canvas.HandleMouseMove(Canvas, New MouseEventArgs(button, 0, p.X, p.Y, 0))
+    End Sub
+
+    ''' <summary>
+    ''' What the control shows on the screen.
+    ''' </summary>
+    Public Function Screen() As Bitmap
+        Dim shot As New Bitmap(Canvas.Width, Canvas.Height)
+        Using g = Graphics.FromImage(shot)
+            g.CopyFromScreen(Canvas.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+        End Using
+        Return shot
+    End Function
+
+    ''' <summary>
+    ''' Whether a dark pixel lies within 3 pixels of p: dashed strokes leave gaps.
+    ''' </summary>
+    Public Shared Function DarkNear(shot As Bitmap, p As Point) As Boolean
+        For x As Integer = p.X - 3 To p.X + 3
+            For y As Integer = p.Y - 3 To p.Y + 3
+                If shot.GetPixel(x, y).R < 128 Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
     End Sub

@@ -163,6 +163,13 @@ Namespace DormeToCad
 				.P3.x = x3
 				.P3.y = y3
 				.ArcType = GCadArc.EnumArcType.E3Points
+				' Centre, radius and angles follow from the points, counter-clockwise from the start.
+				Dim c As Coord, r, a0, sw As Double
+				If GeoMath.ArcThrough3Points(GCadPointToCoord(.P1), GCadPointToCoord(.P2), GCadPointToCoord(.P3), c, r, a0, sw) Then
+					If sw < 0 Then a0 += sw : sw = -sw
+					.Center.x = c.X : .Center.y = c.Y : .Radius = r
+					.StartAngle = (a0 + 360) Mod 360 : .SweepAngle = sw
+				End If
 				.BorderColor = Color
 				.BorderWidth = DefaultBorderWidth
 				.LayerName = CurrentLayer.LayerName

@@ -16,7 +16,6 @@ Partial Public Class DirectCAD
         Item.FillTexture = FillTexture
         Item.FillMode = ClassEnum.EnumFill.Bitmap
         Item.BorderWidth = DefaultBorderWidth
-        Item.FillMode = ClassEnum.EnumFill.Color
         ' CurrentLayer must be set before any Add or Draw call, since reading LayerName from
         ' Nothing throws.
         Item.LayerName = CurrentLayer.LayerName

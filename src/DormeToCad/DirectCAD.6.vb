@@ -110,11 +110,14 @@ Namespace DormeToCad
                             ' Coord is a structure, so p needs no New. The rotated copy has to be
                             ' written back field by field, or the element keeps its old position.
                             Dim p As Coord
-                            p.X = a.Center.x
-                            p.Y = a.Center.y
-                            p = GeoMath.RotateCoord(p, Angle)
-                            a.Center.x = p.X
-                            a.Center.y = p.Y
+                            For Each v As GCadPoint In {a.Center, a.P1, a.P2, a.P3}
+                                p.X = v.x
+                                p.Y = v.y
+                                p = GeoMath.RotateCoord(p, Angle)
+                                v.x = p.X
+                                v.y = p.Y
+                            Next
+                            a.StartAngle += Angle
 
                         Case EnumObjectType.ECircle
                             Dim c As GCadCircle = o
@@ -182,18 +185,16 @@ Namespace DormeToCad
                             Dim p As Coord
                             p.X = r.InsertPoint.x
                             p.Y = r.InsertPoint.y
-                            ' The rectangle's Angle is set to the given value, not added to its
-                            ' current one.
-                            r.Angle = Angle
+                            r.Angle += Angle
                             p = GeoMath.RotateCoord(p, Angle)
                             r.InsertPoint.x = p.X
                             r.InsertPoint.y = p.Y
 
                         Case EnumObjectType.EText
                             Dim t As GCadText = o
-                            ' Only the text's Angle is set; its insert point is not passed through
+                            ' Only the text's Angle turns; its insert point is not passed through
                             ' RotateCoord.
-                            t.Angle = Angle
+                            t.Angle += Angle
 
                     End Select
                 End If

@@ -29,12 +29,15 @@ Partial Public Class DirectCAD
                     DirectCast(Ett, Objects.GCadCircle).Center.y = DY
 
                 Case Objects.ClassEnum.EnumObjectType.EDim
-                    If iv = 1 Then
+                    If iv = 0 Then
                         DirectCast(Ett, Objects.GCadDim).P0.x = DX
                         DirectCast(Ett, Objects.GCadDim).P0.y = DY
-                    Else
+                    ElseIf iv = 1 Then
                         DirectCast(Ett, Objects.GCadDim).P1.x = DX
                         DirectCast(Ett, Objects.GCadDim).P1.y = DY
+                    Else
+                        DirectCast(Ett, Objects.GCadDim).P2.x = DX
+                        DirectCast(Ett, Objects.GCadDim).P2.y = DY
                     End If
 
                 Case Objects.ClassEnum.EnumObjectType.ELine

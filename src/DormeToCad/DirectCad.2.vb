@@ -389,8 +389,15 @@ Namespace DormeToCad
             B.X = BMP.Width
             B.Y = GeoMath.LineYAtX(x1, y1, x2, y2, B.X)
 
-            ' CInt throws OverflowException when a computed Y is outside the Integer range, as on
-            ' a nearly vertical line.
+            ' A line steeper than 45 degrees, a vertical one too, is extended from y = 0 to the
+            ' bitmap height instead.
+            If Math.Abs(y2 - y1) > Math.Abs(x2 - x1) Then
+                A.Y = 0
+                A.X = GeoMath.LineYAtX(y1, x1, y2, x2, 0)
+                B.Y = BMP.Height
+                B.X = GeoMath.LineYAtX(y1, x1, y2, x2, B.Y)
+            End If
+
             g.DrawLine(p, New Point(CInt(A.X), CInt(A.Y)), New Point(CInt(B.X), CInt(B.Y)))
 
         End Sub

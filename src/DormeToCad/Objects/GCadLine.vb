@@ -52,25 +52,13 @@ Namespace DormeToCad.Objects
             ' Returns: RectangleF object
             '====================================================================
             Dim m_width As Double, m_height As Double, m_left As Double, m_top As Double
-            Dim tmp As GCadPoint
 
-            tmp = New GCadPoint
-
-            ' This swap changes the object itself, so after any call P0 holds the smaller x. For
-            ' P0 = (5,2), P1 = (1,7) the points swap and the result is (1, 2, 4, 5).
-            If Me._P0.x > Me._P1.x Then
-                tmp = Me._P0
-
-                Me._P0 = Me._P1
-
-                Me._P1 = tmp
-            End If
-
+            ' For P0 = (5,2), P1 = (1,7) the result is (1, 2, 4, 5); the ends stay as they are.
             m_height = Math.Abs(Me._P0.y - Me._P1.y)
 
             m_width = Math.Abs(Me._P0.x - Me._P1.x)
 
-            m_left = Me._P0.x
+            m_left = GeoMath.MinSingle(Me._P0.x, Me._P1.x)
 
             m_top = GeoMath.MinSingle(Me._P0.y, Me._P1.y)
 
@@ -180,20 +168,12 @@ Namespace DormeToCad.Objects
 
                 y2 = Me._P1.yPix
 
-                ' A line tagged "Boundary" is drawn as an infinite line across the whole bitmap:
-                ' its y is taken at x = 0 and at the bitmap width, so the stored endpoints only
-                ' fix the direction.
-                If Me.Tag <> "Boundary" Then
+                ' A line tagged "GuideLine" is drawn as an infinite line across the whole bitmap,
+                ' so the stored endpoints only fix the direction.
+                If Me.Tag <> "GuideLine" Then
                     gp.DrawLine(Me.pen, x1, y1, x2, y2)
                 Else
-                    Dim sx As Coord, dx As Coord
-                    sx.X = 0
-                    sx.Y = GeoMath.LineYAtX(x1, y1, x2, y2, 0)
-                    dx.X = Me.CAD.BMP.Width
-                    dx.Y = GeoMath.LineYAtX(x1, y1, x2, y2, dx.X)
-
-                    gp.DrawLine(Me.pen, New PointF(CSng(sx.X), CSng(sx.Y)), New PointF(CSng(dx.X), CSng(dx.Y)))
-
+                    Me.CAD.DrawLineInfinite(gp, Me.pen, x1, y1, x2, y2)
                 End If
 
                 ' The grip size and colour are written into the endpoints on every draw.

@@ -162,9 +162,12 @@ Namespace DormeToCad.Objects
                 Return CoordHelper.IsPointInsideGPolygon(p, x, y)
             Else
                 'Per gestire part tratteggiate o VISIBILI
-                For k As Integer = 0 To PerimeterPoits.Length - 2
+                ' The closing edge back to the first point counts too, except on an open polyline.
+                Dim closed As Boolean = Not (TypeOf Me Is GCadPoligon AndAlso DirectCast(Me, GCadPoligon).IsPolyLine)
+                For k As Integer = 0 To PerimeterPoits.Length - If(closed, 1, 2)
+                    Dim n As Integer = (k + 1) Mod PerimeterPoits.Length
                     If AppUtilities.IsPointOnSegment(PerimeterPoits(k).xPix, PerimeterPoits(k).yPix,
-                                  PerimeterPoits(k + 1).xPix, PerimeterPoits(k + 1).yPix,
+                                  PerimeterPoits(n).xPix, PerimeterPoits(n).yPix,
                                   BaseXToPix(x), BaseYToPix(y), CAD.TollerancePixel) Then
                         Return True
                     End If
