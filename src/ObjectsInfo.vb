@@ -228,7 +228,7 @@ Public Class ObjectsInfo
                 ' From here the Font Height text box and the Vector Font check box both go on
                 ' panel idx_dim. The check box uses slot idx_dim + 1, but panel idx_dim + 1 is
                 ' never made visible, so no empty row appears for it.
-                piano = SetText2(idx_dim, piano, "Font Height", dm.Constants, True) + 1
+                piano = SetText2(idx_dim, piano, "Font Height", dm.Height, True) + 1
                 piano = SetCheckBox2(idx_dim, piano, "Vector Font", dm.VectorFont) + 1
                 checkBoxes(piano - 1).Left = 250
                 List = New Collection
@@ -265,7 +265,7 @@ Public Class ObjectsInfo
                 piano = SetText(piano, "Dash Style", lin.DashStyle.ToString, True) + 1
                 piano = SetDropDown(piano, "Start Cap", List, lin.StartCap.ToString, True) + 1
                 piano = SetDropDown(piano, "End Cap", List, lin.EndCap.ToString, True) + 1
-                piano = SetText(piano, "Length", lin.LineAngle, True) + 1
+                piano = SetText(piano, "Length", lin.Dist, True) + 1
                 piano = AddPropVert(piano, lin.P0, "P0") + 1
                 piano = AddPropVert(piano, lin.P1, "P1") + 1
                 piano = SetButtonColor(piano, piano, "Color", lin.Colore) + 1
@@ -342,9 +342,11 @@ Public Class ObjectsInfo
     ''' <param name="i">The index of the first row to use.</param>
     ''' <returns>The index of the last row used.</returns>
     Public Function AddFillProperty(t As Object, i As Integer) As Integer
-        ' t is late-bound: GradType, GradientType, Color, Color2, Transparency, HatchName,
-        ' HatchsColor, HatchColor2 and HatchAngle are resolved at run time. Any object passed here
-        ' must expose them all (circles and polygons in this form).
+        ' t is late-bound: FillMode, GradientMode, FillColor, GradientColor2, Transparency,
+        ' FillTexture and BorderColor are resolved at run time. Any object passed here must expose
+        ' them all (circles and polygons in this form). The hatch rows show the colours a hatch is
+        ' drawn with (lines in the border colour, background in the fill colour, as dwHatchRect
+        ' sets them); these objects have no hatch angle.
         Dim ipnl As Integer = i
         Dim y_gradtype As Integer
         Dim List As New Collection
@@ -358,30 +360,31 @@ Public Class ObjectsInfo
         List.Add("Hatch")
         ' The relative path "Hatch" is resolved against the process working directory.
         ' DirectoryInfo.GetFiles throws if that folder does not exist. Each entry is "Hatch: "
-        ' plus the file name with extension, the same form built from HatchName below, so a
-        ' preselection only matches when HatchName equals a file name there.
+        ' plus the file name with extension, the same form built from FillTexture below, so a
+        ' preselection only matches when FillTexture equals a file name there.
         For Each fi As IO.FileInfo In New IO.DirectoryInfo("Hatch").GetFiles
             List.Add("Hatch: " & fi.Name)
         Next
-        Select Case t.GradType.ToString
-            Case "gradiant"
+        Select Case t.FillMode.ToString
+            Case "Gradient"
                 vc = "gradiant"
-            Case "normal"
+            Case "Color"
                 vc = "normal"
             Case "Hatch"
-                vc = "Hatch: " & t.HatchName.ToString
-            ' "Pattern" has no list entry of its own. It is shown as "Hatch" or "Hat" depending on
-            ' the gradient direction, and only in this case v gets the direction that preselects
-            ' the GradientType drop-down. In every other case v stays empty and that drop-down
-            ' shows no selection.
+                vc = "Hatch: " & t.FillTexture.ToString
+            ' FillMode has no "Pattern" value, so this case does not occur for circles and
+            ' polygons. "Pattern" has no list entry of its own. It is shown as "Hatch" or "Hat"
+            ' depending on the gradient direction, and only in this case v gets the direction that
+            ' preselects the GradientType drop-down. In every other case v stays empty and that
+            ' drop-down shows no selection.
             Case "Pattern"
-                If t.GradientType = System.Drawing.Drawing2D.LinearGradientMode.Horizontal Then
+                If t.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Horizontal Then
                     vc = "Hatch"
-                    v = t.GradientType.ToString
+                    v = t.GradientMode.ToString
                 End If
-                If t.GradientType = System.Drawing.Drawing2D.LinearGradientMode.Vertical Then
+                If t.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical Then
                     vc = "Hat"
-                    v = t.GradientType.ToString
+                    v = t.GradientMode.ToString
                 End If
         End Select
         ' GradType starts at row i, the first free row passed in by the caller.
@@ -390,14 +393,14 @@ Public Class ObjectsInfo
         ' Color button and the Transparency pair right of the default positions so they sit side
         ' by side.
         y_gradtype = ipnl
-        ipnl = SetButtonColor(y_gradtype, ipnl, "Color", t.Color) + 1
+        ipnl = SetButtonColor(y_gradtype, ipnl, "Color", t.FillColor) + 1
         buttons(ipnl - 1).Left = 120
         ipnl = SetText2(y_gradtype, ipnl, "Transparency", t.Transparency, True) + 1
         labels(ipnl - 1).Left = 150
         textBoxes(ipnl - 1).Left = 250
-        ipnl = SetButtonColor(y_gradtype, ipnl, "Color2", t.Color2) + 1
+        ipnl = SetButtonColor(y_gradtype, ipnl, "Color2", t.GradientColor2) + 1
         ' HatchName is read-only here; it changes through the GradType selection.
-        ipnl = SetText(ipnl, "HatchName", t.HatchName, False) + 1
+        ipnl = SetText(ipnl, "HatchName", t.FillTexture, False) + 1
         List.Clear()
         List.Add(System.Drawing.Drawing2D.LinearGradientMode.Horizontal.ToString)
         List.Add(System.Drawing.Drawing2D.LinearGradientMode.Vertical.ToString)
@@ -405,11 +408,10 @@ Public Class ObjectsInfo
         ' A second shared row follows for the two hatch colours. The second label and button are
         ' shifted to 250 and 350 to clear the first pair.
         y_gradtype = ipnl
-        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchsColor", t.HatchsColor) + 1
-        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchColor2", t.HatchColor2) + 1
+        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchsColor", t.BorderColor) + 1
+        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchColor2", t.FillColor) + 1
         labels(ipnl - 1).Left = 250
         buttons(ipnl - 1).Left = 350
-        ipnl = SetText(ipnl, "HatchAngle", t.HatchAngle, True) + 1
 
         Return ipnl
     End Function
