@@ -18,6 +18,7 @@ Public Class MainForm
             Item("Object info...", Sub() Canvas1.ActiveDocument.ShowObjectsProperties(Me)),
             Item("Rulers and grid", Sub()
                                         Canvas1.ActiveDocument.ShowRulers = Not Canvas1.ActiveDocument.ShowRulers
+                                        Canvas1.ActiveDocument.ShowGrid = Canvas1.ActiveDocument.ShowRulers
                                         Canvas1.ActiveDocument.DrawAll()
                                     End Sub),
             Item("Guide lines", Sub() Canvas1.GuideLines = Not Canvas1.GuideLines)))

@@ -96,8 +96,8 @@ Public Class GCadGridAndRulers
     End Sub
 
     Friend Sub DrawGrid()
-        If _Cad.InvertOrigin = True Then Exit Sub
         If _Cad Is Nothing OrElse _Cad.PrintPreview Then Exit Sub
+        If _Cad.InvertOrigin = True Then Exit Sub
 
         ' Only nodes drawn in this pass are kept, so GetNearestNode snaps to the grid of the last
         ' drawn view.

@@ -23,4 +23,37 @@ Public Class EntityTests
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>
+    ''' Types text into the form's text box, if it has one, and presses its OK button.
+    ''' </summary>
+    Friend Shared Sub Reply(f As Form, text As String)
+        Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+        If box IsNot Nothing Then box.Text = text
+        f.AcceptButton.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub RulersAndGridDrawWithDrawAllAndARulerClickAddsOrRemovesAReference()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim rulerGrey As Func(Of Color, Boolean) = Function(c) c.R = 125 AndAlso c.G = 125 AndAlso c.B = 125
+            Dim notWhite As Func(Of Color, Boolean) = Function(c) c.R < 255
+            d.DrawAll()
+            Assert.Equal(0, h.Pixels(rulerGrey))
+            d.ShowRulers = True
+            d.DrawAll()
+            Dim rulers = h.Pixels(notWhite)
+            Assert.True(h.Pixels(rulerGrey) > 300)
+            d.ShowGrid = True
+            d.DrawAll()
+            Assert.True(h.Pixels(notWhite) > rulers + 1000)
+            Dim click = Sub(y As Integer) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Middle, 1, 5, y, 0)})
+            Answering(Sub(f) Reply(f, "12.5"), Sub() click(150))
+            Assert.Equal({12.5F}, d.GridAndRulers.RiferimentiOrizzontali)
+            ' A click on the reference removes it without asking.
+            click(CInt(d.yToPix(12.5)))
+            Assert.Empty(d.GridAndRulers.RiferimentiOrizzontali)
+        End Using
+    End Sub
+
 End Class
