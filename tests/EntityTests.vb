@@ -56,4 +56,37 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DwFamilyIsOffUnlessEnabledAndBuffersOrDrawsAsTheBufferModeSays()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim painted As Integer
+            AddHandler d.PaintComplete, Sub(s, b) painted += 1
+            Dim dw As Func(Of Object)() = {
+                Function() d.dwArc(50, 50, 20, 0, 90, Color.Red),
+                Function() d.DrawDimension(10, 10, 90, 10, EnumQuoteType.ELinear, 5, 4, Color.Red),
+                Function() d.dwLine(10, 20, 90, 80, Color.Red),
+                Function() d.dwPoint(50, 50, Color.Red, 3),
+                Function() d.dwPrint("Abc", 20, 60, 8, 0, Color.Red)}
+            d.Enabled = False
+            Assert.All(dw, Sub(f) Assert.Null(f()))
+            d.Enabled = True
+            ' The Canvas buffers: the objects are kept and nothing is drawn.
+            Assert.All(dw, Sub(f) Assert.NotNull(f()))
+            Assert.Equal({5, 0, 0}, {d.ObjectsCount, h.RedPixels(), painted})
+            ' PreviewOnly turns the buffer off and empties the document: each draws at once.
+            d.BufferState = "PreviewOnly"
+            For Each f In dw
+                Dim before = h.RedPixels()
+                f()
+                Assert.True(h.RedPixels() > before, f().GetType().Name)
+            Next
+            Assert.Equal({0, 10}, {d.ObjectsCount, painted})
+            ' While extents are captured they are kept again.
+            d.ZoomCaptureExtents = True
+            Assert.All(dw, Sub(f) f())
+            Assert.Equal({5, 10}, {d.ObjectsCount, painted})
+        End Using
+    End Sub
+
 End Class
