@@ -32,6 +32,17 @@ Public Class EntityTests
         f.AcceptButton.PerformClick()
     End Sub
 
+    Private Shared Function RedMask(d As DirectCAD) As HashSet(Of Point)
+        Dim m As New HashSet(Of Point)
+        For x As Integer = 0 To d.BMP.Width - 1
+            For y As Integer = 0 To d.BMP.Height - 1
+                Dim c = d.BMP.GetPixel(x, y)
+                If c.R > c.G + 60 AndAlso c.R > c.B + 60 Then m.Add(New Point(x, y))
+            Next
+        Next
+        Return m
+    End Function
+
     <Fact>
     Public Sub RulersAndGridDrawWithDrawAllAndARulerClickAddsOrRemovesAReference()
         Using h As New Host()
@@ -86,6 +97,36 @@ Public Class EntityTests
             d.ZoomCaptureExtents = True
             Assert.All(dw, Sub(f) f())
             Assert.Equal({5, 10}, {d.ObjectsCount, painted})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ArrowDrawsShaftAndHeadIsHitSelectedByWindowAndGrippedAndWritesDxf()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim a = d.dwArrow(20, 50, 90, 50, 0, 10, Color.Red)
+            a.LayerName = "ARROWS"
+            a.Draw()
+            Dim column = Function(x As Double) RedMask(d).Where(Function(p) p.X = CInt(d.xToPix(x))).Count()
+            Assert.True(column(85) > column(50) + 4)
+            Assert.Same(a, d.GetEntityFromPoint(CInt(d.xToPix(50)), CInt(d.yToPix(50))))
+            Assert.Equal(1, d.ObjectsSelectByRect(New RectangleF(80, 40, 20, 20)))
+            Dim grip = d.MouseOnGrip(CInt(d.xToPix(90)), CInt(d.yToPix(50)))
+            Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
+            ' A filled head is written closed: shaft and three sides, an open head two strokes.
+            Dim dxf = Function()
+                          Dim w As New DxfWriter(), file = Path.GetTempFileName()
+                          w.OpenForOutput(file)
+                          a.ToDXT(w)
+                          w.CloseFile()
+                          Return IO.File.ReadAllLines(file).Where(Function(l) l = "ARROWS").Count()
+                      End Function
+            Assert.Equal(4, dxf())
+            a.ArrowModel = 1
+            Assert.Equal(3, dxf())
+            d.Cls()
+            a.Draw()
+            Assert.True(column(85) > column(50) AndAlso column(85) < 10)
         End Using
     End Sub
 
