@@ -130,4 +130,26 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PicturesFromFileAndImageDrawInEveryStretchModeAndAreSelectedByWindow()
+        Using h As New Host(), img As New Bitmap(40, 20)
+            Using g = Graphics.FromImage(img)
+                g.Clear(Color.Red)
+            End Using
+            Dim file = Path.GetTempFileName() & ".png"
+            img.Save(file)
+            Dim d = h.Doc
+            For Each mode In {0, 1, 2, 3, 4, 6}
+                For Each p In {d.dwPicture(20, 20, file, 30, 30, mode), d.dwPicture(20, 20, img, 30, 30, mode)}
+                    d.Cls()
+                    p.Draw()
+                    Assert.True(h.RedPixels() > 100, "stretch " & mode)
+                Next
+            Next
+            d.dwPicture(20, 20, file, 30, 30)
+            d.dwPicture(60, 20, img, 30, 30)
+            Assert.Equal(2, d.ObjectsSelectByRect(New RectangleF(0, 0, 100, 100)))
+        End Using
+    End Sub
+
 End Class

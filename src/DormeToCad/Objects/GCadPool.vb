@@ -422,7 +422,7 @@ Namespace DormeToCad.Objects
 
     Public Overrides ReadOnly Property Vertex As GCadPoint()
         Get
-            Return Nothing
+            Return PerimeterPoits
         End Get
     End Property
 
