@@ -152,4 +152,17 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AClickOnADocumentHoldingARegionFindsTheRegion()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim r As New GCadRegion(d.AddPolyGon({10.0, 50.0, 50.0, 10.0}, {10.0, 10.0, 50.0, 50.0}, Color.Red), Color.Red)
+            d.Entities.Add(r)
+            r.Draw()
+            Assert.True(h.RedPixels() > 1000)
+            Assert.Same(r, d.GetEntityFromPoint(CInt(d.xToPix(30)), CInt(d.yToPix(30))))
+            Assert.Null(d.GetEntityFromPoint(CInt(d.xToPix(80)), CInt(d.yToPix(80))))
+        End Using
+    End Sub
+
 End Class

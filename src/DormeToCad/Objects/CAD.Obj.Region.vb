@@ -202,8 +202,11 @@ Namespace DormeToCad.Objects
 
         End Sub
 
+        ''' <summary>
+        ''' Draw fills the region, so a hit is tested inside the base shape's perimeter.
+        ''' </summary>
         Protected Overloads Overrides Function IsFilled() As Boolean
-            Throw New NotImplementedException
+            Return True
         End Function
 
         Private Function GetOperations() As LinkedList(Of RegionOperation)
