@@ -165,4 +165,31 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RotatedRectangleWithoutFillIsTheOutlineOfTheFilledOne()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim r = d.dwRect(30, 30, 70, 50, Color.Red, Color.Red, 30)
+            r.Draw()
+            Dim filled = RedMask(d)
+            d.Cls()
+            r.FillMode = EnumFill.None
+            r.Draw()
+            Dim outline = RedMask(d)
+            Assert.True(outline.Count > 100 AndAlso outline.Except(filled).Count() < outline.Count \ 4)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GradientCircleRunsFromTheFirstColourToTheSecondAcrossItself()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim c = d.AddCircle(50, 50, 20, Color.Black, Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Horizontal)
+            c.Draw()
+            Dim y = CInt(d.yToPix(50))
+            Dim left = d.BMP.GetPixel(CInt(d.xToPix(33)), y), right = d.BMP.GetPixel(CInt(d.xToPix(67)), y)
+            Assert.True(left.R > left.B + 100 AndAlso right.B > right.R + 100)
+        End Using
+    End Sub
+
 End Class

@@ -65,8 +65,12 @@ Public Class GCadCircle
 
     End Function
 
+    ''' <summary>
+    ''' The circle's pixel box, the same square Draw fills.
+    ''' </summary>
     Public Overrides Function RectangleDrawn() As RectangleF
-        Return New RectangleF(BaseXToPix(_Center.X - _Radius), BaseYToPix(_Center.Y - _Radius), BaseXToPix(2 * _Radius), BaseYToPix(2 * _Radius))
+        Dim r As Single = Math.Abs(BaseXToPix(_Radius) - BaseXToPix(0.0#))
+        Return New RectangleF(_Center.xPix - r, _Center.yPix - r, 2 * r, 2 * r)
     End Function
 
     Public Overrides Sub Draw()

@@ -415,8 +415,6 @@ Namespace DormeToCad.Objects
             LX = If(Me.Width < 0, _DrawWidth, 0)            'condizione differente se il rettangolo e' al contrario
             Select Case FillMode
                 Case ClassEnum.EnumFill.None                    'Non ci sono Riempimenti
-                    ' In this branch the rotation is -90 - Angle whatever IsActive is, and LX and
-                    ' LY are not applied.
                     If Angle = 0 Then                           'Senza Rotazione del Rettangolo
                         _Gr.DrawRectangle(_pen, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
                     Else
@@ -427,8 +425,8 @@ Namespace DormeToCad.Objects
                         ' shape is rotated about the origin and then moved to the insertion point;
                         ' the insertion point is the pivot.
                         _Gr.TranslateTransform(_dX, _dY, Drawing2D.MatrixOrder.Append)
-                        _Gr.RotateTransform(-90 - Angle)
-                        _Gr.DrawRectangle(_pen, 0, 0, _DrawWidth, _DrawHeight)
+                        _Gr.RotateTransform(If(AppUtilities.IsActive, Angle, -Angle))
+                        _Gr.DrawRectangle(_pen, -LX, -LY, _DrawWidth, _DrawHeight)
                         _Gr.Restore(_DrawSaveGr)
                     End If
                 Case ClassEnum.EnumFill.Bitmap                  'Riempimento con Bitmap
