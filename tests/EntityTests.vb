@@ -192,4 +192,71 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TextMetricsGrowWithSizeAndText()
+        Using h As New Host()
+            Dim d = h.Doc
+            Assert.True(d.TextHeight(20) > d.TextHeight(10))
+            Assert.True(d.TextHeight("Ab", 20) > d.TextHeight("Ab", 10))
+            Assert.True(d.TextWidth("AbAb", 10) > d.TextWidth("Ab", 10) * 1.5)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayersTakeNewObjectsHideThemAndPassOnTheirColour()
+        Using h As New Host()
+            Dim d = h.Doc
+            d.AddLayer("Walls")
+            d.ActiveLAyer = "WALLS"
+            Dim l = d.AddLine(10, 50, 90, 50, Color.Red)
+            Assert.Equal({"Walls", "Walls"}, {d.ActiveLAyer, l.LayerName})
+            Dim px = CInt(d.xToPix(50)), py = CInt(d.yToPix(50))
+            Assert.Same(l, d.GetEntityFromPoint(px, py))
+            Dim walls = d.Layers.Last()
+            walls.Visible = False
+            Assert.Null(d.GetEntityFromPoint(px, py))
+            ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
+            Answering(Sub(f) Reply(f, ""), Sub() Assert.ThrowsAny(Of Exception)(Sub() walls.Color = Color.Blue))
+            Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloneAndGetAllObjectsCopyTheDocument()
+        Using h As New Host(), h2 As New Host()
+            Dim d = h.Doc
+            d.AddLayer("Walls")
+            Dim l = d.AddLine(10, 10, 90, 90, Color.Red)
+            d.AddPoint(5, 5, Color.Red, 2)
+            d.AddCircle(50, 50, 10, Color.Red)
+            Dim all = d.getAllObjects()
+            Assert.Equal(d.Entities.Select(Function(o) o.Type), all.Select(Function(o) o.Type))
+            Assert.DoesNotContain(l, all)
+            ' Clone copies layers, points and lines.
+            Dim c = d.Clone(h2.Canvas)
+            Assert.Equal(d.Layers.Select(Function(x) x.LayerName), c.Layers.Select(Function(x) x.LayerName))
+            Assert.Equal({ClassEnum.EnumObjectType.ELine, ClassEnum.EnumObjectType.EPoint}, c.Entities.Select(Function(o) o.Type).ToArray())
+            Assert.NotSame(l, c.Entities(0))
+            Assert.Equal(90.0F, CType(c.Entities(0), GCadLine).P1.x)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EntitiesAreFoundSelectedAndRemovedByIdIndexTagNameLabelAndLayer()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim a = d.AddLine(10, 10, 90, 10, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
+            a.Tag = "t"
+            a.Name = "n"
+            a.Label = "l"
+            b.LayerName = "Other"
+            Assert.Equal({a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
+            Assert.Equal(1, d.ObjectsSelectByLayer("OTHER"))
+            Assert.Equal({False, True}, {a.ShowGrips, b.ShowGrips})
+            d.RemoveObjectByTag("t")
+            d.RemoveObjectByID(b.ID)
+            Assert.Equal(0, d.ObjectsCount)
+        End Using
+    End Sub
+
 End Class

@@ -32,7 +32,7 @@ Partial Public Class DirectCAD
             NewCad.Layers.Add(il)
         Next
         ' Runs after the layers are filled and before any objects are added to NewCad._objects.
-        NewCad.NewDocument(True)
+        NewCad.NewDocument(False)
         For Each ig As GCadObjBase In _objects
             If ig.Type = EnumObjectType.EPoint Then
                 Dim p = CType(ig, GCadPoint)
