@@ -259,4 +259,24 @@ Public Class EntityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShowLogWritesToTheLogAndOpensIt()
+        Dim bin = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim opened = Path.Combine(bin, "opened"), path0 = Environment.GetEnvironmentVariable("PATH")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & opened & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & path0)
+        Using h As New Host()
+            h.Doc.DebugOn = True
+            h.Doc.ShowLog()
+            h.Doc.DebugOn = False
+        End Using
+        Environment.SetEnvironmentVariable("PATH", path0)
+        For i As Integer = 1 To 50
+            If File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Contains("Log file opened", File.ReadAllText(File.ReadAllText(opened).Trim()))
+    End Sub
+
 End Class

@@ -18,9 +18,9 @@ Partial Public Class DirectCAD
     Private Const cStandardFont As String = "Standard"
     Private Const FileNameLogC As String = "Log file opened"
     ''' <summary>
-    ''' Program that shows the log file.
+    ''' Program that shows the log file: Notepad on Windows, the desktop's opener elsewhere.
     ''' </summary>
-    Private Const StrFileName As String = "notepad.exe"
+    Private Shared ReadOnly StrFileName As String = If(Environment.OSVersion.Platform = PlatformID.Win32NT, "notepad.exe", "xdg-open")
 
 #Region "File"
 
