@@ -57,6 +57,8 @@ Public Class MainForm
     <STAThread>
     Public Shared Sub Main()
         Application.EnableVisualStyles()
+        ' The licence refusal ends a redraw with an exception: show it and carry on.
+        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message, "DirectCad example")
         Application.Run(New MainForm())
     End Sub
 
