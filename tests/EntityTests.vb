@@ -89,14 +89,14 @@ Public Class EntityTests
             d.BufferState = "PreviewOnly"
             For Each f In dw
                 Dim before = h.RedPixels()
-                f()
-                Assert.True(h.RedPixels() > before, f().GetType().Name)
+                Dim o = f()
+                Assert.True(h.RedPixels() > before, o.GetType().Name)
             Next
-            Assert.Equal({0, 10}, {d.ObjectsCount, painted})
+            Assert.Equal({0, 5}, {d.ObjectsCount, painted})
             ' While extents are captured they are kept again.
             d.ZoomCaptureExtents = True
             Assert.All(dw, Sub(f) f())
-            Assert.Equal({5, 10}, {d.ObjectsCount, painted})
+            Assert.Equal({5, 5}, {d.ObjectsCount, painted})
         End Using
     End Sub
 
