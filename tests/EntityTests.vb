@@ -263,7 +263,7 @@ Public Class EntityTests
     Public Sub ShowLogWritesToTheLogAndOpensIt()
         Dim bin = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim opened = Path.Combine(bin, "opened"), path0 = Environment.GetEnvironmentVariable("PATH")
-        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & opened & vbLf)
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & opened & ".tmp && mv " & opened & ".tmp " & opened & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
         Environment.SetEnvironmentVariable("PATH", bin & ":" & path0)
         Using h As New Host()
