@@ -1,0 +1,282 @@
+Public Class EntityTests
+
+    ''' <summary>
+    ''' Runs action while a timer answers each modal form that opens, as a user would. A failure
+    ''' inside answer closes the form and is thrown after action.
+    ''' </summary>
+    Friend Shared Sub Answering(answer As Action(Of Form), action As Action)
+        Dim failure As Exception = Nothing
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToArray()
+                                       Try
+                                           answer(f)
+                                       Catch ex As Exception
+                                           failure = ex
+                                           f.Close()
+                                       End Try
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        If failure IsNot Nothing Then Throw failure
+    End Sub
+
+    ''' <summary>
+    ''' Types text into the form's text box, if it has one, and presses its OK button.
+    ''' </summary>
+    Friend Shared Sub Reply(f As Form, text As String)
+        Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+        If box IsNot Nothing Then box.Text = text
+        f.AcceptButton.PerformClick()
+    End Sub
+
+    Private Shared Function RedMask(d As DirectCAD) As HashSet(Of Point)
+        Dim m As New HashSet(Of Point)
+        For x As Integer = 0 To d.BMP.Width - 1
+            For y As Integer = 0 To d.BMP.Height - 1
+                Dim c = d.BMP.GetPixel(x, y)
+                If c.R > c.G + 60 AndAlso c.R > c.B + 60 Then m.Add(New Point(x, y))
+            Next
+        Next
+        Return m
+    End Function
+
+    <Fact>
+    Public Sub RulersAndGridDrawWithDrawAllAndARulerClickAddsOrRemovesAReference()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim rulerGrey As Func(Of Color, Boolean) = Function(c) c.R = 125 AndAlso c.G = 125 AndAlso c.B = 125
+            Dim notWhite As Func(Of Color, Boolean) = Function(c) c.R < 255
+            d.DrawAll()
+            Assert.Equal(0, h.Pixels(rulerGrey))
+            d.ShowRulers = True
+            d.DrawAll()
+            Dim rulers = h.Pixels(notWhite)
+            Assert.True(h.Pixels(rulerGrey) > 300)
+            d.ShowGrid = True
+            d.DrawAll()
+            Assert.True(h.Pixels(notWhite) > rulers + 1000)
+            Dim click = Sub(y As Integer) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Middle, 1, 5, y, 0)})
+            Answering(Sub(f) Reply(f, "12.5"), Sub() click(150))
+            Assert.Equal({12.5F}, d.GridAndRulers.RiferimentiOrizzontali)
+            ' A click on the reference removes it without asking.
+            click(CInt(d.yToPix(12.5)))
+            Assert.Empty(d.GridAndRulers.RiferimentiOrizzontali)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DwFamilyIsOffUnlessEnabledAndBuffersOrDrawsAsTheBufferModeSays()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim painted As Integer
+            AddHandler d.PaintComplete, Sub(s, b) painted += 1
+            Dim dw As Func(Of Object)() = {
+                Function() d.dwArc(50, 50, 20, 0, 90, Color.Red),
+                Function() d.DrawDimension(10, 10, 90, 10, EnumQuoteType.ELinear, 5, 4, Color.Red),
+                Function() d.dwLine(10, 20, 90, 80, Color.Red),
+                Function() d.dwPoint(50, 50, Color.Red, 3),
+                Function() d.dwPrint("Abc", 20, 60, 8, 0, Color.Red)}
+            d.Enabled = False
+            Assert.All(dw, Sub(f) Assert.Null(f()))
+            d.Enabled = True
+            ' The Canvas buffers: the objects are kept and nothing is drawn.
+            Assert.All(dw, Sub(f) Assert.NotNull(f()))
+            Assert.Equal({5, 0, 0}, {d.ObjectsCount, h.RedPixels(), painted})
+            ' PreviewOnly turns the buffer off and empties the document: each draws at once.
+            d.BufferState = "PreviewOnly"
+            For Each f In dw
+                Dim before = h.RedPixels()
+                Dim o = f()
+                Assert.True(h.RedPixels() > before, o.GetType().Name)
+            Next
+            Assert.Equal({0, 5}, {d.ObjectsCount, painted})
+            ' While extents are captured they are kept again.
+            d.ZoomCaptureExtents = True
+            Assert.All(dw, Sub(f) f())
+            Assert.Equal({5, 5}, {d.ObjectsCount, painted})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ArrowDrawsShaftAndHeadIsHitSelectedByWindowAndGrippedAndWritesDxf()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim a = d.dwArrow(20, 50, 90, 50, 0, 10, Color.Red)
+            a.LayerName = "ARROWS"
+            a.Draw()
+            Dim column = Function(x As Double) RedMask(d).Where(Function(p) p.X = CInt(d.xToPix(x))).Count()
+            Assert.True(column(85) > column(50) + 4)
+            Assert.Same(a, d.GetEntityFromPoint(CInt(d.xToPix(50)), CInt(d.yToPix(50))))
+            Assert.Equal(1, d.ObjectsSelectByRect(New RectangleF(80, 40, 20, 20)))
+            Dim grip = d.MouseOnGrip(CInt(d.xToPix(90)), CInt(d.yToPix(50)))
+            Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
+            ' A filled head is written closed: shaft and three sides, an open head two strokes.
+            Dim dxf = Function()
+                          Dim w As New DxfWriter(), file = Path.GetTempFileName()
+                          w.OpenForOutput(file)
+                          a.ToDXT(w)
+                          w.CloseFile()
+                          Return IO.File.ReadAllLines(file).Where(Function(l) l = "ARROWS").Count()
+                      End Function
+            Assert.Equal(4, dxf())
+            a.ArrowModel = 1
+            Assert.Equal(3, dxf())
+            d.Cls()
+            a.Draw()
+            Assert.True(column(85) > column(50) AndAlso column(85) < 10)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PicturesFromFileAndImageDrawInEveryStretchModeAndAreSelectedByWindow()
+        Using h As New Host(), img As New Bitmap(40, 20)
+            Using g = Graphics.FromImage(img)
+                g.Clear(Color.Red)
+            End Using
+            Dim file = Path.GetTempFileName() & ".png"
+            img.Save(file)
+            Dim d = h.Doc
+            For Each mode In {0, 1, 2, 3, 4, 6}
+                For Each p In {d.dwPicture(20, 20, file, 30, 30, mode), d.dwPicture(20, 20, img, 30, 30, mode)}
+                    d.Cls()
+                    p.Draw()
+                    Assert.True(h.RedPixels() > 100, "stretch " & mode)
+                Next
+            Next
+            d.dwPicture(20, 20, file, 30, 30)
+            d.dwPicture(60, 20, img, 30, 30)
+            Assert.Equal(2, d.ObjectsSelectByRect(New RectangleF(0, 0, 100, 100)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AClickOnADocumentHoldingARegionFindsTheRegion()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim r As New GCadRegion(d.AddPolyGon({10.0, 50.0, 50.0, 10.0}, {10.0, 10.0, 50.0, 50.0}, Color.Red), Color.Red)
+            d.Entities.Add(r)
+            r.Draw()
+            Assert.True(h.RedPixels() > 1000)
+            Assert.Same(r, d.GetEntityFromPoint(CInt(d.xToPix(30)), CInt(d.yToPix(30))))
+            Assert.Null(d.GetEntityFromPoint(CInt(d.xToPix(80)), CInt(d.yToPix(80))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RotatedRectangleWithoutFillIsTheOutlineOfTheFilledOne()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim r = d.dwRect(30, 30, 70, 50, Color.Red, Color.Red, 30)
+            r.Draw()
+            Dim filled = RedMask(d)
+            d.Cls()
+            r.FillMode = EnumFill.None
+            r.Draw()
+            Dim outline = RedMask(d)
+            Assert.True(outline.Count > 100 AndAlso outline.Except(filled).Count() < outline.Count \ 4)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GradientCircleRunsFromTheFirstColourToTheSecondAcrossItself()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim c = d.AddCircle(50, 50, 20, Color.Black, Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Horizontal)
+            c.Draw()
+            Dim y = CInt(d.yToPix(50))
+            Dim left = d.BMP.GetPixel(CInt(d.xToPix(33)), y), right = d.BMP.GetPixel(CInt(d.xToPix(67)), y)
+            Assert.True(left.R > left.B + 100 AndAlso right.B > right.R + 100)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextMetricsGrowWithSizeAndText()
+        Using h As New Host()
+            Dim d = h.Doc
+            Assert.True(d.TextHeight(20) > d.TextHeight(10))
+            Assert.True(d.TextHeight("Ab", 20) > d.TextHeight("Ab", 10))
+            Assert.True(d.TextWidth("AbAb", 10) > d.TextWidth("Ab", 10) * 1.5)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayersTakeNewObjectsHideThemAndPassOnTheirColour()
+        Using h As New Host()
+            Dim d = h.Doc
+            d.AddLayer("Walls")
+            d.ActiveLAyer = "WALLS"
+            Dim l = d.AddLine(10, 50, 90, 50, Color.Red)
+            Assert.Equal({"Walls", "Walls"}, {d.ActiveLAyer, l.LayerName})
+            Dim px = CInt(d.xToPix(50)), py = CInt(d.yToPix(50))
+            Assert.Same(l, d.GetEntityFromPoint(px, py))
+            Dim walls = d.Layers.Last()
+            walls.Visible = False
+            Assert.Null(d.GetEntityFromPoint(px, py))
+            ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
+            Answering(Sub(f) Reply(f, ""), Sub() Assert.ThrowsAny(Of Exception)(Sub() walls.Color = Color.Blue))
+            Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloneAndGetAllObjectsCopyTheDocument()
+        Using h As New Host(), h2 As New Host()
+            Dim d = h.Doc
+            d.AddLayer("Walls")
+            Dim l = d.AddLine(10, 10, 90, 90, Color.Red)
+            d.AddPoint(5, 5, Color.Red, 2)
+            d.AddCircle(50, 50, 10, Color.Red)
+            Dim all = d.getAllObjects()
+            Assert.Equal(d.Entities.Select(Function(o) o.Type), all.Select(Function(o) o.Type))
+            Assert.DoesNotContain(l, all)
+            ' Clone copies layers, points and lines.
+            Dim c = d.Clone(h2.Canvas)
+            Assert.Equal(d.Layers.Select(Function(x) x.LayerName), c.Layers.Select(Function(x) x.LayerName))
+            Assert.Equal({ClassEnum.EnumObjectType.ELine, ClassEnum.EnumObjectType.EPoint}, c.Entities.Select(Function(o) o.Type).ToArray())
+            Assert.NotSame(l, c.Entities(0))
+            Assert.Equal(90.0F, CType(c.Entities(0), GCadLine).P1.x)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EntitiesAreFoundSelectedAndRemovedByIdIndexTagNameLabelAndLayer()
+        Using h As New Host()
+            Dim d = h.Doc
+            Dim a = d.AddLine(10, 10, 90, 10, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
+            a.Tag = "t"
+            a.Name = "n"
+            a.Label = "l"
+            b.LayerName = "Other"
+            Assert.Equal({a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
+            Assert.Equal(1, d.ObjectsSelectByLayer("OTHER"))
+            Assert.Equal({False, True}, {a.ShowGrips, b.ShowGrips})
+            d.RemoveObjectByTag("t")
+            d.RemoveObjectByID(b.ID)
+            Assert.Equal(0, d.ObjectsCount)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowLogWritesToTheLogAndOpensIt()
+        Dim bin = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim opened = Path.Combine(bin, "opened"), path0 = Environment.GetEnvironmentVariable("PATH")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & opened & ".tmp && mv " & opened & ".tmp " & opened & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & path0)
+        Using h As New Host()
+            h.Doc.DebugOn = True
+            h.Doc.ShowLog()
+            h.Doc.DebugOn = False
+        End Using
+        Environment.SetEnvironmentVariable("PATH", path0)
+        For i As Integer = 1 To 50
+            If File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Contains("Log file opened", File.ReadAllText(File.ReadAllText(opened).Trim()))
+    End Sub
+
+End Class
