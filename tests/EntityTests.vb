@@ -1,37 +1,5 @@
 Public Class EntityTests
 
-    ''' <summary>
-    ''' Runs action while a timer answers each modal form that opens, as a user would. A failure
-    ''' inside answer closes the form and is thrown after action.
-    ''' </summary>
-    Friend Shared Sub Answering(answer As Action(Of Form), action As Action)
-        Dim failure As Exception = Nothing
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToArray()
-                                       Try
-                                           answer(f)
-                                       Catch ex As Exception
-                                           failure = ex
-                                           f.Close()
-                                       End Try
-                                   Next
-                               End Sub
-            t.Start()
-            action()
-        End Using
-        If failure IsNot Nothing Then Throw failure
-    End Sub
-
-    ''' <summary>
-    ''' Types text into the form's text box, if it has one, and presses its OK button.
-    ''' </summary>
-    Friend Shared Sub Reply(f As Form, text As String)
-        Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
-        If box IsNot Nothing Then box.Text = text
-        f.AcceptButton.PerformClick()
-    End Sub
-
     Private Shared Function RedMask(d As DirectCAD) As HashSet(Of Point)
         Dim m As New HashSet(Of Point)
         For x As Integer = 0 To d.BMP.Width - 1
@@ -59,7 +27,7 @@ Public Class EntityTests
             d.DrawAll()
             Assert.True(h.Pixels(notWhite) > rulers + 1000)
             Dim click = Sub(y As Integer) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Middle, 1, 5, y, 0)})
-            Answering(Sub(f) Reply(f, "12.5"), Sub() click(150))
+            Host.AnswerDialogs(Sub() click(150), Function(f) Host.Reply(f, "12.5"))
             Assert.Equal({12.5F}, d.GridAndRulers.RiferimentiOrizzontali)
             ' A click on the reference removes it without asking.
             click(CInt(d.yToPix(12.5)))
@@ -216,7 +184,7 @@ Public Class EntityTests
             walls.Visible = False
             Assert.Null(d.GetEntityFromPoint(px, py))
             ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
-            Answering(Sub(f) Reply(f, ""), Sub() Assert.ThrowsAny(Of Exception)(Sub() walls.Color = Color.Blue))
+            Assert.NotNull(Host.AnswerDialogs(Sub() walls.Color = Color.Blue))
             Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
         End Using
     End Sub

@@ -39,18 +39,36 @@ Friend NotInheritable Class Host
     ''' <summary>
     ''' Runs a step that ends in modal dialogs (the licence prompt and its error), answering each
     ''' as a user would: answer handles a form it knows and returns True, any other is closed.
-    ''' Returns what the step threw.
+    ''' Returns what the step threw; a failure inside answer is thrown after the step.
     ''' </summary>
     Public Shared Function AnswerDialogs(action As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As Exception
+        Dim failure As Exception = Nothing
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If f.Modal AndAlso Not (answer IsNot Nothing AndAlso answer(f)) Then f.Close()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       Try
+                                           If answer Is Nothing OrElse Not answer(f) Then f.Close()
+                                       Catch ex As Exception
+                                           failure = ex
+                                           f.Close()
+                                       End Try
                                    Next
                                End Sub
             t.Start()
-            Return Record.Exception(action)
+            Dim thrown = Record.Exception(action)
+            If failure IsNot Nothing Then Throw failure
+            Return thrown
         End Using
+    End Function
+
+    ''' <summary>
+    ''' Types text into the form's text box, if it has one, and presses its OK button.
+    ''' </summary>
+    Public Shared Function Reply(f As Form, text As String) As Boolean
+        Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+        If box IsNot Nothing Then box.Text = text
+        f.AcceptButton.PerformClick()
+        Return True
     End Function
 
     ''' <summary>

@@ -17,16 +17,17 @@ Public Class ObjectsInfoTests
             d.AddCircle(50, 50, 10, Color.Red, Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Horizontal)
             d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red, Color.Yellow)
             Dim seen As New Dictionary(Of String, String)
-            EntityTests.Answering(Sub(f)
-                                      Dim info = CType(f, ObjectsInfo)
-                                      For Each kind As TreeNode In info.NavigationTree.Nodes
-                                          For Each node As TreeNode In kind.Nodes
-                                              info.NavigationTree.SelectedNode = node
-                                              seen(kind.Text) = Shown(info)
-                                          Next
-                                      Next
-                                      f.Close()
-                                  End Sub, Sub() d.ShowObjectsProperties(h.Form))
+            Assert.Null(Host.AnswerDialogs(Sub() d.ShowObjectsProperties(h.Form),
+                                           Function(f)
+                                               Dim info = CType(f, ObjectsInfo)
+                                               For Each kind As TreeNode In info.NavigationTree.Nodes
+                                                   For Each node As TreeNode In kind.Nodes
+                                                       info.NavigationTree.SelectedNode = node
+                                                       seen(kind.Text) = Shown(info)
+                                                   Next
+                                               Next
+                                               Return False
+                                           End Function))
             Assert.Contains("|Length|50|", seen("Line"))
             Assert.Contains("|Font Height|7|", seen("Dim"))
             Assert.Contains("|GradType: gradiant|", seen("Circle"))
