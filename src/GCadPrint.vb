@@ -371,6 +371,7 @@ Partial Public Class GCadPrint
         Me.PageRangeRadio.Text = lbl_dict.Item(17)
         Me.PrintButton.Text = lbl_dict.Item(19)
         Me.LabelPositioning.Text = lbl_dict.Item(20)
+        Me.LabelPreviewNote.Text = lbl_dict.Item(23)
         Me.isLoaded = True
     End Sub
 

@@ -113,7 +113,7 @@ Partial Public Class DirectCAD
         Dim objList As List(Of GCadObjBase)
         ' Without Append, existing objects and layers are cleared first.
         If Not Append Then NewDocument()
-        If Layers IsNot Nothing Then
+        If e.Layers IsNot Nothing Then
             For Each lay As GCadLayer In e.Layers
                 Layers.Add(lay.Clone())
             Next
