@@ -489,11 +489,11 @@ Partial Public Class GCadPrint
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
                     If equal_scale Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     ElseIf point_left / point_right > paperHeight / paperWidth Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     Else
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     End If
                 Else
                     ' PaperSize holds the sheet as defined, independent of the Landscape flag, so
@@ -501,11 +501,11 @@ Partial Public Class GCadPrint
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
                     If Not equal_scale Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     ElseIf point_right / point_left > paperWidth / paperHeight Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     Else
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     End If
                 End If
                 pageSettings = Nothing

@@ -26,4 +26,25 @@ Public Class PrintTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PreviewScaleIsMillimetresPerUnitOverTheScaleRatioTimesTheZoom()
+        Using h As New Host()
+            Using f As New GCadPrint(h.Doc, New GCadPrint.GCadPrintSettings("ENG", PrintValues.DrawMeasureUnits.METERS, 200, 50))
+                CType(f, Form).Show()
+                Dim p = f.PreviewCanvas.ActiveDocument
+                Assert.Equal(1000 / 200 * 0.5, p.PrinterScaleUser, 5)
+                f.MeasureUnitComboBox.SelectedIndex = PrintValues.DrawMeasureUnits.INCHES
+                Assert.Equal(25.4 / 200 * 0.5, p.PrinterScaleUser, 5)
+                f.MeasureUnitComboBox.SelectedIndex = PrintValues.DrawMeasureUnits.CUSTOM
+                f.ConversionTextBox.Text = "4"
+                f.ZoomComboBox.SelectedItem = 150
+                Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
+                f.ScaleTextBox.Text = "-2"
+                Assert.Equal(Color.Tomato, f.ScaleTextBox.BackColor)
+                Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
+                f.Close()
+            End Using
+        End Using
+    End Sub
+
 End Class
