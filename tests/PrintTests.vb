@@ -27,6 +27,32 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub DrawPrePrintDrawsTheDialogsStringsAndLinesOnThePrintPage()
+        Using h As New Host(), page As New Bitmap(400, 400), g = Graphics.FromImage(page)
+            Dim dlg As New cDialog()
+            dlg.AddPrePrintString("Pre-printed", 10, 10)
+            dlg.AddPrePrintLine(10, 50, 90, 50)
+            g.PageUnit = GraphicsUnit.Millimeter
+            h.Doc.mDLG = dlg
+            h.Doc.PrintGr = g
+            h.Doc.DrawPrePrint()
+            Dim inked = Function(x0 As Integer, y0 As Integer, x1 As Integer, y1 As Integer) As Integer
+                           Dim n = 0
+                           For x = x0 To x1
+                               For y = y0 To y1
+                                   If page.GetPixel(x, y).A > 0 Then n += 1
+                               Next
+                           Next
+                           Return n
+                       End Function
+            Dim mm = g.DpiX / 25.4
+            Assert.True(inked(CInt(10 * mm), CInt(10 * mm), CInt(40 * mm), CInt(15 * mm)) > 20)
+            Assert.True(inked(CInt(10 * mm), CInt(50 * mm) - 1, CInt(90 * mm) - 1, CInt(50 * mm) + 1) > 70 * mm)
+            Assert.Equal(0, inked(0, 0, 399, CInt(10 * mm) - 2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PreviewScaleIsMillimetresPerUnitOverTheScaleRatioTimesTheZoom()
         Using h As New Host()
             Using f As New GCadPrint(h.Doc, New GCadPrint.GCadPrintSettings("ENG", PrintValues.DrawMeasureUnits.METERS, 200, 50))

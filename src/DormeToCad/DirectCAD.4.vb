@@ -383,6 +383,7 @@ Namespace DormeToCad
 
             End If
 
+            If mDLG IsNot Nothing Then DrawPrePrint()
             DrawAll()
 
             PrintPreview = False
@@ -417,6 +418,7 @@ Namespace DormeToCad
 
             End If
 
+            If mDLG IsNot Nothing Then DrawPrePrint()
             DrawAll()
 
             PrintPreview = False

@@ -99,8 +99,29 @@ Partial Public Class DirectCAD
         End Set
     End Property
 
+    ''' <summary>
+    ''' Draws mDLG's pre-print entries on PrintGr, at their page positions in PrintGr's units
+    ''' (millimetres in the print handlers): strings in black in their font, lines as hairlines.
+    ''' </summary>
     Public Sub DrawPrePrint()
-
+        Dim tp As String = "", strv As String = "", fntn As String = "", fnts, x, y, x1, y1, x2, y2 As Single
+        For i As Integer = 1 To mDLG.PrePrintCount
+            mDLG.GetPPData(i, tp, strv, fntn, fnts, x, y, x1, y1, x2, y2)
+            If tp = StringTable.GetString(5516) Then
+                ' Placed through the transform, as GCadText.DrawText does: Mono's DrawString
+                ' takes its point in device units when PageUnit is not Pixel.
+                Dim state As Drawing2D.GraphicsState = PrintGr.Save()
+                PrintGr.TranslateTransform(x, y)
+                Using f As New Font(fntn, fnts)
+                    PrintGr.DrawString(strv, f, Brushes.Black, 0, 0)
+                End Using
+                PrintGr.Restore(state)
+            Else
+                Using p As New Pen(Color.Black, 0)
+                    PrintGr.DrawLine(p, x1, y1, x2, y2)
+                End Using
+            End If
+        Next
     End Sub
     Public ReadOnly Property GetObjectList As List(Of GCadObjBase)
         Get
