@@ -444,6 +444,7 @@ Partial Public Class GCadPrint
         Me.tmpCad = Me.PreviewCanvas.ActiveDocument
         Me.tmpCad.Name = Me.currentCad.Name & ResourceStrings.GetString(57)
         Me.tmpCad.License = Me.currentCad.License
+        Me.tmpCad.mDLG = Me.currentCad.mDLG
         ' The preview document becomes the default CAD while the dialog is open; gcadPrint_Closing
         ' makes currentCad the default again.
         Me.tmpCad.SetAsDefaultCad()
@@ -886,6 +887,7 @@ Partial Public Class GCadPrint
             End If
             'Dispose the PrintDocument Object
             Me.tmpCad.PrintDocument.Dispose()
+            Me.Close()
             Me.Dispose()
             Return
         End If

@@ -84,6 +84,11 @@ Public Class cDialog
     End Sub
 
     Public Sub ShowPrint(ByVal dCAD As Dormeto.xDirectCad.DormeToCad.DirectCAD)
+        ' The pages printed from the dialog carry this dialog's pre-print entries.
+        dCAD.mDLG = Me
+        Using f As New GCadPrint(dCAD, settings:=Nothing)
+            f.ShowDialog()
+        End Using
     End Sub
 
 End Class

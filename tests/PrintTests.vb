@@ -1,5 +1,12 @@
 Public Class PrintTests
 
+    ''' <summary>
+    ''' Releases the mouse button on the control, as the end of a click does.
+    ''' </summary>
+    Private Shared Sub MouseUp(c As Control)
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
     <Fact>
     Public Sub PrintDialogSetsUpItsPreviewDocumentAtThePrintScaleAndPosition()
         Using h As New Host()
@@ -24,6 +31,49 @@ Public Class PrintTests
             End Using
             Assert.Same(h.Doc, AppUtilities.CadInstance)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowPrintPrintsAnEmptyDrawingWithThePrePrintEntriesAsAPdfPage()
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim start = Date.Now.AddSeconds(-1)
+        Using h As New Host(), t As New Timer With {.Interval = 100}
+            Dim dlg As New cDialog()
+            dlg.AddPrePrintString("Pre-printed", 20, 20)
+            dlg.AddPrePrintLine(20, 30, 120, 30)
+            Dim pressed = False
+            ' The user picks the PDF printer and presses Print; should a dialog stay open after
+            ' that, it is closed, so a failing print ends the test instead of hanging it.
+            AddHandler t.Tick, Sub()
+                                   Dim f = Application.OpenForms.OfType(Of GCadPrint)().FirstOrDefault()
+                                   If f Is Nothing Then Return
+                                   If pressed Then
+                                       For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).Reverse().ToList()
+                                           m.Close()
+                                       Next
+                                       Return
+                                   End If
+                                   pressed = True
+                                   f.PrinterComboBox.SelectedItem = "PDF"
+                                   MouseUp(f.PrintButton)
+                               End Sub
+            t.Start()
+            dlg.ShowPrint(h.Doc)
+            Assert.Same(dlg, h.Doc.mDLG)
+            Assert.Same(h.Doc, AppUtilities.CadInstance)
+        End Using
+        Dim pdf As String = Nothing
+        For i = 1 To 60
+            If Directory.Exists(folder) Then pdf = New DirectoryInfo(folder).GetFiles("*.pdf").Where(Function(fi) fi.LastWriteTime >= start).Select(Function(fi) fi.FullName).FirstOrDefault()
+            If pdf IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.NotNull(pdf)
+        Dim text = File.ReadAllText(pdf)
+        File.Delete(pdf)
+        Assert.StartsWith("%PDF", text)
+        ' The page's only text is the pre-print string, whose font the PDF embeds.
+        Assert.Contains("/FontFile", text)
     End Sub
 
     <Fact>
