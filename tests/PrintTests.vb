@@ -1,6 +1,22 @@
 Public Class PrintTests
 
     ''' <summary>
+    ''' Runs act while a timer answers every modal dialog (the licence prompt and its error) by
+    ''' closing it, as a user would; returns the exception act ended with.
+    ''' </summary>
+    Private Shared Function Refused(act As Action) As Exception
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                       m.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            Return Record.Exception(act)
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Releases the mouse button on the control, as the end of a click does.
     ''' </summary>
     Private Shared Sub MouseUp(c As Control)
@@ -30,6 +46,39 @@ Public Class PrintTests
                 f.Close()
             End Using
             Assert.Same(h.Doc, AppUtilities.CadInstance)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PagesAreBrowsedInTurnAndAnInvalidRangeStopsTheBrowsing()
+        Using h As New Host()
+            Dim pages As New List(Of List(Of GCadObjBase)) From {
+                New List(Of GCadObjBase), New List(Of GCadObjBase),
+                New List(Of GCadObjBase) From {h.Doc.AddLine(0, 0, 10, 10, Color.Red), h.Doc.AddCircle(5, 5, 2, Color.Red)}}
+            Using f As New GCadPrint(h.Doc, pages, New GCadPrint.GCadPrintSettings("ENG", PrintValues.DrawMeasureUnits.MILLIMETERS, 1))
+                CType(f, Form).Show()
+                Dim p = f.PreviewCanvas.ActiveDocument
+                Assert.False(f.PreviousButton.Enabled)
+                f.NextButton.PerformClick()
+                Assert.True(f.PreviousButton.Enabled)
+                ' The third page has objects: drawing it ends in the licence refusal.
+                Assert.NotNull(Refused(Sub() f.NextButton.PerformClick()))
+                Assert.Equal(2, p.ObjectsCount())
+                f.PreviousButton.PerformClick()
+                Assert.Equal(0, p.ObjectsCount())
+
+                f.PageRangeRadio.Checked = True
+                Assert.NotNull(f.HelpPictureBox.Image)
+                f.PageRangeTextBox.Text = "5"
+                Assert.Equal(Color.Tomato, f.PageRangeTextBox.BackColor)
+                f.NextButton.PerformClick()
+                Assert.Equal(0, p.ObjectsCount())
+
+                f.AllDocumentsRadio.Checked = True
+                Assert.NotNull(f.HelpPictureBox.Image)
+                Assert.False(f.PreviousButton.Enabled)
+                f.Close()
+            End Using
         End Using
     End Sub
 
@@ -120,6 +169,41 @@ Public Class PrintTests
                 Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
                 f.Close()
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintZoomPlacesThePageOnTheDrawingByPositionAndOrientation()
+        Using h As New Host()
+            Dim d = h.Doc
+            d.AddLine(10, 20, 110, 80, Color.Red)
+            ' A 200 x 300 mm page at 2 mm per unit; the view port in page millimetres, as Print sets it.
+            d.PrintPreviewPage = New RectangleF(0, 0, 200, 300)
+            d.PrinterScaleUser = 2
+            d.SetBoxViewPort(0, 0, 200, 300)
+            Try
+                For Each inverted In {False, True}
+                    d.InvertOrigin = inverted
+                    For Each landscape In {False, True}
+                        d.PrintOrientation = If(landscape, PrintValues.PageOrientation.LANDSCAPE, PrintValues.PageOrientation.PORTRAIT)
+                        For Each position In {PrintValues.DrawingPosition.CENTER, PrintValues.DrawingPosition.STANDARD}
+                            d.PrintDrawingPosition = position
+                            Assert.NotNull(Refused(Sub() d.Zoom(DirectCAD.CmdViewing.VIEW_ZOOM_PRINTING)))
+                            ' In page millimetres: the drawing's centre at the page's, or its top
+                            ' left corner at the page's.
+                            If position = PrintValues.DrawingPosition.CENTER Then
+                                Assert.Equal(If(landscape, 150, 100), d.xToPix(60), 2)
+                                Assert.Equal(If(landscape, 100, 150), d.yToPix(50), 2)
+                            Else
+                                Assert.Equal(0, d.xToPix(10), 2)
+                                Assert.Equal(0, d.yToPix(If(inverted, 20, 80)), 2)
+                            End If
+                        Next
+                    Next
+                Next
+            Finally
+                d.InvertOrigin = False
+            End Try
         End Using
     End Sub
 
