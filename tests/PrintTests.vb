@@ -6,15 +6,20 @@ Public Class PrintTests
     ''' </summary>
     Private Shared Function Refused(act As Action) As Exception
         Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                       m.Close()
-                                   Next
-                               End Sub
+            AddHandler t.Tick, Sub() CloseDialogs()
             t.Start()
             Return Record.Exception(act)
         End Using
     End Function
+
+    ''' <summary>
+    ''' Closes the open modal dialogs, the topmost first.
+    ''' </summary>
+    Private Shared Sub CloseDialogs()
+        For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).Reverse().ToList()
+            m.Close()
+        Next
+    End Sub
 
     ''' <summary>
     ''' Releases the mouse button on the control, as the end of a click does.
@@ -97,9 +102,7 @@ Public Class PrintTests
                                    Dim f = Application.OpenForms.OfType(Of GCadPrint)().FirstOrDefault()
                                    If f Is Nothing Then Return
                                    If pressed Then
-                                       For Each m In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).Reverse().ToList()
-                                           m.Close()
-                                       Next
+                                       CloseDialogs()
                                        Return
                                    End If
                                    pressed = True
