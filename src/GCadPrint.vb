@@ -371,6 +371,7 @@ Partial Public Class GCadPrint
         Me.PageRangeRadio.Text = lbl_dict.Item(17)
         Me.PrintButton.Text = lbl_dict.Item(19)
         Me.LabelPositioning.Text = lbl_dict.Item(20)
+        Me.LabelPreviewNote.Text = lbl_dict.Item(23)
         Me.isLoaded = True
     End Sub
 
@@ -443,6 +444,7 @@ Partial Public Class GCadPrint
         Me.tmpCad = Me.PreviewCanvas.ActiveDocument
         Me.tmpCad.Name = Me.currentCad.Name & ResourceStrings.GetString(57)
         Me.tmpCad.License = Me.currentCad.License
+        Me.tmpCad.mDLG = Me.currentCad.mDLG
         ' The preview document becomes the default CAD while the dialog is open; gcadPrint_Closing
         ' makes currentCad the default again.
         Me.tmpCad.SetAsDefaultCad()
@@ -488,11 +490,11 @@ Partial Public Class GCadPrint
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
                     If equal_scale Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     ElseIf point_left / point_right > paperHeight / paperWidth Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     Else
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     End If
                 Else
                     ' PaperSize holds the sheet as defined, independent of the Landscape flag, so
@@ -500,11 +502,11 @@ Partial Public Class GCadPrint
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
                     If Not equal_scale Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     ElseIf point_right / point_left > paperWidth / paperHeight Then
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperWidth - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     Else
-                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * PrintValues.GetMillimetersPerUnit(Me.setting.MeasureUnit) / (paperHeight - margini)))
+                        Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     End If
                 End If
                 pageSettings = Nothing
@@ -885,6 +887,7 @@ Partial Public Class GCadPrint
             End If
             'Dispose the PrintDocument Object
             Me.tmpCad.PrintDocument.Dispose()
+            Me.Close()
             Me.Dispose()
             Return
         End If
