@@ -1,18 +1,6 @@
 Public Class PrintTests
 
     ''' <summary>
-    ''' Runs act while a timer answers every modal dialog (the licence prompt and its error) by
-    ''' closing it, as a user would; returns the exception act ended with.
-    ''' </summary>
-    Private Shared Function Refused(act As Action) As Exception
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub() CloseDialogs()
-            t.Start()
-            Return Record.Exception(act)
-        End Using
-    End Function
-
-    ''' <summary>
     ''' Closes the open modal dialogs, the topmost first.
     ''' </summary>
     Private Shared Sub CloseDialogs()
@@ -67,7 +55,7 @@ Public Class PrintTests
                 f.NextButton.PerformClick()
                 Assert.True(f.PreviousButton.Enabled)
                 ' The third page has objects: drawing it ends in the licence refusal.
-                Assert.NotNull(Refused(Sub() f.NextButton.PerformClick()))
+                Assert.NotNull(Host.AnswerDialogs(Sub() f.NextButton.PerformClick()))
                 Assert.Equal(2, p.ObjectsCount())
                 f.PreviousButton.PerformClick()
                 Assert.Equal(0, p.ObjectsCount())
@@ -191,7 +179,7 @@ Public Class PrintTests
                         d.PrintOrientation = If(landscape, PrintValues.PageOrientation.LANDSCAPE, PrintValues.PageOrientation.PORTRAIT)
                         For Each position In {PrintValues.DrawingPosition.CENTER, PrintValues.DrawingPosition.STANDARD}
                             d.PrintDrawingPosition = position
-                            Assert.NotNull(Refused(Sub() d.Zoom(DirectCAD.CmdViewing.VIEW_ZOOM_PRINTING)))
+                            Assert.NotNull(Host.AnswerDialogs(Sub() d.Zoom(DirectCAD.CmdViewing.VIEW_ZOOM_PRINTING)))
                             ' In page millimetres: the drawing's centre at the page's, or its top
                             ' left corner at the page's.
                             If position = PrintValues.DrawingPosition.CENTER Then
