@@ -73,8 +73,7 @@ Partial Public Class DirectCAD
                 Case ClassDXF2.EnumTipo.EText
                     Dim TextDXF As String = ""
                     ' Each pass takes the text after the first ";" as the displayed text, then
-                    ' removes a prefix of the form f<font>|b<bool>|i<bool>|c<bool>; built from the
-                    ' values just parsed.
+                    ' removes the prefix f<font>|b<bool>|i<bool>|c<bool>; up to that ";".
                     If InStr(dxfe.Text, "\f") Then
                         dxfe.Text = dxfe.Text.Replace("\f", "")
                         While dxfe.Text.Contains(";")
@@ -85,7 +84,7 @@ Partial Public Class DirectCAD
                             Dim i4 As Boolean = CBool(str2(2).Replace("i", ""))
                             Dim c As Boolean = CBool(str2(3).Replace("c", ""))
                             TextDXF = Str1(1)
-                            dxfe.Text = dxfe.Text.Replace("\f" & FontName & "|b" & b4 & "|i" & i4 & "|c" & c & ";", "")
+                            dxfe.Text = dxfe.Text.Replace(Str1(0) & ";", "")
                         End While
                     Else
                         TextDXF = dxfe.Text
