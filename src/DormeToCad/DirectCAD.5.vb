@@ -30,9 +30,6 @@ Partial Public Class DirectCAD
     ''' objects are kept in either case.
     ''' </summary>
     Public Function DXFImport() As Boolean
-        Dim r As Integer
-        Dim g As Integer
-        Dim b As Integer
         Dim myRet As Boolean = False
         Dim fd As New OpenFileDialog With {
                 .Filter = cDIRECTCAD009
@@ -63,7 +60,6 @@ Partial Public Class DirectCAD
         ' The upper bound is CountElements itself, so the loop visits CountElements + 1 items.
         For i As Int32 = 0 To cDXF.CountElements
             dxfe = cDXF.Item(i)
-            Call UnpackRgb(dxfe.Color, r, g, b)
             Select Case dxfe.Tipo
                 Case ClassDXF2.EnumTipo.ELine
                     Dim l = Me.AddLine(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.Vert(1).X, dxfe.Vert(1).Y,
@@ -146,13 +142,11 @@ Partial Public Class DirectCAD
 
                         Vx(UBound(Vx)) = dxfe.Vert(0).X
                         Vy(UBound(Vy)) = dxfe.Vert(0).Y
-                        ' Polylines take their colour from the unpacked r, g, b values, while the
-                        ' other entity types use the full packed colour value.
-                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b), Color.FromArgb(r, g, b))
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(dxfe.Color), Color.FromArgb(dxfe.Color))
                         pol.LayerName = dxfe.Layer
                         pol.ColorByLayer = dxfe.ColorByLayer
                     Else
-                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b))
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(dxfe.Color))
                         pol.LayerName = dxfe.Layer
                         pol.ColorByLayer = dxfe.ColorByLayer
                     End If
