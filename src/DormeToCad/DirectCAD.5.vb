@@ -147,6 +147,7 @@ Partial Public Class DirectCAD
                         pol.ColorByLayer = dxfe.ColorByLayer
                     Else
                         Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(dxfe.Color))
+                        pol.IsPolyLine = True
                         pol.LayerName = dxfe.Layer
                         pol.ColorByLayer = dxfe.ColorByLayer
                     End If
