@@ -90,11 +90,9 @@ Partial Public Class DirectCAD
                     _currentStyle.Color = Color.FromArgb(dxfe.Color)
 
 
-                    ' With a second vertex, its X is taken as the cosine of the text direction,
-                    ' for example 0.5 gives 60 degrees. Acos only returns 0 to 180 degrees, so a
-                    ' downward direction gives the same angle as the matching upward one.
+                    ' With a second vertex, it is the text direction: (0, -1) gives -90 degrees.
                     If UBound(dxfe.Vert) > 0 Then
-                        Ang = Acos(dxfe.Vert(1).X) * 180 / PI
+                        Ang = Atan2(dxfe.Vert(1).Y, dxfe.Vert(1).X) * 180 / PI
                     Else
                         Ang = dxfe.Angle
                     End If
