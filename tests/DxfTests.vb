@@ -18,7 +18,7 @@ Public Class DxfTests
         "0", "LINE", "8", "0", "62", "1", "10", "1.5", "20", "2", "30", "0", "11", "10", "21", "20", "31", "0",
         "0", "CIRCLE", "8", "TERRENO", "10", "5", "20", "6", "40", "2.5",
         "0", "ARC", "8", "0", "62", "3", "10", "0", "20", "0", "40", "4", "50", "30", "51", "120",
-        "0", "TEXT", "8", "0", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
+        "0", "TEXT", "8", "0", "62", "7", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
         "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "Two ", "1", "parts", "11", "0", "21", "-1",
         "0", "POLYLINE", "8", "0", "66", "1", "70", "1",
         "0", "VERTEX", "8", "0", "10", "0", "20", "0",
@@ -63,6 +63,8 @@ Public Class DxfTests
         Dim text = dxf.Item(4)
         Assert.Equal({"Hello", "45", "3"}, {text.Text, CStr(text.Angle), CStr(text.TextHeight)})
         Assert.Equal(0, UBound(text.Vert))
+        ' Colour 7 gives the contrast of the white background.
+        Assert.Equal(Color.Black.ToArgb(), CInt(text.Color))
 
         Dim mtext = dxf.Item(5)
         Assert.Equal("Two parts", mtext.Text)

@@ -37,6 +37,7 @@ Partial Public Class DirectCAD
         If fd.ShowDialog() <> DialogResult.OK Then Exit Function
 
         Dim cDXF As New ClassDXF2
+        ClassDXF2.BackgroundColor = BackColor
 
         If Not cDXF.LoadDXF(fd.FileName) Then Exit Function
         _layers = New List(Of DormetoCad.Elements.GCadLayer)
