@@ -19,7 +19,7 @@ Public Class DxfTests
         "0", "CIRCLE", "8", "TERRENO", "10", "5", "20", "6", "40", "2.5",
         "0", "ARC", "8", "0", "62", "3", "10", "0", "20", "0", "40", "4", "50", "30", "51", "120",
         "0", "TEXT", "8", "0", "62", "7", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
-        "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "Two ", "1", "parts", "11", "0", "21", "-1",
+        "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "\fArial|b0|i0|c0;Two ", "1", "parts", "11", "0", "21", "-1",
         "0", "POLYLINE", "8", "0", "66", "1", "70", "1",
         "0", "VERTEX", "8", "0", "10", "0", "20", "0",
         "0", "VERTEX", "8", "0", "10", "10", "20", "0",
@@ -67,7 +67,7 @@ Public Class DxfTests
         Assert.Equal(Color.Black.ToArgb(), CInt(text.Color))
 
         Dim mtext = dxf.Item(5)
-        Assert.Equal("Two parts", mtext.Text)
+        Assert.Equal("\fArial|b0|i0|c0;Two parts", mtext.Text)
         Assert.Equal(-1.0, mtext.Vert(1).Y)
 
         Dim closed = dxf.Item(6), open = dxf.Item(7), lw = dxf.Item(8)
@@ -75,6 +75,38 @@ Public Class DxfTests
         Assert.Equal({2, 0}, {open.Vert.Length, CInt(open.TextHeight)})
         Assert.Equal({3, 1}, {lw.Vert.Length, CInt(lw.TextHeight)})
         Assert.Equal(2.0, lw.Vert(2).Y)
+    End Sub
+
+    <Fact>
+    Public Sub DXFImportFillsTheDocumentFromTheChosenFileThenMeetsTheLicencePrompt()
+        Dim path As String = WriteDxf(Sample)
+        Using h As New Host()
+            ' The user types the file name in the file dialog, then closes the licence prompt and
+            ' the error that follows.
+            Dim refusal = Record.Exception(Sub() Host.Answering(
+                Sub(f)
+                    If TypeOf f.ActiveControl Is ComboBox Then
+                        f.ActiveControl.Text = path
+                        f.AcceptButton.PerformClick()
+                    Else
+                        f.Close()
+                    End If
+                End Sub, Sub() h.Canvas.DXFImport()))
+            Assert.Equal("IsRegistered", refusal.TargetSite.Name)
+
+            Assert.Equal({"0", "TERRENO"}, h.Doc.Layers.Select(Function(l) l.LayerName))
+            Assert.False(h.Doc.Layers(1).Visible)
+            Assert.Equal(Color.Black.ToArgb(), h.Doc.Layers(0).Color.ToArgb())
+            Dim o = h.Doc.getAllObjects()
+            Assert.Equal({"GCadLine", "GCadCircle", "GCadArc", "GCadText", "GCadText", "GCadPoligon", "GCadPoligon", "GCadPoligon"},
+                         o.Select(Function(x) x.GetType().Name))
+            Dim text As GCadText = o(3), mtext As GCadText = o(4)
+            Assert.Equal(Color.Black.ToArgb(), text.Color.ToArgb())
+            Assert.Equal({"Two parts", "-90"}, {mtext.Text, CStr(mtext.Angle)})
+            Dim closed As GCadPoligon = o(5), open As GCadPoligon = o(6), lw As GCadPoligon = o(7)
+            Assert.Equal({False, True}, {closed.IsPolyLine, open.IsPolyLine})
+            Assert.Equal(Color.Blue.ToArgb(), lw.BorderColor.ToArgb())
+        End Using
     End Sub
 
     <Fact>

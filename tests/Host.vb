@@ -36,6 +36,20 @@ Friend NotInheritable Class Host
         Return Pixels(Function(c) c.R > c.G + 60 AndAlso c.R > c.B + 60)
     End Function
 
+    ''' <summary>
+    ''' Runs work while a timer gives each modal form that opens to answer, as a user would.
+    ''' </summary>
+    Public Shared Sub Answering(answer As Action(Of Form), work As Action)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                                   If f IsNot Nothing Then answer(f)
+                               End Sub
+            t.Start()
+            work()
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
     End Sub
