@@ -110,6 +110,20 @@ Public Class DxfTests
     End Sub
 
     <Fact>
+    Public Sub APointIsExportedAsAPointRecord()
+        Using h As New Host()
+            Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
+            Dim p = h.Doc.AddPoint(1.5, -2.5, Color.Red, 1)
+            p.LayerName = "PTS"
+            w.OpenForOutput(path)
+            p.ToDXT(w)
+            w.CloseFile()
+            Dim lines = File.ReadAllLines(path)
+            Assert.Equal({"10", "PTS", "1.5", "-2.5"}, {CStr(lines.Length), lines(3), lines(7), lines(9)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoadDXFRefusesAFileThatIsNotADxfOrBreaksOff()
         Dim dxf As New ClassDXF2()
         Assert.False(dxf.LoadDXF(WriteDxf("hello", "world")))

@@ -338,6 +338,10 @@ Public Class GCadPoint
     End Function
 
     Public Overrides Sub ToDXT(ByRef DXFTarget As DxfWriter)
+        ' Colour 0 is written when the point takes its colour from its layer; y is negated when
+        ' AppUtilities.IsActive, as in the other ToDXT methods.
+        Dim Col As Long = If(ColorByLayer, 0, ClassDXF2.RGBToAcad(_Color))
+        DXFTarget.WritePoint(_x, If(AppUtilities.IsActive, -_y, _y), CDbl(_z), LayerName, Col)
     End Sub
 
     ''' <summary>
