@@ -124,6 +124,32 @@ Public Class DxfTests
     End Sub
 
     <Fact>
+    Public Sub DxfImporterOKHandsItsValuesToGetDXFFilterData()
+        Using dlg As New DxfImporter()
+            dlg.List1.Items.AddRange({"0", "TERRENO", "QUOTE"})
+            Dim enabled As Boolean, result As DialogResult
+            ' The user ticks "Area Filtro", fills the fields, ticks a layer and presses OK; a dialog
+            ' still open on the next tick is closed.
+            Host.Answering(Sub(f)
+                               If dlg.FiltroC.Checked Then f.Close() : Return
+                               dlg.FiltroC.Checked = True
+                               enabled = dlg._Text1_4.Enabled AndAlso dlg._Text1_8.Enabled
+                               dlg._Text1_0.Text = "1" : dlg._Text1_1.Text = "2" : dlg._Text1_2.Text = "30"
+                               dlg._Text1_4.Text = "3" : dlg._Text1_5.Text = "4" : dlg._Text1_7.Text = "5" : dlg._Text1_8.Text = "6"
+                               dlg._Text1_10.Text = "2.5"
+                               dlg.List1.SetItemChecked(2, True)
+                               dlg.Command1.PerformClick()
+                           End Sub, Sub() result = dlg.ShowDialog())
+            Assert.Equal(DialogResult.OK, result)
+            Assert.True(enabled)
+            Dim v(7) As Double, layers As String = "", angle As Single
+            Call New cDialog().GetDXFFilterData(v(0), v(1), v(2), v(3), v(4), v(5), v(6), v(7), layers, angle)
+            Assert.Equal({1, 2, 2.5, 2.5, 3, 4, 5, 6}, v)
+            Assert.Equal({"QUOTE", "30"}, {layers, CStr(angle)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoadDXFRefusesAFileThatIsNotADxfOrBreaksOff()
         Dim dxf As New ClassDXF2()
         Assert.False(dxf.LoadDXF(WriteDxf("hello", "world")))
