@@ -110,6 +110,39 @@ Public Class DxfTests
     End Sub
 
     <Fact>
+    Public Sub DXFExportGUIWritesTheFileInTheWritersOrderAndClosesItAlsoWhenTheLicenceRefuses()
+        Using h As New Host()
+            Dim d = h.Doc, path As String = IO.Path.GetTempFileName()
+            d.AddLayer("WALLS")
+            ' With no objects nothing meets the licence check, so the file ends.
+            Assert.Equal(path, d.DXFExportGUI(path))
+            Assert.Equal(Written(d, {1.0E+30F, 1.0E+30F, -1.0E+30F, -1.0E+30F}, True), File.ReadAllLines(path))
+            ' With a line, drawing it meets the check: the user closes the prompt and the error.
+            d.AddLine(10, 10, 90, 10, Color.Red)
+            Dim refusal = Record.Exception(Sub() Host.Answering(Sub(f) f.Close(), Sub() d.DXFExportGUI(path)))
+            Assert.Equal("IsRegistered", refusal.TargetSite.Name)
+            Assert.Equal(Written(d, {10, 10, 90, 10}, False), File.ReadAllLines(path))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' What DxfWriter itself writes for the document's layers and the extents, with or without
+    ''' the end of file.
+    ''' </summary>
+    Private Shared Function Written(d As DirectCAD, ext As Double(), ending As Boolean) As String()
+        Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
+        w.OpenForOutput(path)
+        w.ClearLayers()
+        For Each l In d.Layers
+            w.AddLayer(l.LayerName, ClassDXF2.RGBToAcad(l.Color))
+        Next
+        w.WriteHeader(ext(0), ext(1), 0, ext(2), ext(3), 0)
+        If ending Then w.WriteEOF()
+        w.CloseFile()
+        Return File.ReadAllLines(path)
+    End Function
+
+    <Fact>
     Public Sub APointIsExportedAsAPointRecord()
         Using h As New Host()
             Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
