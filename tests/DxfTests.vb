@@ -18,8 +18,8 @@ Public Class DxfTests
         "0", "LINE", "8", "0", "62", "1", "10", "1.5", "20", "2", "30", "0", "11", "10", "21", "20", "31", "0",
         "0", "CIRCLE", "8", "TERRENO", "10", "5", "20", "6", "40", "2.5",
         "0", "ARC", "8", "0", "62", "3", "10", "0", "20", "0", "40", "4", "50", "30", "51", "120",
-        "0", "TEXT", "8", "0", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
-        "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "Two ", "1", "parts", "11", "0", "21", "-1",
+        "0", "TEXT", "8", "0", "62", "7", "10", "1", "20", "2", "40", "3", "1", "Hello", "50", "45",
+        "0", "MTEXT", "8", "0", "10", "4", "20", "5", "40", "2", "3", "\fArial|b0|i0|c0;Two ", "1", "parts", "11", "0", "21", "-1",
         "0", "POLYLINE", "8", "0", "66", "1", "70", "1",
         "0", "VERTEX", "8", "0", "10", "0", "20", "0",
         "0", "VERTEX", "8", "0", "10", "10", "20", "0",
@@ -63,9 +63,11 @@ Public Class DxfTests
         Dim text = dxf.Item(4)
         Assert.Equal({"Hello", "45", "3"}, {text.Text, CStr(text.Angle), CStr(text.TextHeight)})
         Assert.Equal(0, UBound(text.Vert))
+        ' Colour 7 gives the contrast of the white background.
+        Assert.Equal(Color.Black.ToArgb(), CInt(text.Color))
 
         Dim mtext = dxf.Item(5)
-        Assert.Equal("Two parts", mtext.Text)
+        Assert.Equal("\fArial|b0|i0|c0;Two parts", mtext.Text)
         Assert.Equal(-1.0, mtext.Vert(1).Y)
 
         Dim closed = dxf.Item(6), open = dxf.Item(7), lw = dxf.Item(8)
@@ -73,6 +75,111 @@ Public Class DxfTests
         Assert.Equal({2, 0}, {open.Vert.Length, CInt(open.TextHeight)})
         Assert.Equal({3, 1}, {lw.Vert.Length, CInt(lw.TextHeight)})
         Assert.Equal(2.0, lw.Vert(2).Y)
+    End Sub
+
+    <Fact>
+    Public Sub DXFImportFillsTheDocumentFromTheChosenFileThenMeetsTheLicencePrompt()
+        Dim path As String = WriteDxf(Sample)
+        Using h As New Host()
+            ' The user types the file name in the file dialog, then closes the licence prompt and
+            ' the error that follows.
+            Dim refusal = Host.AnswerDialogs(Sub() h.Canvas.DXFImport(),
+                Function(f)
+                    If Not TypeOf f.ActiveControl Is ComboBox Then Return False
+                    f.ActiveControl.Text = path
+                    f.AcceptButton.PerformClick()
+                    Return True
+                End Function)
+            Assert.Equal("IsRegistered", refusal.TargetSite.Name)
+
+            Assert.Equal({"0", "TERRENO"}, h.Doc.Layers.Select(Function(l) l.LayerName))
+            Assert.False(h.Doc.Layers(1).Visible)
+            Assert.Equal(Color.Black.ToArgb(), h.Doc.Layers(0).Color.ToArgb())
+            Dim o = h.Doc.getAllObjects()
+            Assert.Equal({"GCadLine", "GCadCircle", "GCadArc", "GCadText", "GCadText", "GCadPoligon", "GCadPoligon", "GCadPoligon"},
+                         o.Select(Function(x) x.GetType().Name))
+            Dim text As GCadText = o(3), mtext As GCadText = o(4)
+            Assert.Equal(Color.Black.ToArgb(), text.Color.ToArgb())
+            Assert.Equal({"Two parts", "-90"}, {mtext.Text, CStr(mtext.Angle)})
+            Dim closed As GCadPoligon = o(5), open As GCadPoligon = o(6), lw As GCadPoligon = o(7)
+            Assert.Equal({False, True}, {closed.IsPolyLine, open.IsPolyLine})
+            Assert.Equal(Color.Blue.ToArgb(), lw.BorderColor.ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DXFExportGUIWritesTheFileInTheWritersOrderAndClosesItAlsoWhenTheLicenceRefuses()
+        Using h As New Host()
+            Dim d = h.Doc, path As String = IO.Path.GetTempFileName()
+            d.AddLayer("WALLS")
+            ' With no objects nothing meets the licence check, so the file ends.
+            Assert.Equal(path, d.DXFExportGUI(path))
+            Assert.Equal(Written(d, {1.0E+30F, 1.0E+30F, -1.0E+30F, -1.0E+30F}, True), File.ReadAllLines(path))
+            ' With a line, drawing it meets the check: the user closes the prompt and the error.
+            d.AddLine(10, 10, 90, 10, Color.Red)
+            Dim refusal = Host.AnswerDialogs(Sub() d.DXFExportGUI(path))
+            Assert.Equal("IsRegistered", refusal.TargetSite.Name)
+            Assert.Equal(Written(d, {10, 10, 90, 10}, False), File.ReadAllLines(path))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' What DxfWriter itself writes for the document's layers and the extents, with or without
+    ''' the end of file.
+    ''' </summary>
+    Private Shared Function Written(d As DirectCAD, ext As Double(), ending As Boolean) As String()
+        Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
+        w.OpenForOutput(path)
+        w.ClearLayers()
+        For Each l In d.Layers
+            w.AddLayer(l.LayerName, ClassDXF2.RGBToAcad(l.Color))
+        Next
+        w.WriteHeader(ext(0), ext(1), 0, ext(2), ext(3), 0)
+        If ending Then w.WriteEOF()
+        w.CloseFile()
+        Return File.ReadAllLines(path)
+    End Function
+
+    <Fact>
+    Public Sub APointIsExportedAsAPointRecord()
+        Using h As New Host()
+            Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
+            Dim p = h.Doc.AddPoint(1.5, -2.5, Color.Red, 1)
+            p.LayerName = "PTS"
+            w.OpenForOutput(path)
+            p.ToDXT(w)
+            w.CloseFile()
+            Dim lines = File.ReadAllLines(path)
+            Assert.Equal({"10", "PTS", "1.5", "-2.5"}, {CStr(lines.Length), lines(3), lines(7), lines(9)})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DxfImporterOKHandsItsValuesToGetDXFFilterData()
+        Using dlg As New DxfImporter()
+            dlg.List1.Items.AddRange({"0", "TERRENO", "QUOTE"})
+            Dim enabled As Boolean, result As DialogResult
+            ' The user ticks "Area Filtro", fills the fields, ticks a layer and presses OK; a dialog
+            ' still open on the next tick is closed.
+            Host.AnswerDialogs(Sub() result = dlg.ShowDialog(),
+                               Function(f)
+                                   If dlg.FiltroC.Checked Then Return False
+                                   dlg.FiltroC.Checked = True
+                                   enabled = dlg._Text1_4.Enabled AndAlso dlg._Text1_8.Enabled
+                                   dlg._Text1_0.Text = "1" : dlg._Text1_1.Text = "2" : dlg._Text1_2.Text = "30"
+                                   dlg._Text1_4.Text = "3" : dlg._Text1_5.Text = "4" : dlg._Text1_7.Text = "5" : dlg._Text1_8.Text = "6"
+                                   dlg._Text1_10.Text = "2.5"
+                                   dlg.List1.SetItemChecked(2, True)
+                                   dlg.Command1.PerformClick()
+                                   Return True
+                               End Function)
+            Assert.Equal(DialogResult.OK, result)
+            Assert.True(enabled)
+            Dim v(7) As Double, layers As String = "", angle As Single
+            Call New cDialog().GetDXFFilterData(v(0), v(1), v(2), v(3), v(4), v(5), v(6), v(7), layers, angle)
+            Assert.Equal({1, 2, 2.5, 2.5, 3, 4, 5, 6}, v)
+            Assert.Equal({"QUOTE", "30"}, {layers, CStr(angle)})
+        End Using
     End Sub
 
     <Fact>

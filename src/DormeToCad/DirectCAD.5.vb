@@ -30,9 +30,6 @@ Partial Public Class DirectCAD
     ''' objects are kept in either case.
     ''' </summary>
     Public Function DXFImport() As Boolean
-        Dim r As Integer
-        Dim g As Integer
-        Dim b As Integer
         Dim myRet As Boolean = False
         Dim fd As New OpenFileDialog With {
                 .Filter = cDIRECTCAD009
@@ -40,6 +37,7 @@ Partial Public Class DirectCAD
         If fd.ShowDialog() <> DialogResult.OK Then Exit Function
 
         Dim cDXF As New ClassDXF2
+        ClassDXF2.BackgroundColor = BackColor
 
         If Not cDXF.LoadDXF(fd.FileName) Then Exit Function
         _layers = New List(Of DormetoCad.Elements.GCadLayer)
@@ -63,7 +61,6 @@ Partial Public Class DirectCAD
         ' The upper bound is CountElements itself, so the loop visits CountElements + 1 items.
         For i As Int32 = 0 To cDXF.CountElements
             dxfe = cDXF.Item(i)
-            Call UnpackRgb(dxfe.Color, r, g, b)
             Select Case dxfe.Tipo
                 Case ClassDXF2.EnumTipo.ELine
                     Dim l = Me.AddLine(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.Vert(1).X, dxfe.Vert(1).Y,
@@ -73,8 +70,7 @@ Partial Public Class DirectCAD
                 Case ClassDXF2.EnumTipo.EText
                     Dim TextDXF As String = ""
                     ' Each pass takes the text after the first ";" as the displayed text, then
-                    ' removes a prefix of the form f<font>|b<bool>|i<bool>|c<bool>; built from the
-                    ' values just parsed.
+                    ' removes the prefix f<font>|b<bool>|i<bool>|c<bool>; up to that ";".
                     If InStr(dxfe.Text, "\f") Then
                         dxfe.Text = dxfe.Text.Replace("\f", "")
                         While dxfe.Text.Contains(";")
@@ -85,7 +81,7 @@ Partial Public Class DirectCAD
                             Dim i4 As Boolean = CBool(str2(2).Replace("i", ""))
                             Dim c As Boolean = CBool(str2(3).Replace("c", ""))
                             TextDXF = Str1(1)
-                            dxfe.Text = dxfe.Text.Replace("\f" & FontName & "|b" & b4 & "|i" & i4 & "|c" & c & ";", "")
+                            dxfe.Text = dxfe.Text.Replace(Str1(0) & ";", "")
                         End While
                     Else
                         TextDXF = dxfe.Text
@@ -95,11 +91,9 @@ Partial Public Class DirectCAD
                     _currentStyle.Color = Color.FromArgb(dxfe.Color)
 
 
-                    ' With a second vertex, its X is taken as the cosine of the text direction,
-                    ' for example 0.5 gives 60 degrees. Acos only returns 0 to 180 degrees, so a
-                    ' downward direction gives the same angle as the matching upward one.
+                    ' With a second vertex, it is the text direction: (0, -1) gives -90 degrees.
                     If UBound(dxfe.Vert) > 0 Then
-                        Ang = Acos(dxfe.Vert(1).X) * 180 / PI
+                        Ang = Atan2(dxfe.Vert(1).Y, dxfe.Vert(1).X) * 180 / PI
                     Else
                         Ang = dxfe.Angle
                     End If
@@ -147,13 +141,12 @@ Partial Public Class DirectCAD
 
                         Vx(UBound(Vx)) = dxfe.Vert(0).X
                         Vy(UBound(Vy)) = dxfe.Vert(0).Y
-                        ' Polylines take their colour from the unpacked r, g, b values, while the
-                        ' other entity types use the full packed colour value.
-                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b), Color.FromArgb(r, g, b))
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(dxfe.Color), Color.FromArgb(dxfe.Color))
                         pol.LayerName = dxfe.Layer
                         pol.ColorByLayer = dxfe.ColorByLayer
                     Else
-                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(r, g, b))
+                        Dim pol = Me.AddPolyGon(Vx, Vy, Color.FromArgb(dxfe.Color))
+                        pol.IsPolyLine = True
                         pol.LayerName = dxfe.Layer
                         pol.ColorByLayer = dxfe.ColorByLayer
                     End If
