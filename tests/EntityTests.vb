@@ -1,16 +1,5 @@
 Public Class EntityTests
 
-    Private Shared Function RedMask(d As DirectCAD) As HashSet(Of Point)
-        Dim m As New HashSet(Of Point)
-        For x As Integer = 0 To d.BMP.Width - 1
-            For y As Integer = 0 To d.BMP.Height - 1
-                Dim c = d.BMP.GetPixel(x, y)
-                If c.R > c.G + 60 AndAlso c.R > c.B + 60 Then m.Add(New Point(x, y))
-            Next
-        Next
-        Return m
-    End Function
-
     <Fact>
     Public Sub RulersAndGridDrawWithDrawAllAndARulerClickAddsOrRemovesAReference()
         Using h As New Host()
@@ -18,14 +7,14 @@ Public Class EntityTests
             Dim rulerGrey As Func(Of Color, Boolean) = Function(c) c.R = 125 AndAlso c.G = 125 AndAlso c.B = 125
             Dim notWhite As Func(Of Color, Boolean) = Function(c) c.R < 255
             d.DrawAll()
-            Assert.Equal(0, h.Pixels(rulerGrey))
+            Assert.Equal(0, h.Pixels(rulerGrey).Count)
             d.ShowRulers = True
             d.DrawAll()
-            Dim rulers = h.Pixels(notWhite)
-            Assert.True(h.Pixels(rulerGrey) > 300)
+            Dim rulers = h.Pixels(notWhite).Count
+            Assert.True(h.Pixels(rulerGrey).Count > 300)
             d.ShowGrid = True
             d.DrawAll()
-            Assert.True(h.Pixels(notWhite) > rulers + 1000)
+            Assert.True(h.Pixels(notWhite).Count > rulers + 1000)
             Dim click = Sub(y As Integer) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Middle, 1, 5, y, 0)})
             Host.AnswerDialogs(Sub() click(150), Function(f) Host.Reply(f, "12.5"))
             Assert.Equal({12.5F}, d.GridAndRulers.RiferimentiOrizzontali)
@@ -75,7 +64,7 @@ Public Class EntityTests
             Dim a = d.dwArrow(20, 50, 90, 50, 0, 10, Color.Red)
             a.LayerName = "ARROWS"
             a.Draw()
-            Dim column = Function(x As Double) RedMask(d).Where(Function(p) p.X = CInt(d.xToPix(x))).Count()
+            Dim column = Function(x As Double) h.Pixels(AddressOf Host.IsRed).Where(Function(p) p.X = CInt(d.xToPix(x))).Count()
             Assert.True(column(85) > column(50) + 4)
             Assert.Same(a, d.GetEntityFromPoint(CInt(d.xToPix(50)), CInt(d.yToPix(50))))
             Assert.Equal(1, d.ObjectsSelectByRect(New RectangleF(80, 40, 20, 20)))
@@ -139,11 +128,11 @@ Public Class EntityTests
             Dim d = h.Doc
             Dim r = d.dwRect(30, 30, 70, 50, Color.Red, Color.Red, 30)
             r.Draw()
-            Dim filled = RedMask(d)
+            Dim filled = h.Pixels(AddressOf Host.IsRed)
             d.Cls()
             r.FillMode = EnumFill.None
             r.Draw()
-            Dim outline = RedMask(d)
+            Dim outline = h.Pixels(AddressOf Host.IsRed)
             Assert.True(outline.Count > 100 AndAlso outline.Except(filled).Count() < outline.Count \ 4)
         End Using
     End Sub

@@ -22,18 +22,22 @@ Friend NotInheritable Class Host
     ''' <summary>
     ''' Pixels of the document bitmap whose colour passes the test.
     ''' </summary>
-    Public Function Pixels(test As Func(Of Color, Boolean)) As Integer
-        Dim n As Integer
+    Public Function Pixels(test As Func(Of Color, Boolean)) As HashSet(Of Point)
+        Dim m As New HashSet(Of Point)
         For x As Integer = 0 To Doc.BMP.Width - 1
             For y As Integer = 0 To Doc.BMP.Height - 1
-                If test(Doc.BMP.GetPixel(x, y)) Then n += 1
+                If test(Doc.BMP.GetPixel(x, y)) Then m.Add(New Point(x, y))
             Next
         Next
-        Return n
+        Return m
+    End Function
+
+    Public Shared Function IsRed(c As Color) As Boolean
+        Return c.R > c.G + 60 AndAlso c.R > c.B + 60
     End Function
 
     Public Function RedPixels() As Integer
-        Return Pixels(Function(c) c.R > c.G + 60 AndAlso c.R > c.B + 60)
+        Return Pixels(AddressOf IsRed).Count
     End Function
 
     ''' <summary>
