@@ -1,10 +1,12 @@
 Public Class DocumentTests
 
     <Fact>
-    Public Sub ObjectsAddedToTheDocumentDrawOnItsBitmap()
+    Public Sub ObjectsAddedToTheDocumentDrawOnItsBitmapAndMoveInShape()
         Using h As New Host()
             Dim d = h.Doc
-            Dim objs As GCadObjBase() = {
+            Dim dm = d.AddDim(10, 85, 50, 85, EnumQuoteType.ELinear, 2, 4, Color.Red)
+            dm.P2 = New GCadPoint(New PointF(30, 95))
+            Dim objs As GCadObjBase() = {dm,
                 d.AddLine(10, 10, 90, 10, Color.Red),
                 d.AddCircle(50, 50, 15, Color.Red),
                 d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red),
@@ -15,6 +17,19 @@ Public Class DocumentTests
                 Dim before = h.RedPixels()
                 o.Draw()
                 Assert.True(h.RedPixels() > before, o.GetType().Name)
+            Next
+            ' Each one moved by 20 pixels draws the same shape there.
+            Dim dx = d.xPixToPt(d.xToPix(0) + 20), dy = d.yPixToPt(d.yToPix(0) + 20)
+            For Each o In objs
+                d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+                o.Draw()
+                Dim moved = h.Pixels(AddressOf Host.IsRed).Select(Function(p) p + New Size(20, 20)).ToList()
+                o.ShowGrips = True
+                d.Traslate(dx, dy)
+                o.ShowGrips = False
+                d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+                o.Draw()
+                Assert.True(moved.Intersect(h.Pixels(AddressOf Host.IsRed)).Count() > moved.Count * 0.9, o.GetType().Name)
             Next
         End Using
     End Sub
@@ -58,6 +73,7 @@ Public Class DocumentTests
             d.ObjectsSelectAll()
             d.Rotate(15)
             Assert.Equal({45.0F, 25.0F, 35.0F, 60.0F}, {r.Angle, t.Angle, a.StartAngle, a.SweepAngle})
+            Assert.Equal(2.0, Math.Round(Math.Sqrt((dm.P2.x - dm.P0.x) ^ 2 + (dm.P2.y - dm.P0.y) ^ 2), 3))
 
             Assert.Equal(EnumFill.Bitmap, d.AddCircle(0, 0, 1, Color.Black, "texture.png").FillMode)
         End Using

@@ -145,6 +145,12 @@ Namespace DormeToCad
                             d.P1.x = p.X
                             d.P1.y = p.Y
 
+                            p.X = d.P2.x
+                            p.Y = d.P2.y
+                            p = GeoMath.RotateCoord(p, Angle)
+                            d.P2.x = p.X
+                            d.P2.y = p.Y
+
                         Case EnumObjectType.ELine
                             Dim l As GCadLine = o
                             Dim p As Coord
@@ -214,8 +220,10 @@ Namespace DormeToCad
                     Select Case o.Type
                         Case EnumObjectType.EArc
                             Dim a As GCadArc = o
-                            a.Center.x += DX
-                            a.Center.y += DY
+                            For Each v As GCadPoint In {a.Center, a.P1, a.P2, a.P3}
+                                v.x += DX
+                                v.y += DY
+                            Next
 
                         Case EnumObjectType.EArrow
                             Dim a As GCadArrow = o
@@ -235,6 +243,8 @@ Namespace DormeToCad
                             d.P0.y += DY
                             d.P1.x += DX
                             d.P1.y += DY
+                            d.P2.x += DX
+                            d.P2.y += DY
 
                         Case EnumObjectType.ELine
                             Dim l As GCadLine = o
