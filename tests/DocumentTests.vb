@@ -59,9 +59,14 @@ Public Class DocumentTests
             Assert.Equal({40.0F, 10.0F}, {l.P0.x, l.P1.x})
 
             Dim dm As New GCadDim()
-            dm.AddDim(0, 0, 10, 0, 0, 5, EnumQuoteType.ELinear, 0, 1, 0, Color.Black, 1)
+            dm.AddDim(0, 10, 10, 10, 0, 5, EnumQuoteType.ELinear, 0, 1, 0, Color.Red, 1)
             d.Entities.Add(dm)
             dm.ShowGrips = True
+            ' Its grips are drawn in black and taken.
+            dm.Draw()
+            Assert.True(h.Pixels(Function(c) c.A > 100 AndAlso c.R < 50).Count > 20)
+            Dim grip = d.MouseOnGrip(h.Pix(10, 10).X, h.Pix(10, 10).Y)
+            Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
             For i = 0 To 2
                 d.TraslateVert(100 + i, 200, dm.ID, i)
             Next

@@ -302,11 +302,11 @@ segV:
         DisegnaQuota(Constants)
 
         If ShowGrips Then
-            Dim i As Integer
-            For i = 0 To Vertex.Length - 1
-                Vertex(i).Width = 4
-                Vertex(i).Color = Color.Black
-                Vertex(i).DrawGrip()
+            Dim i As Integer, verts As GCadPoint() = Vertex
+            For i = 0 To verts.Length - 1
+                verts(i).Width = 4
+                verts(i).Color = Color.Black
+                verts(i).DrawGrip()
             Next
         End If
 
@@ -558,10 +558,10 @@ segV:
         ' in the order P0, P1, P2 and the first hit wins.
         Dim myGrip As GripResult
         If ShowGrips = False Then Return myGrip
-        Dim i As Integer
-        For i = 0 To Vertex.Length - 1
-            Vertex(i).ShowGrips = True
-            myGrip = Vertex(i).OnGrip(x, y)
+        Dim i As Integer, verts As GCadPoint() = Vertex
+        For i = 0 To verts.Length - 1
+            verts(i).ShowGrips = True
+            myGrip = verts(i).OnGrip(x, y)
 
             If myGrip.Valid Then
                 myGrip.ObjID = ID
