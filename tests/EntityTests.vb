@@ -70,6 +70,9 @@ Public Class EntityTests
             Assert.Equal(1, d.ObjectsSelectByRect(New RectangleF(80, 40, 20, 20)))
             Dim grip = d.MouseOnGrip(CInt(d.xToPix(90)), CInt(d.yToPix(50)))
             Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
+            d.TraslateVert(95, 60, a.ID, grip.VertIdx)
+            Assert.Equal({20.0F, 95.0F}, {a.StartPoint.x, a.EndPoint.x})
+            d.TraslateVert(90, 50, a.ID, grip.VertIdx)
             ' A filled head is written closed: shaft and three sides, an open head two strokes.
             Dim dxf = Function()
                           Dim w As New DxfWriter(), file = Path.GetTempFileName()

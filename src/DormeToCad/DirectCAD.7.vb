@@ -19,10 +19,13 @@ Partial Public Class DirectCAD
                     DirectCast(Ett, Objects.GCadArc).Center.y = DY
 
                 Case Objects.ClassEnum.EnumObjectType.EArrow
-                    DirectCast(Ett, Objects.GCadArrow).StartPoint.x = DX
-                    DirectCast(Ett, Objects.GCadArrow).StartPoint.y = DY
-                    DirectCast(Ett, Objects.GCadArrow).EndPoint.x = DX
-                    DirectCast(Ett, Objects.GCadArrow).EndPoint.y = DY
+                    If iv = 0 Then
+                        DirectCast(Ett, Objects.GCadArrow).StartPoint.x = DX
+                        DirectCast(Ett, Objects.GCadArrow).StartPoint.y = DY
+                    Else
+                        DirectCast(Ett, Objects.GCadArrow).EndPoint.x = DX
+                        DirectCast(Ett, Objects.GCadArrow).EndPoint.y = DY
+                    End If
 
                 Case Objects.ClassEnum.EnumObjectType.ECircle
                     DirectCast(Ett, Objects.GCadCircle).Center.x = DX
