@@ -94,6 +94,10 @@ Public Class DocumentTests
             Dim pl As New GCadPoligon({10.0, 30.0, 30.0}, {10.0, 10.0, 30.0}) With {.IsPolyLine = True}
             Assert.True(pl.IsInside(30, 20))
             Assert.False(pl.IsInside(20, 20))
+            ' An arc from 330 sweeping 60 is hit across 0 degrees and is selected by a window.
+            Dim a = h.Doc.AddArc3P(67.3205, 40, 70, 50, 67.3205, 60, Color.Black)
+            Assert.Equal({True, True, False}, {a.IsInside(70, 50), a.IsInside(68.794, 56.84), a.IsInside(30, 50)})
+            Assert.Equal(1, h.Doc.ObjectsSelectByRect(New RectangleF(60, 35, 20, 30)))
         End Using
     End Sub
 

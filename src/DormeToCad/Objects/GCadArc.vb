@@ -23,8 +23,8 @@ Public Class GCadArc
     Public Property BorderWidth As Single
 
     ''' <summary>
-    ''' Three grip points, indices 0 to 2. SetVertex fills them, so they are Nothing until it first
-    ''' runs. Vertex hands out this same array.
+    ''' Three grip points, indices 0 to 2. Vertex fills them with SetVertex and hands out this
+    ''' same array.
     ''' </summary>
     Private VV() As GCadPoint = New GCadPoint(3 - 1) {}
 
@@ -117,10 +117,10 @@ Public Class GCadArc
 
         If ShowGrips Then
             SetVertex()
-            For gr As Integer = 0 To Me.Vertex.Length - 1
-                Me.Vertex(gr).Width = 4
-                Me.Vertex(gr).Color = Color.Black
-                Me.Vertex(gr).DrawGrip()
+            For gr As Integer = 0 To Me.VV.Length - 1
+                Me.VV(gr).Width = 4
+                Me.VV(gr).Color = Color.Black
+                Me.VV(gr).DrawGrip()
             Next
         End If
 
@@ -164,9 +164,9 @@ Public Class GCadArc
         SetVertex()
         ' The first vertex whose grip is hit wins. If none is hit, the result of the last test is
         ' returned unchanged.
-        For n = 0 To Vertex.Length - 1
-            Me.Vertex(n).ShowGrips = True
-            OnGrip = Me.Vertex(n).OnGrip(x, y)
+        For n = 0 To VV.Length - 1
+            Me.VV(n).ShowGrips = True
+            OnGrip = Me.VV(n).OnGrip(x, y)
             If OnGrip.Valid Then
                 'punto
                 OnGrip.ObjID = ID
@@ -192,7 +192,8 @@ Public Class GCadArc
         If a < 0 Then
             a += 360
         End If
-        If a >= Me.StartAngle AndAlso a <= Me.StartAngle + Me.SweepAngle Then
+        ' Measured from the start, so an arc from 330 sweeping 60 takes 20 as 50.
+        If ((a - Me.StartAngle) Mod 360 + 360) Mod 360 <= Me.SweepAngle Then
             ' Only points near the curve count, within half the pixel tolerance of the on-screen
             ' radius. The inside of the arc is not a hit.
             If Math.Abs(Math.Sqrt((xx - Me.Center.xPix) ^ 2 + (yy - Me.Center.yPix) ^ 2) - (BaseXToPix(Radius) - BaseXToPix(0))) < CAD.TollerancePixel / 2 Then
@@ -275,6 +276,7 @@ Public Class GCadArc
 
     Public Overrides ReadOnly Property Vertex() As GCadPoint()
         Get
+            SetVertex()
             Return VV
         End Get
     End Property
