@@ -205,17 +205,18 @@ Public Class EntityTests
     Public Sub EntitiesAreFoundSelectedAndRemovedByIdIndexTagNameLabelAndLayer()
         Using h As New Host()
             Dim d = h.Doc
-            Dim a = d.AddLine(10, 10, 90, 10, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
+            Dim a = d.AddCircle(50, 20, 5, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
             a.Tag = "t"
             a.Name = "n"
             a.Label = "l"
             b.LayerName = "Other"
-            Assert.Equal({a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
+            d.dwPoint(5, 5, Color.Red, 1)
+            Assert.Equal(New GCadObjBase() {a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
             Assert.Equal(1, d.ObjectsSelectByLayer("OTHER"))
             Assert.Equal({False, True}, {a.ShowGrips, b.ShowGrips})
             d.RemoveObjectByTag("t")
             d.RemoveObjectByID(b.ID)
-            Assert.Equal(0, d.ObjectsCount)
+            Assert.Equal(1, d.ObjectsCount)
         End Using
     End Sub
 

@@ -175,7 +175,7 @@ Partial Public Class DirectCAD
         ' selection.
         l = layname.ToLower
         For Each o As GCadObjBase In _objects
-            If o.LayerName.ToLower = l Then
+            If o.LayerName IsNot Nothing AndAlso o.LayerName.ToLower = l Then
                 nreturn += 1
                 o.ShowGrips = True
             End If

@@ -33,7 +33,6 @@ Public Class GCadCircle
 
     Property GradientMode As LinearGradientMode
 
-    Property Tag As String
     Sub New()
         MyBase.New(ClassEnum.EnumObjectType.ECircle)
         CAD = AppUtilities.CadInstance
@@ -51,7 +50,6 @@ Public Class GCadCircle
         _GradientColor2 = Color.Red
         _BorderColor = Color.Black
         _FillColor = Color.White
-        _Tag = ""
         _Transparency = 100.0F
     End Sub
 
