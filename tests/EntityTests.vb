@@ -178,6 +178,8 @@ Public Class EntityTests
             ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
             Assert.NotNull(Host.AnswerDialogs(Sub() walls.Color = Color.Blue))
             Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
+            d.NewDocument()
+            Assert.Equal("Default", d.AddLine(10, 50, 90, 50, Color.Red).LayerName)
         End Using
     End Sub
 

@@ -279,6 +279,7 @@ Partial Public Class DirectCAD
         If ClearLayers And Layers IsNot Nothing Then
             Layers.Clear()
             Layers.Add(New GCadLayer("Default"))
+            CurrentLayer = Layers(0)
         End If
     End Sub
     Private Sub EnsureObjectList()
