@@ -119,9 +119,15 @@ Public Class EntityTests
             Dim r As New GCadRegion(d.AddPolyGon({10.0, 50.0, 50.0, 10.0}, {10.0, 10.0, 50.0, 50.0}, Color.Red), Color.Red)
             d.Entities.Add(r)
             r.Draw()
-            Assert.True(h.RedPixels() > 1000)
+            Dim whole = h.RedPixels()
+            Assert.True(whole > 1000)
             Assert.Same(r, d.GetEntityFromPoint(CInt(d.xToPix(30)), CInt(d.yToPix(30))))
             Assert.Null(d.GetEntityFromPoint(CInt(d.xToPix(80)), CInt(d.yToPix(80))))
+            ' Excluding the middle square leaves a ring.
+            r.exclude(New GCadPoligon({20.0, 40.0, 40.0, 20.0}, {20.0, 20.0, 40.0, 40.0}))
+            d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+            r.Draw()
+            Assert.InRange(h.RedPixels(), whole \ 2, whole * 9 \ 10)
         End Using
     End Sub
 

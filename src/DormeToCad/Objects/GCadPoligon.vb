@@ -558,12 +558,14 @@ Namespace DormeToCad.Objects
             Dim i As Integer = 0
             While i <= _Vertici.Length - 1
                 pts(i) = New PointF(_Vertici(i).xPix, _Vertici(i).yPix)
-                ' Every point is typed as a plain line point (PathPointType.Line). The region
-                ' therefore follows straight edges between screen points, not the smoothed Bezier
-                ' curve.
-                typ(i) = 1
+                ' The first point starts the path (PathPointType.Start), every other is a plain line
+                ' point (PathPointType.Line) and the last also closes it (CloseSubpath), without
+                ' which Mono gives an empty region. The region therefore follows straight edges
+                ' between screen points, not the smoothed Bezier curve.
+                typ(i) = If(i = 0, 0, 1)
                 i += 1
             End While
+            typ(i - 1) = typ(i - 1) Or 128
 
             Return New Region(New GraphicsPath(pts, typ))
 
