@@ -1,10 +1,12 @@
 Public Class DocumentTests
 
     <Fact>
-    Public Sub ObjectsAddedToTheDocumentDrawOnItsBitmap()
+    Public Sub ObjectsAddedToTheDocumentDrawOnItsBitmapAndMoveInShape()
         Using h As New Host()
             Dim d = h.Doc
-            Dim objs As GCadObjBase() = {
+            Dim dm = d.AddDim(10, 85, 50, 85, EnumQuoteType.ELinear, 2, 4, Color.Red)
+            dm.P2 = New GCadPoint(New PointF(30, 95))
+            Dim objs As GCadObjBase() = {dm,
                 d.AddLine(10, 10, 90, 10, Color.Red),
                 d.AddCircle(50, 50, 15, Color.Red),
                 d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red),
@@ -15,6 +17,19 @@ Public Class DocumentTests
                 Dim before = h.RedPixels()
                 o.Draw()
                 Assert.True(h.RedPixels() > before, o.GetType().Name)
+            Next
+            ' Each one moved by 20 pixels draws the same shape there.
+            Dim dx = d.xPixToPt(d.xToPix(0) + 20), dy = d.yPixToPt(d.yToPix(0) + 20)
+            For Each o In objs
+                d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+                o.Draw()
+                Dim moved = h.Pixels(AddressOf Host.IsRed).Select(Function(p) p + New Size(20, 20)).ToList()
+                o.ShowGrips = True
+                d.Traslate(dx, dy)
+                o.ShowGrips = False
+                d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+                o.Draw()
+                Assert.True(moved.Intersect(h.Pixels(AddressOf Host.IsRed)).Count() > moved.Count * 0.9, o.GetType().Name)
             Next
         End Using
     End Sub
@@ -44,9 +59,14 @@ Public Class DocumentTests
             Assert.Equal({40.0F, 10.0F}, {l.P0.x, l.P1.x})
 
             Dim dm As New GCadDim()
-            dm.AddDim(0, 0, 10, 0, 0, 5, EnumQuoteType.ELinear, 0, 1, 0, Color.Black, 1)
+            dm.AddDim(0, 10, 10, 10, 0, 5, EnumQuoteType.ELinear, 0, 1, 0, Color.Red, 1)
             d.Entities.Add(dm)
             dm.ShowGrips = True
+            ' Its grips are drawn in black and taken.
+            dm.Draw()
+            Assert.True(h.Pixels(Function(c) c.A > 100 AndAlso c.R < 50).Count > 20)
+            Dim grip = d.MouseOnGrip(h.Pix(10, 10).X, h.Pix(10, 10).Y)
+            Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
             For i = 0 To 2
                 d.TraslateVert(100 + i, 200, dm.ID, i)
             Next
@@ -58,6 +78,7 @@ Public Class DocumentTests
             d.ObjectsSelectAll()
             d.Rotate(15)
             Assert.Equal({45.0F, 25.0F, 35.0F, 60.0F}, {r.Angle, t.Angle, a.StartAngle, a.SweepAngle})
+            Assert.Equal(2.0, Math.Round(Math.Sqrt((dm.P2.x - dm.P0.x) ^ 2 + (dm.P2.y - dm.P0.y) ^ 2), 3))
 
             Assert.Equal(EnumFill.Bitmap, d.AddCircle(0, 0, 1, Color.Black, "texture.png").FillMode)
         End Using
@@ -73,6 +94,10 @@ Public Class DocumentTests
             Dim pl As New GCadPoligon({10.0, 30.0, 30.0}, {10.0, 10.0, 30.0}) With {.IsPolyLine = True}
             Assert.True(pl.IsInside(30, 20))
             Assert.False(pl.IsInside(20, 20))
+            ' An arc from 330 sweeping 60 is hit across 0 degrees and is selected by a window.
+            Dim a = h.Doc.AddArc3P(67.3205, 40, 70, 50, 67.3205, 60, Color.Black)
+            Assert.Equal({True, True, False}, {a.IsInside(70, 50), a.IsInside(68.794, 56.84), a.IsInside(30, 50)})
+            Assert.Equal(1, h.Doc.ObjectsSelectByRect(New RectangleF(60, 35, 20, 30)))
         End Using
     End Sub
 

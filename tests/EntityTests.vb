@@ -70,6 +70,9 @@ Public Class EntityTests
             Assert.Equal(1, d.ObjectsSelectByRect(New RectangleF(80, 40, 20, 20)))
             Dim grip = d.MouseOnGrip(CInt(d.xToPix(90)), CInt(d.yToPix(50)))
             Assert.Equal({True, True}, {grip.Valid, grip.VertIdx = 1})
+            d.TraslateVert(95, 60, a.ID, grip.VertIdx)
+            Assert.Equal({20.0F, 95.0F}, {a.StartPoint.x, a.EndPoint.x})
+            d.TraslateVert(90, 50, a.ID, grip.VertIdx)
             ' A filled head is written closed: shaft and three sides, an open head two strokes.
             Dim dxf = Function()
                           Dim w As New DxfWriter(), file = Path.GetTempFileName()
@@ -116,9 +119,15 @@ Public Class EntityTests
             Dim r As New GCadRegion(d.AddPolyGon({10.0, 50.0, 50.0, 10.0}, {10.0, 10.0, 50.0, 50.0}, Color.Red), Color.Red)
             d.Entities.Add(r)
             r.Draw()
-            Assert.True(h.RedPixels() > 1000)
+            Dim whole = h.RedPixels()
+            Assert.True(whole > 1000)
             Assert.Same(r, d.GetEntityFromPoint(CInt(d.xToPix(30)), CInt(d.yToPix(30))))
             Assert.Null(d.GetEntityFromPoint(CInt(d.xToPix(80)), CInt(d.yToPix(80))))
+            ' Excluding the middle square leaves a ring.
+            r.exclude(New GCadPoligon({20.0, 40.0, 40.0, 20.0}, {20.0, 20.0, 40.0, 40.0}))
+            d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
+            r.Draw()
+            Assert.InRange(h.RedPixels(), whole \ 2, whole * 9 \ 10)
         End Using
     End Sub
 
@@ -175,6 +184,8 @@ Public Class EntityTests
             ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
             Assert.NotNull(Host.AnswerDialogs(Sub() walls.Color = Color.Blue))
             Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
+            d.NewDocument()
+            Assert.Equal("Default", d.AddLine(10, 50, 90, 50, Color.Red).LayerName)
         End Using
     End Sub
 
@@ -202,17 +213,18 @@ Public Class EntityTests
     Public Sub EntitiesAreFoundSelectedAndRemovedByIdIndexTagNameLabelAndLayer()
         Using h As New Host()
             Dim d = h.Doc
-            Dim a = d.AddLine(10, 10, 90, 10, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
+            Dim a = d.AddCircle(50, 20, 5, Color.Red), b = d.AddLine(10, 50, 90, 50, Color.Red)
             a.Tag = "t"
             a.Name = "n"
             a.Label = "l"
             b.LayerName = "Other"
-            Assert.Equal({a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
+            d.dwPoint(5, 5, Color.Red, 1)
+            Assert.Equal(New GCadObjBase() {a, b, a, a, a}, {d.GetEntityByID(a.ID), d.GetEntityByIndex(1), d.GetEntityFromTag("t"), d.GetEntityFromName("n"), d.GetEntityFromLabel("l")})
             Assert.Equal(1, d.ObjectsSelectByLayer("OTHER"))
             Assert.Equal({False, True}, {a.ShowGrips, b.ShowGrips})
             d.RemoveObjectByTag("t")
             d.RemoveObjectByID(b.ID)
-            Assert.Equal(0, d.ObjectsCount)
+            Assert.Equal(1, d.ObjectsCount)
         End Using
     End Sub
 
