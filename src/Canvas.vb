@@ -747,7 +747,7 @@ Public Class Canvas
                     ' A default size of 0 makes the text pixel-fixed rather than sized in world
                     ' units.
                     text.IsPixelFixed = ActiveDocument.FontDefaultSizeF = 0
-                    text.Height = CSng(ActiveDocument.FontDefaultSizeF)
+                    text.Height = CSng(If(text.IsPixelFixed, ActiveDocument.FontDefault.Size, ActiveDocument.FontDefaultSizeF))
 
                     ActiveDocument.AddObject(text)
                 End If

@@ -39,15 +39,17 @@ Public Class CanvasTests
             Assert.True(Refused(Sub() h.Click(h.Pix(20, 0))))
             d.FontDefaultVectorial = True
             h.Canvas.ToolText()
-            Assert.True(Refused(Sub() h.Click(h.Pix(30, 80)),
-                                Function(f)
-                                    Dim it = TryCast(f, InsertText)
-                                    If it Is Nothing Then Return False
-                                    it.TextInput.Text = "Hi"
-                                    it.QuickAngle3Button.PerformClick()
-                                    it.OkButton.PerformClick()
-                                    Return True
-                                End Function))
+            Dim typed As GCadText = Nothing
+            Dim typeHi = Function(f As Form) As Boolean
+                             Dim it = TryCast(f, InsertText)
+                             If it Is Nothing Then Return False
+                             typed = it.TextObj
+                             it.TextInput.Text = "Hi"
+                             it.QuickAngle3Button.PerformClick()
+                             it.OkButton.PerformClick()
+                             Return True
+                         End Function
+            Assert.True(Refused(Sub() h.Click(h.Pix(30, 80)), typeHi))
 
             Dim o = d.getAllObjects()
             Dim l As GCadLine = o(0), c As GCadCircle = o(1), p As GCadPoint = o(2), a As GCadArc = o(3), t As GCadText = o(4)
@@ -56,6 +58,11 @@ Public Class CanvasTests
             Assert.Equal({70.0, 70}, Host.Round(p.x, p.y))
             Assert.Equal({10.0, 0, 10, 0, 180}, Host.Round(a.Center.x, a.Center.y, a.Radius, a.StartAngle, a.SweepAngle))
             Assert.Equal({"Hi", "90"}, {t.Text, CStr(t.Angle)})
+
+            ' A TrueType text stops at AddObject; at the default size 0 it is pixel-fixed at the font's size.
+            d.FontDefaultVectorial = False
+            Assert.IsType(Of MissingMemberException)(Host.AnswerDialogs(Sub() h.Click(h.Pix(30, 80)), typeHi))
+            Assert.Equal(d.FontDefault.Size, typed.Height)
         End Using
     End Sub
 
