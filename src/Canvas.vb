@@ -14,8 +14,6 @@ Public Class Canvas
         End Get
         Set(ByVal value As Color)
             ForeColor = value
-            ' The ForeColor setter does not touch the document, so the colour is pushed here.
-            If cad IsNot Nothing Then cad.ForeColor = ForeColor
         End Set
     End Property
 
@@ -86,6 +84,7 @@ Public Class Canvas
         End Get
         Set(ByVal value As Color)
             MyBase.ForeColor = value
+            If cad IsNot Nothing Then cad.ForeColor = ForeColor
         End Set
     End Property
 

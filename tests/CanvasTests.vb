@@ -271,7 +271,8 @@ Public Class CanvasTests
             Next
             Assert.Equal(0, h.Doc.ObjectsCount())
 
-            c.DrawColor = Color.Red
+            c.ForeColor = Color.Red
+            Assert.Equal(Color.Red, h.Doc.ForeColor)
             h.Click(h.Pix(10, 10))
             Refused(Sub() h.Click(h.Pix(20, 20)))
             Assert.Equal(Color.Red, DirectCast(h.Doc.getAllObjects()(0), GCadLine).Colore)
