@@ -392,6 +392,7 @@ Public Class Canvas
         cad.ChangeDefaultFont("Arial", 12, 0, False, False)
         cad.FontDefaultVectorial = False
         cad.SetBoxWindow(0, 0, 100, 100)
+        cad.ManageZoom.ADD(cad._viewRect)
 
         cad.License = _License
 
