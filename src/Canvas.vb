@@ -432,6 +432,7 @@ Public Class Canvas
     Private Sub HandleBackspace(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
         If e.KeyChar = ControlChars.Back Then
             ActiveDocument.RemoveSelectedObjects()
+            ActiveDocument.DrawAll()
         End If
     End Sub
 
@@ -1369,6 +1370,7 @@ Public Class Canvas
     End Sub
 
     Private Sub CanvasMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown
+        Focus()
         If AllowMouseFunct Then HandleMouseDown(sender, e)
     End Sub
 

@@ -169,10 +169,21 @@ Public Class CanvasTests
             h.Canvas.ToolDelete()
             Assert.True(Refused(Sub() h.Click(h.Pix(30, 45))))
             Assert.Same(b, d.Entities.Single())
-            b.ShowGrips = True
+
+            ' The licence prompt of a click-select takes the keyboard focus; a press on the Canvas
+            ' (here on a grip, which does not redraw) gives it back, and Backspace removes and redraws.
+            h.Form.Show()
+            h.Canvas.ToolSelect()
+            Assert.True(Refused(Sub() h.Click(h.Pix(65, 60))))
+            Dim grip = h.Pix(70, 60)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Left, 1, grip.X, grip.Y, 0)})
+            Assert.True(h.Canvas.Focused)
+            b.Draw()
             GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                 Invoke(h.Canvas, {New KeyPressEventArgs(ControlChars.Back)})
             Assert.Equal(0, d.ObjectsCount())
+            Assert.Empty(h.Pixels(Function(c) c.R < 128))
         End Using
     End Sub
 
