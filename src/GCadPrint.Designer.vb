@@ -110,8 +110,8 @@ Partial Class GCadPrint
         Me.MainSplit.Panel1.Controls.Add(Me.LabelPreviewNote)
         Me.MainSplit.Panel1.Controls.Add(Me.ModeGroup)
         Me.MainSplit.Panel1.Controls.Add(Me.SettingsLayout)
-        Me.MainSplit.Panel1.Controls.Add(Me.PrinterGroup)
         Me.MainSplit.Panel1.Controls.Add(Me.PrintButton)
+        Me.MainSplit.Panel1.Controls.Add(Me.PrinterGroup)
         Me.MainSplit.Panel1MinSize = 200
         '
         'MainSplit.Panel2

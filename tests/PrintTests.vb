@@ -35,6 +35,8 @@ Public Class PrintTests
                 Assert.Equal(paper.Height * 0.254, p.PrintPreviewPage.Height, 3)
                 Assert.False(p.Layers.Last().Visible)
                 Assert.False(f.PrintButton.Enabled)
+                Dim middle = f.PrintButton.Location + New Size(f.PrintButton.Width \ 2, f.PrintButton.Height \ 2)
+                Assert.Same(f.PrintButton, f.PrintButton.Parent.GetChildAtPoint(middle))
                 Assert.NotEqual("lblRotazione", f.LabelPreviewNote.Text)
                 f.Close()
             End Using
