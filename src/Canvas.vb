@@ -14,8 +14,6 @@ Public Class Canvas
         End Get
         Set(ByVal value As Color)
             ForeColor = value
-            ' The ForeColor setter does not touch the document, so the colour is pushed here.
-            If cad IsNot Nothing Then cad.ForeColor = ForeColor
         End Set
     End Property
 
@@ -86,6 +84,7 @@ Public Class Canvas
         End Get
         Set(ByVal value As Color)
             MyBase.ForeColor = value
+            If cad IsNot Nothing Then cad.ForeColor = ForeColor
         End Set
     End Property
 
@@ -393,6 +392,7 @@ Public Class Canvas
         cad.ChangeDefaultFont("Arial", 12, 0, False, False)
         cad.FontDefaultVectorial = False
         cad.SetBoxWindow(0, 0, 100, 100)
+        cad.ManageZoom.ADD(cad._viewRect)
 
         cad.License = _License
 
@@ -432,6 +432,7 @@ Public Class Canvas
     Private Sub HandleBackspace(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
         If e.KeyChar = ControlChars.Back Then
             ActiveDocument.RemoveSelectedObjects()
+            ActiveDocument.DrawAll()
         End If
     End Sub
 
@@ -747,7 +748,7 @@ Public Class Canvas
                     ' A default size of 0 makes the text pixel-fixed rather than sized in world
                     ' units.
                     text.IsPixelFixed = ActiveDocument.FontDefaultSizeF = 0
-                    text.Height = CSng(ActiveDocument.FontDefaultSizeF)
+                    text.Height = CSng(If(text.IsPixelFixed, ActiveDocument.FontDefault.Size, ActiveDocument.FontDefaultSizeF))
 
                     ActiveDocument.AddObject(text)
                 End If
@@ -1369,6 +1370,7 @@ Public Class Canvas
     End Sub
 
     Private Sub CanvasMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown
+        Focus()
         If AllowMouseFunct Then HandleMouseDown(sender, e)
     End Sub
 

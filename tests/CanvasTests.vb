@@ -39,15 +39,17 @@ Public Class CanvasTests
             Assert.True(Refused(Sub() h.Click(h.Pix(20, 0))))
             d.FontDefaultVectorial = True
             h.Canvas.ToolText()
-            Assert.True(Refused(Sub() h.Click(h.Pix(30, 80)),
-                                Function(f)
-                                    Dim it = TryCast(f, InsertText)
-                                    If it Is Nothing Then Return False
-                                    it.TextInput.Text = "Hi"
-                                    it.QuickAngle3Button.PerformClick()
-                                    it.OkButton.PerformClick()
-                                    Return True
-                                End Function))
+            Dim typed As GCadText = Nothing
+            Dim typeHi = Function(f As Form) As Boolean
+                             Dim it = TryCast(f, InsertText)
+                             If it Is Nothing Then Return False
+                             typed = it.TextObj
+                             it.TextInput.Text = "Hi"
+                             it.QuickAngle3Button.PerformClick()
+                             it.OkButton.PerformClick()
+                             Return True
+                         End Function
+            Assert.True(Refused(Sub() h.Click(h.Pix(30, 80)), typeHi))
 
             Dim o = d.getAllObjects()
             Dim l As GCadLine = o(0), c As GCadCircle = o(1), p As GCadPoint = o(2), a As GCadArc = o(3), t As GCadText = o(4)
@@ -56,6 +58,11 @@ Public Class CanvasTests
             Assert.Equal({70.0, 70}, Host.Round(p.x, p.y))
             Assert.Equal({10.0, 0, 10, 0, 180}, Host.Round(a.Center.x, a.Center.y, a.Radius, a.StartAngle, a.SweepAngle))
             Assert.Equal({"Hi", "90"}, {t.Text, CStr(t.Angle)})
+
+            ' A TrueType text stops at AddObject; at the default size 0 it is pixel-fixed at the font's size.
+            d.FontDefaultVectorial = False
+            Assert.IsType(Of MissingMemberException)(Host.AnswerDialogs(Sub() h.Click(h.Pix(30, 80)), typeHi))
+            Assert.Equal(d.FontDefault.Size, typed.Height)
         End Using
     End Sub
 
@@ -162,10 +169,21 @@ Public Class CanvasTests
             h.Canvas.ToolDelete()
             Assert.True(Refused(Sub() h.Click(h.Pix(30, 45))))
             Assert.Same(b, d.Entities.Single())
-            b.ShowGrips = True
+
+            ' The licence prompt of a click-select takes the keyboard focus; a press on the Canvas
+            ' (here on a grip, which does not redraw) gives it back, and Backspace removes and redraws.
+            h.Form.Show()
+            h.Canvas.ToolSelect()
+            Assert.True(Refused(Sub() h.Click(h.Pix(65, 60))))
+            Dim grip = h.Pix(70, 60)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(h.Canvas, {New MouseEventArgs(MouseButtons.Left, 1, grip.X, grip.Y, 0)})
+            Assert.True(h.Canvas.Focused)
+            b.Draw()
             GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                 Invoke(h.Canvas, {New KeyPressEventArgs(ControlChars.Back)})
             Assert.Equal(0, d.ObjectsCount())
+            Assert.Empty(h.Pixels(Function(c) c.R < 128))
         End Using
     End Sub
 
@@ -179,9 +197,14 @@ Public Class CanvasTests
                            Return New RectangleF(CSng(x1), CSng(y1), CSng(x2 - x1), CSng(y2 - y1))
                        End Function
             Dim start = view()
+            c.ZoomLast()
+            Assert.Equal(start, view())
             c.ZoomIn()
             Dim zoomedIn = view()
             Assert.True(zoomedIn.Width < start.Width)
+            c.ZoomLast()
+            Assert.Equal(start, view())
+            c.ZoomNext()
             c.ZoomOut()
             Assert.True(view().Width > zoomedIn.Width)
             c.ZoomLast()
@@ -264,7 +287,8 @@ Public Class CanvasTests
             Next
             Assert.Equal(0, h.Doc.ObjectsCount())
 
-            c.DrawColor = Color.Red
+            c.ForeColor = Color.Red
+            Assert.Equal(Color.Red, h.Doc.ForeColor)
             h.Click(h.Pix(10, 10))
             Refused(Sub() h.Click(h.Pix(20, 20)))
             Assert.Equal(Color.Red, DirectCast(h.Doc.getAllObjects()(0), GCadLine).Colore)
