@@ -57,9 +57,14 @@ Public Class MainForm
     <STAThread>
     Public Shared Sub Main()
         Application.EnableVisualStyles()
-        ' A refused step (the licence check) ends in an exception: show it and go on.
-        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message)
-        Application.Run(New MainForm())
+        ' A refused step (the licence check) ends in an exception: show it and go on. Under Mono
+        ' the closed boxes leave no control focused, so the Canvas takes the keys back.
+        Dim main As New MainForm()
+        AddHandler Application.ThreadException, Sub(s, e)
+                                                    MessageBox.Show(e.Exception.Message)
+                                                    main.Canvas1.Focus()
+                                                End Sub
+        Application.Run(main)
     End Sub
 
 End Class
