@@ -585,6 +585,8 @@ Public Class Canvas
                     ActiveDocument.ShapeOpen = False
                 End If
 
+                ' The second click ends a measure, so the next click starts a new one.
+                If Me.Tool = DirectCAD.EnumTool.EAngleDistance Then ActiveDocument.ShapeOpen = False
                 ' Only ERectangle continues past this point.
                 If Me.Tool <> DirectCAD.EnumTool.ERectangle Then Exit Sub
 

@@ -105,6 +105,11 @@ Public Class CanvasTests
             h.Click(h.Pix(10, 10))
             h.Move(h.Pix(10, 40), MouseButtons.Left)
             Assert.Equal("Angle: 90.000 Distance: 30.000", h.Canvas.AngleDistance)
+            ' The second click ends the measure; the next one starts another.
+            h.Click(h.Pix(10, 40))
+            h.Click(h.Pix(20, 20))
+            h.Move(h.Pix(50, 20), MouseButtons.Left)
+            Assert.Equal("Angle: 0.000 Distance: 30.000", h.Canvas.AngleDistance)
         End Using
     End Sub
 
