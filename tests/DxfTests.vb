@@ -75,6 +75,21 @@ Public Class DxfTests
         Assert.Equal({2, 0}, {open.Vert.Length, CInt(open.TextHeight)})
         Assert.Equal({3, 1}, {lw.Vert.Length, CInt(lw.TextHeight)})
         Assert.Equal(2.0, lw.Vert(2).Y)
+
+        Dim name As String = Nothing, col As Long, visible As Boolean = True
+        dxf.GetLayerProperties(2, name, col, visible)
+        Assert.Equal({"TERRENO", "False"}, {name, CStr(visible)})
+        Dim kind As Integer, layer As String = Nothing, nv As Long, c As Long, s As String = Nothing, height As Double, angle As Single, flag As Long
+        dxf.GetRecord(4, kind, layer, nv, c, s, height, angle, flag)
+        Assert.Equal({"4", "0", "Hello", "3", "45"}, {CStr(kind), layer, s, CStr(height), CStr(angle)})
+    End Sub
+
+    <Fact>
+    Public Sub SwapExchangesTheEndsOfADimension()
+        ' The dimension export swaps its ends when the second is the smaller.
+        Dim x1 As Single = 10, x2 As Single = 2
+        Call New ClassDXF2().Swap(x2, x1)
+        Assert.Equal({2.0F, 10.0F}, {x1, x2})
     End Sub
 
     <Fact>
