@@ -23,7 +23,8 @@ Module CoordHelper
     End Function
 
     Public Function Cm2Inc(a As Single) As Single
-        Return a * 0.254!
+        ' 2.54 cm give 1 inch.
+        Return a / 2.54!
     End Function
 
     Public Function Inc2Cm(a As Single) As Single
@@ -79,7 +80,9 @@ Module CoordHelper
         cx = cx / (6 * area)
         cy = cy / (6 * area)
 
-        If cx < 0 Then
+        ' The area above is unsigned: where the signed area is positive the sums have the other
+        ' sign, so both are turned back.
+        If GPolygonSignedArea(pp) > 0 Then
             cx = -cx
             cy = -cy
         End If
@@ -243,7 +246,7 @@ Module CoordHelper
             If FormsEar(pts, ear_point_index, p1_index, p2_index) Then Exit Sub
         Next ear_point_index
 
-        Stop
+        Throw New InvalidOperationException("No ear found: the polygon has collinear or duplicate vertices or crosses itself.")
     End Sub
     ' An ear: the corner at b is convex in the orientation GTriangulate gives (negative signed
     ' area, so a negative cross product) and no other vertex lies inside the triangle a-b-c.

@@ -133,4 +133,15 @@ Public Class DocumentTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PolygonHelpersFindTheCentroidOnEitherTurnAndReportAPolygonWithoutEars()
+        Assert.Equal(1.0F, CoordHelper.Cm2Inc(2.54F), 5)
+        Dim square = {New PointF(-3, 0), New PointF(-1, 0), New PointF(-1, 2), New PointF(-3, 2)}
+        For Each ring In {square, square.Reverse().ToArray()}
+            Assert.Equal(New PointF(-2, 1), CoordHelper.CalcGPolygonCentroid(ring))
+        Next
+        Dim line = {New PointF(0, 0), New PointF(1, 0), New PointF(2, 0), New PointF(3, 0)}
+        Assert.Throws(Of InvalidOperationException)(Sub() CoordHelper.GTriangulate(line))
+    End Sub
+
 End Class
