@@ -720,9 +720,10 @@ Partial Public Class GCadPrint
 
             If name = Me.ZoomComboBox.Name Then
                 ' Choosing the custom item leaves ZoomFactor unchanged until a valid value is
-                ' typed in ZoomTextBox.
+                ' typed in ZoomTextBox, which shows the current factor when it is empty.
                 If Me.ZoomComboBox.SelectedIndex = Me.ZoomComboBox.Items.Count - 1 Then
                     Me.ZoomTextBox.Enabled = True
+                    If Me.ZoomTextBox.Text = "" Then Me.ZoomTextBox.Text = Me.setting.ZoomFactor.ToString()
                 Else
                     Me.setting.ZoomFactor = CSng(Me.ZoomComboBox.SelectedItem)
 
@@ -763,9 +764,9 @@ Partial Public Class GCadPrint
             ' parse leaves value at 0 and is rejected below.
             Single.TryParse(box.Text.Replace(ResourceStrings.GetString(2353), ResourceStrings.GetString(2357)), NumberStyles.Any, CultureInfo.InvariantCulture, value)
 
-            If value <= 0 Then
+            If value <= 0 OrElse (box Is Me.CopiesTextBox AndAlso value > Short.MaxValue) Then
                 ' The cleared, disabled zoom box (1377) is not marked, while any other box with a
-                ' value of 0 or less is.
+                ' value of 0 or less, or copies past 32767, is.
                 If box IsNot Me.ZoomTextBox OrElse Me.ZoomComboBox.SelectedIndex = Me.ZoomComboBox.Items.Count - 1 Then
                     box.BackColor = Me.select_color
                     Return
@@ -783,8 +784,8 @@ Partial Public Class GCadPrint
             If box Is Me.ScaleTextBox Then
                 Me.setting.ScaleRatio = value
             ElseIf box Is Me.CopiesTextBox Then
-                ' CShort rounds to the nearest whole number, ties to even (2.5 gives 2), and
-                ' throws OverflowException above 32767.
+                ' CShort rounds to the nearest whole number, ties to even (2.5 gives 2); counts
+                ' above 32767 are marked above.
                 Me.setting.Copies = CShort(value)
             ElseIf box Is Me.ConversionTextBox Then
                 Me.setting.ConversionK = value

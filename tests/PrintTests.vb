@@ -157,6 +157,9 @@ Public Class PrintTests
                 f.ConversionTextBox.Text = "4"
                 f.ZoomComboBox.SelectedItem = 150
                 Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
+                ' The custom zoom item keeps the zoom until another is typed.
+                f.ZoomComboBox.SelectedIndex = f.ZoomComboBox.Items.Count - 1
+                Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
                 f.ScaleTextBox.Text = "-2"
                 Assert.Equal(Color.Tomato, f.ScaleTextBox.BackColor)
                 Assert.Equal(4 / 200 * 1.5, p.PrinterScaleUser, 5)
