@@ -160,6 +160,10 @@ Public Class ObjectsInfo
         Dim idx_dim As Integer = 0
         Dim List As Collection = Nothing
 
+        ' A polygon takes two rows a vertex: past about 115 vertices the slots grow, so that the
+        ' command row stays last.
+        If obj.Type = ClassEnum.EnumObjectType.EPolygon Then propertyCount = Math.Max(250, 2 * obj.Vertex.Length + 30)
+        ReDim panels(propertyCount), labels(propertyCount), buttons(propertyCount), textBoxes(propertyCount), combos(propertyCount), checkBoxes(propertyCount)
         ' Initializes panels, labels, buttons, textboxes, comboboxes, and checkboxes for properties
         For i = 0 To propertyCount
             ' Every selection builds a fresh set of hidden controls for all slots. Only the
@@ -318,9 +322,10 @@ Public Class ObjectsInfo
         ' Adds buttons for modifying the properties of the object
         Dim idx_obj As Integer = propertyCount - 1
 
-        ' The command row is built at propertyCount - 1 (249), well past any type-specific row, so
-        ' it always comes last in the flow. SetButton returns 249; the "+ 1" puts PROVA in button
-        ' slot 250, the last array element, while keeping it on panel 249.
+        ' The command row is built at propertyCount - 1 (249 unless a polygon grew the slots), well
+        ' past any type-specific row, so it always comes last in the flow. SetButton returns 249;
+        ' the "+ 1" puts PROVA in button slot 250, the last array element, while keeping it on
+        ' panel 249.
         piano = SetButton(idx_obj, idx_obj, "Modifica", 50) + 1
         piano = SetButton(idx_obj, piano, "PROVA", 250) + 1
 
@@ -785,6 +790,10 @@ Public Class ObjectsInfo
     ''' <param name="sender">The sender object.</param>
     ''' <param name="e">The event arguments.</param>
     Private Sub NavigationTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles NavigationTree.AfterSelect
+        ' The rows of the previous selection are disposed, so their window handles are freed.
+        For Each row As Control In PropertiesFlow.Controls.Cast(Of Control)().ToArray()
+            row.Dispose()
+        Next
         ' Check if the selected node has a non-empty tag
         If Not String.IsNullOrWhiteSpace(e.Node.Tag) Then
             ' Only object nodes get a Tag, the integer position in Objects set when the tree was

@@ -16,12 +16,16 @@ Public Class ObjectsInfoTests
             d.AddDim(10, 10, 50, 10, EnumQuoteType.ELinear, 5, 7, Color.Red)
             d.AddCircle(50, 50, 10, Color.Red, Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Horizontal)
             d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red, Color.Yellow)
+            Dim many = Enumerable.Range(0, 150).Select(Function(i) CDbl(i)).ToArray()
+            d.AddPolyGon(many, many.Select(Function(x) x * x).ToArray(), Color.Red, Color.Yellow)
+            Dim rows As New List(Of Control)
             Dim seen As New Dictionary(Of String, String)
             Assert.Null(Host.AnswerDialogs(Sub() d.ShowObjectsProperties(h.Form),
                                            Function(f)
                                                Dim info = CType(f, ObjectsInfo)
                                                For Each kind As TreeNode In info.NavigationTree.Nodes
                                                    For Each node As TreeNode In kind.Nodes
+                                                       rows.AddRange(info.PropertiesFlow.Controls.Cast(Of Control))
                                                        info.NavigationTree.SelectedNode = node
                                                        seen(kind.Text) = Shown(info)
                                                    Next
@@ -33,6 +37,10 @@ Public Class ObjectsInfoTests
             Assert.Contains("|GradType: gradiant|", seen("Circle"))
             Assert.Contains("Hatch: Diagonal45.pat", seen("Circle"))
             Assert.Contains("|GradType: normal|", seen("Polygon"))
+            Assert.Contains("|Vertex 149|149|22201|", seen("Polygon"))
+            Assert.EndsWith("|Modifica|PROVA", seen("Polygon"))
+            ' The rows of each selection are disposed with the next one.
+            Assert.True(rows.Count > 0 AndAlso rows.All(Function(r) r.IsDisposed))
         End Using
     End Sub
 
