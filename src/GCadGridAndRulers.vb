@@ -227,6 +227,7 @@ Public Class GCadGridAndRulers
                 End If
             Next
         End Using
+        g.Dispose()
     End Sub
 
     Friend Sub HandleRulerMouseDown(ByVal sender As Canvas, e As MouseEventArgs)
@@ -249,11 +250,11 @@ Public Class GCadGridAndRulers
                     Dim risp As String = InputBox("Riferimento orizzontale", "Distanza dal bordo visibile", Math.Round(_Cad.yPixToPt(e.Y), 2))
                     If (String.IsNullOrWhiteSpace(risp)) Then Return
 
-                    ' Commas become dots so both decimal separators parse. Unparsable text leaves
-                    ' distanza at 0, and that value is then added.
+                    ' Commas become dots so both decimal separators parse. Unparsable text adds
+                    ' nothing.
                     Dim x As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
                     ' Duplicates are rejected by exact Single equality.
-                    If Not RiferimentiOrizzontali.Contains(distanza) Then RiferimentiOrizzontali.Add(distanza)
+                    If x AndAlso Not RiferimentiOrizzontali.Contains(distanza) Then RiferimentiOrizzontali.Add(distanza)
 
                 End If
             Else
@@ -269,7 +270,7 @@ Public Class GCadGridAndRulers
                     If (String.IsNullOrWhiteSpace(risp)) Then Return
 
                     Dim x As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
-                    If Not RiferimentiVerticali.Contains(distanza) Then RiferimentiVerticali.Add(distanza)
+                    If x AndAlso Not RiferimentiVerticali.Contains(distanza) Then RiferimentiVerticali.Add(distanza)
                 End If
             End If
             ' Any removal or addition redraws everything, so the new reference appears at once.
