@@ -102,9 +102,8 @@ Module AppUtilities
 
     Public Sub LogProcessMemory(caption As String)
         Dim proc As Process = Process.GetCurrentProcess()
-        ' Both sizes are divided by 1024 before formatting, and Convert.ToInt32 throws once the
-        ' quotient exceeds Int32.MaxValue.
-        Dim info As String = ResourceStrings.GetString(5046) & FormatBytes(Convert.ToInt32(proc.WorkingSet64 / 1024)) & ResourceStrings.GetString(4994) & FormatBytes(Convert.ToInt32(proc.PagedMemorySize64 / 1024))
+        ' Both sizes are in bytes, as FormatBytes takes them.
+        Dim info As String = ResourceStrings.GetString(5046) & FormatBytes(proc.WorkingSet64) & ResourceStrings.GetString(4994) & FormatBytes(proc.PagedMemorySize64)
         Logger.Debug(caption & ResourceStrings.GetString(5008) & info)
     End Sub
 

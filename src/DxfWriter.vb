@@ -601,6 +601,7 @@ Block20:
 
     Public Sub CloseFile()
         If hFile > 0 Then FileClose(hFile)
+        hFile = 0
         ' CurLine is reset so that the next reader starts counting from zero.
         CurLine = 0
     End Sub
@@ -700,6 +701,7 @@ Block20:
     End Sub
 
     Public Sub WritePolyLine_END()
+        If hFile = 0 Then Exit Sub
 
         PrintLine(hFile, StringTable.a(2511))
         PrintLine(hFile, StringTable.a(2509))
