@@ -400,6 +400,7 @@ Public Class HatchPattern
                     count = 0
                     ' loop through the line's values in reverse
                     Do While Math.Abs(offset) <= _lineLength AndAlso count < _maxRepeat
+                        count += 1
                         ' Walking the dashes in reverse continues the same period backward. Dashes
                         ' 3 and -2 draw from 0 to 3 and 5 to 8 forward, and from -2 to -5 in
                         ' reverse.
