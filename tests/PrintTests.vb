@@ -119,6 +119,20 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub EachStartPrintPrintsItsOwnQueueOnce()
+        Dim preview As New Printing.PreviewPrintController()
+        Using h As New Host(), doc As New Printing.PrintDocument With {.PrintController = preview}
+            doc.PrinterSettings.PrinterName = "PDF"
+            h.Doc.PrintDocument = doc
+            Dim pages As New List(Of List(Of GCadObjBase)) From {New List(Of GCadObjBase)}
+            For job = 1 To 2
+                h.Doc.StartPrint(pages, New Queue(Of Short)({0S}))
+                Assert.Single(preview.GetPreviewPageInfo())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DrawPrePrintDrawsTheDialogsStringsAndLinesOnThePrintPage()
         Using h As New Host(), page As New Bitmap(400, 400), g = Graphics.FromImage(page)
             Dim dlg As New cDialog()

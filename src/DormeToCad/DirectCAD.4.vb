@@ -360,6 +360,7 @@ Namespace DormeToCad
             AddHandler PrintDocument.PrintPage, AddressOf Me.OnPrintPage
 
             PrintDocument.Print()
+            RemoveHandler PrintDocument.PrintPage, AddressOf Me.OnPrintPage
 
             ' This runs after Print returns, so every page event for this job sees _isPrinting as
             ' set.
@@ -399,6 +400,7 @@ Namespace DormeToCad
             _objectStack = pageObjects
             _keyQueue = pageOrder
             PrintDocument.Print()
+            RemoveHandler PrintDocument.PrintPage, AddressOf Me.OnPrintQueuedPage
         End Sub
         Private Sub OnPrintQueuedPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
             ' An empty queue makes Dequeue throw. An index outside pageObjects throws as well.
