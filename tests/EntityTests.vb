@@ -200,6 +200,9 @@ Public Class EntityTests
             Dim all = d.getAllObjects()
             Assert.Equal(d.Entities.Select(Function(o) o.Type), all.Select(Function(o) o.Type))
             Assert.DoesNotContain(l, all)
+            ' h2's document is the newest; a polygon added to this one still draws here.
+            d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red, "").Draw()
+            Assert.True(h.RedPixels() > 0)
             ' Clone copies layers, points and lines.
             Dim c = d.Clone(h2.Canvas)
             Assert.Equal(d.Layers.Select(Function(x) x.LayerName), c.Layers.Select(Function(x) x.LayerName))

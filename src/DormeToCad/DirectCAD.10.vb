@@ -239,7 +239,7 @@ Partial Public Class DirectCAD
 
         g.LayerName = CurrentLayer.LayerName
         AddHandler g.Invalidated, AddressOf OnObjectInvalidated
-        g.CAD = AppUtilities.CadInstance
+        g.CAD = Me
         _objects.Add(g)
         Return g
     End Function
