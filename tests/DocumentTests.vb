@@ -111,6 +111,8 @@ Public Class DocumentTests
             Dim hit = d.MouseOnGrip(p1.X + 1, p1.Y)
             Assert.True(hit.Valid AndAlso hit.VertIdx = 1 AndAlso hit.ObjIdx = 0)
             Assert.False(d.MouseOnGrip(p1.X + 8, p1.Y).Valid)
+            Dim c = d.XYRealToPixCoord(40.0F, 10.0F)
+            Assert.Equal({CDbl(d.xToPix(40)), d.yToPix(10)}, {c.X, c.Y})
 
             Dim pw1 As PointF, pw2 As New PointF(h.Pix(30, 12).X, h.Pix(30, 12).Y)
             h.Canvas.VerifyRightLines(True, l.P0, pw1, pw2)

@@ -137,8 +137,8 @@ Namespace DormeToCad
 
             Dim c As New Coord
 
-            c.X = xPixToPt(xPix)
-            c.Y = yPixToPt(yPix)
+            c.X = xToPix(xPix)
+            c.Y = yToPix(yPix)
             Return c
 
         End Function
