@@ -169,6 +169,18 @@ Public Class EntityTests
     End Sub
 
     <Fact>
+    Public Sub AHatchPatternAskedAgainWithTheDefaultColoursFillsAlike()
+        Dim content = File.ReadAllText(Path.Combine("Hatch", "Diagonal45.pat"))
+        Dim fill = Function() As Integer
+                       Using b As New Bitmap(4, 4), g = Graphics.FromImage(b), brush = HatchPattern.PatternFromHatchContent(content)
+                           g.FillRectangle(brush, 0, 0, 4, 4)
+                           Return b.GetPixel(1, 1).ToArgb()
+                       End Using
+                   End Function
+        Assert.Equal(fill(), fill())
+    End Sub
+
+    <Fact>
     Public Sub LayersTakeNewObjectsHideThemAndPassOnTheirColour()
         Using h As New Host()
             Dim d = h.Doc

@@ -490,10 +490,10 @@ Public Class HatchPattern
         '''</summary>
         Public Sub Update(ByVal angle As Single, ByVal lineColor As Color, ByVal backColor As Color, ByVal factor As Single)
 
-            ' set the new line color
-            _lineColor = lineColor
-            ' set the new back color
-            _backColor = backColor
+            ' set the new line color; the empty colour gets black, as in the constructor
+            _lineColor = If(lineColor = Nothing, Color.Black, lineColor)
+            ' set the new back color; the empty colour gets white
+            _backColor = If(backColor = Nothing, Color.White, backColor)
             ' set the new angle
             _angle = angle
 
