@@ -158,10 +158,10 @@ Public Class HatchPattern
                 ReDim pp(values.Length - 1)
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
-                    ' Field 0 is read with the current culture and the rest with the fixed
-                    ' culture. A value that does not parse throws out of the constructor.
+                    ' Every field, the angle too, is read with the fixed culture. A value that
+                    ' does not parse throws out of the constructor.
                     If i = 0 Then
-                        pp(i) = Convert.ToSingle(values(i))
+                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     Else
                         pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     End If
@@ -200,7 +200,7 @@ Public Class HatchPattern
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
                     If i = 0 Then
-                        pp(i) = Convert.ToSingle(values(i))
+                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     Else
                         pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     End If
