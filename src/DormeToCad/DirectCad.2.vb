@@ -187,6 +187,7 @@ Namespace DormeToCad
             End If
 
             dimen = gr.MeasureString([text], FDefault).Height
+            FDefault.Dispose()
 
             ' PrintGr belongs to the caller and is left open. Only the Graphics created on the
             ' bitmap is disposed.
@@ -209,6 +210,7 @@ Namespace DormeToCad
             ' A fixed resource string is measured, so the height depends only on the size and
             ' font, not on any caller's text.
             dimen = gr.MeasureString(ResourceStrings.JmLanguageCaption(4154), FDefault).Height
+            FDefault.Dispose()
 
             If Not Me.PrintPreview Then gr.Dispose()
 
@@ -233,6 +235,7 @@ Namespace DormeToCad
             End If
 
             dimen = gr.MeasureString([text], FDefault).Width
+            FDefault.Dispose()
 
             If Not Me.PrintPreview Then gr.Dispose()
 
@@ -336,6 +339,8 @@ Namespace DormeToCad
                 g.DrawPolygon(p, pp)
 
                 fill.Dispose()
+                p.Dispose()
+                If Not Me.PrintPreview Then g.Dispose()
 
             End If
 
