@@ -284,6 +284,8 @@ Partial Public Class DirectCAD
                 .DashStyle = DashStyle.Dash
             }
         gr.DrawLine(p, x1, y1, x2, y2)
+        gr.Dispose()
+        p.Dispose()
         OnObjectInvalidated(Me, EventArgs.Empty)
         BMP = CType(B.Clone(), Bitmap)
         B.Dispose()
