@@ -6,7 +6,7 @@ Namespace DormeToCad.Elements
         Implements ICloneable
 #Region "Member Variables"
 
-        Protected Friend _CountID As Integer = 0
+        Protected Friend Shared _CountID As Integer = 0
 
         Private _ID As Integer
         Private _LayerName As String
