@@ -5,14 +5,14 @@ Public Class _Logger
 
     Public FileName As String
     Public Sub New()
-        ' Only a present instance with debug off skips setup; with no instance the name is still
-        ' built, but Log writes nothing.
+        FileName = AppDomain.CurrentDomain.BaseDirectory & StringTable.a(5237) & DateTime.Now.ToString(StringTable.a(5686)) & StringTable.a(5643)
+        ' The name is always built, so debug switched on later still logs; only a present
+        ' instance with debug off skips the first entry, and with no instance Log writes nothing.
         If AppUtilities.CadInstance IsNot Nothing Then
             If AppUtilities.CadInstance.DebugOn = False Then
                 Exit Sub
             End If
         End If
-        FileName = AppDomain.CurrentDomain.BaseDirectory & StringTable.a(5237) & DateTime.Now.ToString(StringTable.a(5686)) & StringTable.a(5643)
 
         Info(StringTable.a(6094))
     End Sub
