@@ -524,8 +524,7 @@ Namespace DormeToCad
                     If Not _dxfMode Then
                         If Not IsDirty Then
                             If ShowRulers Then
-                                If GridAndRulers Is Nothing Then Exit Sub
-                                GridAndRulers.DrawGrid()
+                                If GridAndRulers IsNot Nothing Then GridAndRulers.DrawGrid()
                             End If
 
                             'Evento di Avvenuto Completamento Disegno
