@@ -169,6 +169,18 @@ Public Class EntityTests
     End Sub
 
     <Fact>
+    Public Sub AHatchPatternAskedAgainWithTheDefaultColoursFillsAlike()
+        Dim content = File.ReadAllText(Path.Combine("Hatch", "Diagonal45.pat"))
+        Dim fill = Function() As Integer
+                       Using b As New Bitmap(4, 4), g = Graphics.FromImage(b), brush = HatchPattern.PatternFromHatchContent(content)
+                           g.FillRectangle(brush, 0, 0, 4, 4)
+                           Return b.GetPixel(1, 1).ToArgb()
+                       End Using
+                   End Function
+        Assert.Equal(fill(), fill())
+    End Sub
+
+    <Fact>
     Public Sub LayersTakeNewObjectsHideThemAndPassOnTheirColour()
         Using h As New Host()
             Dim d = h.Doc
@@ -200,6 +212,9 @@ Public Class EntityTests
             Dim all = d.getAllObjects()
             Assert.Equal(d.Entities.Select(Function(o) o.Type), all.Select(Function(o) o.Type))
             Assert.DoesNotContain(l, all)
+            ' h2's document is the newest; a polygon added to this one still draws here.
+            d.AddPolyGon({10.0, 30.0, 20.0}, {60.0, 60.0, 80.0}, Color.Red, "").Draw()
+            Assert.True(h.RedPixels() > 0)
             ' Clone copies layers, points and lines.
             Dim c = d.Clone(h2.Canvas)
             Assert.Equal(d.Layers.Select(Function(x) x.LayerName), c.Layers.Select(Function(x) x.LayerName))

@@ -158,10 +158,10 @@ Public Class HatchPattern
                 ReDim pp(values.Length - 1)
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
-                    ' Field 0 is read with the current culture and the rest with the fixed
-                    ' culture. A value that does not parse throws out of the constructor.
+                    ' Every field, the angle too, is read with the fixed culture. A value that
+                    ' does not parse throws out of the constructor.
                     If i = 0 Then
-                        pp(i) = Convert.ToSingle(values(i))
+                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     Else
                         pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     End If
@@ -200,7 +200,7 @@ Public Class HatchPattern
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
                     If i = 0 Then
-                        pp(i) = Convert.ToSingle(values(i))
+                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     Else
                         pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     End If
@@ -400,6 +400,7 @@ Public Class HatchPattern
                     count = 0
                     ' loop through the line's values in reverse
                     Do While Math.Abs(offset) <= _lineLength AndAlso count < _maxRepeat
+                        count += 1
                         ' Walking the dashes in reverse continues the same period backward. Dashes
                         ' 3 and -2 draw from 0 to 3 and 5 to 8 forward, and from -2 to -5 in
                         ' reverse.
@@ -489,10 +490,10 @@ Public Class HatchPattern
         '''</summary>
         Public Sub Update(ByVal angle As Single, ByVal lineColor As Color, ByVal backColor As Color, ByVal factor As Single)
 
-            ' set the new line color
-            _lineColor = lineColor
-            ' set the new back color
-            _backColor = backColor
+            ' set the new line color; the empty colour gets black, as in the constructor
+            _lineColor = If(lineColor = Nothing, Color.Black, lineColor)
+            ' set the new back color; the empty colour gets white
+            _backColor = If(backColor = Nothing, Color.White, backColor)
             ' set the new angle
             _angle = angle
 
