@@ -145,6 +145,26 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub ADimensionPrintsAlikeOnEachPageAndTakesAThirdOfItsTextHeightForAZeroConstant()
+        Using h As New Host(), g = Graphics.FromImage(h.Doc.BMP)
+            Dim d = h.Doc, dm = d.AddDim(10, 50, 80, 50, EnumQuoteType.ELinear, 0, 8, Color.Red)
+            Dim w = dm.Width
+            d.PrinterScaleUser = 2
+            d.PrintGr = g
+            d.PrintPreview = True
+            dm.Draw()
+            dm.Draw()
+            Dim zero = h.Pixels(AddressOf Host.IsRed)
+            g.Clear(Color.White)
+            dm.Constants = dm.Height / 3
+            dm.Draw()
+            d.PrintPreview = False
+            Assert.Equal(w, dm.Width)
+            Assert.True(zero.SetEquals(h.Pixels(AddressOf Host.IsRed)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PreviewScaleIsMillimetresPerUnitOverTheScaleRatioTimesTheZoom()
         Using h As New Host()
             Using f As New GCadPrint(h.Doc, New GCadPrint.GCadPrintSettings("ENG", PrintValues.DrawMeasureUnits.METERS, 200, 50))

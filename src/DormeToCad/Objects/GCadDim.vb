@@ -42,8 +42,8 @@ Partial Public Class GCadDim
 
     ''' <summary>
     ''' Model-unit value that sets how far extension lines pass the dimension line and the size of
-    ''' the end symbols. Outside Animate, a zero value gives a 3-pixel overshoot and zero-size
-    ''' symbols.
+    ''' the end symbols. Draw and Animate take a third of Height for a zero value; in DXF export
+    ''' it gives a 3-pixel overshoot and zero-size symbols.
     ''' </summary>
     Public Property Constants As Single 'distanza delle linee dalla quota
 
@@ -278,6 +278,7 @@ segV:
 
         Dim Temp_Height As Single = Height
         Dim Temp_d As Single = Constants
+        Dim Temp_Width As Single = Width
 
         If CAD.PrintPreview = False Then
             ' Screen drawing gets its own Graphics over the bitmap, which is disposed at the end.
@@ -290,16 +291,19 @@ segV:
             Height = Height / eq.DpiX * CAD.PrinterScaleUser
         End If
 
+        ' The text keeps its own height: GCadText scales it for print. A zero Constants takes a
+        ' third of that height for this draw, as in Animate.
+        Height = Temp_Height
+
         If Constants = 0 Then
             Constants = Height / 3
         End If
 
-        Constants = Temp_d
-
-        Height = Temp_Height
-
         'disegna
         DisegnaQuota(Constants)
+
+        Constants = Temp_d
+        Width = Temp_Width
 
         If ShowGrips Then
             Dim i As Integer, verts As GCadPoint() = Vertex
