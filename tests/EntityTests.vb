@@ -206,6 +206,21 @@ Public Class EntityTests
             Assert.Equal({ClassEnum.EnumObjectType.ELine, ClassEnum.EnumObjectType.EPoint}, c.Entities.Select(Function(o) o.Type).ToArray())
             Assert.NotSame(l, c.Entities(0))
             Assert.Equal(90.0F, CType(c.Entities(0), GCadLine).P1.x)
+            ' Copies keep the layer colour and the dash pattern, and own their points.
+            l.DashPattern = {2.0F, 1.0F}
+            Dim a = d.AddArc3P(0, 0, 10, 10, 20, 0, Color.Red), dm = d.AddDim(0, 0, 10, 0, EnumQuoteType.ELinear, 1, 2, Color.Red), bz As New GCadBezier
+            d.Entities.Add(bz)
+            d.AddText("T", 0, 0, 2, 0, Color.Red)
+            For Each o In d.Entities
+                o.ColorByLayer = True
+            Next
+            Dim copies = d.getAllObjects()
+            Assert.True(copies.Where(Function(o) o.Type <> ClassEnum.EnumObjectType.ECircle).All(Function(o) o.ColorByLayer))
+            Assert.Equal(l.DashPattern, CType(copies(0), GCadLine).DashPattern)
+            For Each p In {CType(copies(3), GCadArc).Vertex(0), CType(copies(4), GCadDim).SpostaTesto, CType(copies(5), GCadBezier).StartControl}
+                p.x = 99
+            Next
+            Assert.Equal({0.0F, 0.0F, 0.0F}, {a.P1.x, dm.SpostaTesto.x, bz.StartControl.x})
         End Using
     End Sub
 

@@ -266,11 +266,11 @@ Public Class GCadArc
         a.SweepAngle = Me.SweepAngle
         a.LayerName = Me.LayerName
         a.ArcType = Me.ArcType
-        ' Unlike Center, P1 to P3 are shared with the original, not copied.
-        a.P1 = Me.P1
-        a.P2 = Me.P2
-        a.P3 = Me.P3
+        a.P1 = CType(Me.P1.Clone, GCadPoint)
+        a.P2 = CType(Me.P2.Clone, GCadPoint)
+        a.P3 = CType(Me.P3.Clone, GCadPoint)
         a.Visible = Me.Visible
+        a.ColorByLayer = Me.ColorByLayer
         Return a
     End Function
 

@@ -136,11 +136,12 @@ Namespace DormeToCad.Objects
 
         Public Overrides Function Clone() As Object
             Dim bezier As New GCadBezier
-            bezier.StartAnchor = StartAnchor
-            bezier.StartControl = StartControl
-            bezier.EndControl = EndControl
-            bezier.EndAnchor = EndAnchor
+            bezier.StartAnchor = CType(StartAnchor.Clone, GCadPoint)
+            bezier.StartControl = CType(StartControl.Clone, GCadPoint)
+            bezier.EndControl = CType(EndControl.Clone, GCadPoint)
+            bezier.EndAnchor = CType(EndAnchor.Clone, GCadPoint)
             bezier.Colore = Colore
+            bezier.ColorByLayer = ColorByLayer
             bezier.BorderWidth = BorderWidth
             bezier.DashStyle = DashStyle
             bezier.StartCap = StartCap
@@ -206,8 +207,7 @@ Namespace DormeToCad.Objects
                 Return _Colore
             End Get
             Set(value As Color)
-                ' Assigning any color turns off layer coloring, so Clone, which goes through this
-                ' setter, always yields a copy with its own color.
+                ' Assigning any color turns off layer coloring; Clone copies ColorByLayer after it.
                 _Colore = value
                 ColorByLayer = False
             End Set

@@ -1438,7 +1438,8 @@ segV:
                 .SymbolType = SymbolType,
                 .DimSymbolPos = DimSymbolPos,
                 .Delta = Delta,
-                .SpostaTesto = SpostaTesto,
+                .SpostaTesto = DirectCast(SpostaTesto.Clone(), GCadPoint),
+                .ColorByLayer = ColorByLayer,
                 .HideDistanceLines = HideDistanceLines
             }
         copy.Decimals = Me.Decimals

@@ -262,9 +262,12 @@ Namespace DormeToCad.Objects
 
             CType(Clone, GCadLine).ColorByLayer = ColorByLayer
 
-            CType(Clone, GCadLine).Colore = Colore
+            ' The field, not the Colore setter, so the ColorByLayer copied above stays.
+            CType(Clone, GCadLine)._Colore = Colore
 
             CType(Clone, GCadLine).DashStyle = DashStyle
+
+            CType(Clone, GCadLine).DashPattern = If(DashPattern Is Nothing, Nothing, CType(DashPattern.Clone, Single()))
 
             CType(Clone, GCadLine).EndCap = EndCap
 

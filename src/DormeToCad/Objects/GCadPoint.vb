@@ -333,7 +333,8 @@ Public Class GCadPoint
             .LayerName = LayerName,
             .Name = Name,
             .Tag = Tag,
-            .Visible = Visible
+            .Visible = Visible,
+            .ColorByLayer = ColorByLayer
             }
     End Function
 

@@ -568,6 +568,7 @@ Namespace DormeToCad.Objects
             o.LayerName = Me.LayerName
             o.Visible = Me.Visible
             o.Label = Me.Label
+            o.ColorByLayer = Me.ColorByLayer
             Return o
         End Function
 
