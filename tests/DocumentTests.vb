@@ -98,6 +98,10 @@ Public Class DocumentTests
             Dim a = h.Doc.AddArc3P(67.3205, 40, 70, 50, 67.3205, 60, Color.Black)
             Assert.Equal({True, True, False}, {a.IsInside(70, 50), a.IsInside(68.794, 56.84), a.IsInside(30, 50)})
             Assert.Equal(1, h.Doc.ObjectsSelectByRect(New RectangleF(60, 35, 20, 30)))
+            ' One from 135 back to 45 (a negative sweep) is hit at 90, and its box holds that bulge.
+            Dim b = h.Doc.AddArc(50, 50, 20, 135, 45, Color.Black), rb = b.Rectangle()
+            Assert.Equal({True, False}, {b.IsInside(50, 70), b.IsInside(70, 50)})
+            Assert.Equal({35.858, 64.142, 28.284, 5.858}, Host.Round(rb.X, rb.Y, rb.Width, rb.Height))
         End Using
     End Sub
 

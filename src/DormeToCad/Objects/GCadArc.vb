@@ -49,8 +49,9 @@ Public Class GCadArc
     End Sub
 
     ''' <summary>
-    ''' Bounds span only the start and end points. For example, center 0,0, radius 10, start 0 and
-    ''' sweep 90 give the ends 10,0 and 0,10, so the rectangle is 0,0,10,10.
+    ''' Bounds span the start and end points and each axis direction the sweep passes. For example,
+    ''' center 0,0, radius 10, start 0 and sweep 180 give the ends 10,0 and -10,0 and the top 0,10,
+    ''' so the rectangle is -10,0,20,10.
     ''' </summary>
     Public Overrides Function Rectangle() As RectangleF
 
@@ -72,11 +73,30 @@ Public Class GCadArc
             y1 = y2
             y2 = swap
         End If
+        For q As Integer = 0 To 270 Step 90
+            If InSweep(q) Then
+                Select Case q
+                    Case 0 : x2 = Me.Center.x + Me.Radius
+                    Case 90 : y2 = Me.Center.y + Me.Radius
+                    Case 180 : x1 = Me.Center.x - Me.Radius
+                    Case Else : y1 = Me.Center.y - Me.Radius
+                End Select
+            End If
+        Next
         Rectangle = New RectangleF(x1, y1, x2 - x1, y2 - y1)
     End Function
 
     Private Function DegToRad(deg As Single) As Single
         DegToRad = deg * Math.PI / 180
+    End Function
+
+    ''' <summary>
+    ''' Whether the direction a, in degrees, lies on the arc. A negative sweep runs clockwise from
+    ''' the start, as Draw shows it.
+    ''' </summary>
+    Private Function InSweep(a As Double) As Boolean
+        If Me.SweepAngle < 0 Then Return ((Me.StartAngle - a) Mod 360 + 360) Mod 360 <= -Me.SweepAngle
+        Return ((a - Me.StartAngle) Mod 360 + 360) Mod 360 <= Me.SweepAngle
     End Function
 
     Public Overrides Sub Draw()
@@ -193,7 +213,7 @@ Public Class GCadArc
             a += 360
         End If
         ' Measured from the start, so an arc from 330 sweeping 60 takes 20 as 50.
-        If ((a - Me.StartAngle) Mod 360 + 360) Mod 360 <= Me.SweepAngle Then
+        If InSweep(a) Then
             ' Only points near the curve count, within half the pixel tolerance of the on-screen
             ' radius. The inside of the arc is not a hit.
             If Math.Abs(Math.Sqrt((xx - Me.Center.xPix) ^ 2 + (yy - Me.Center.yPix) ^ 2) - (BaseXToPix(Radius) - BaseXToPix(0))) < CAD.TollerancePixel / 2 Then
