@@ -242,6 +242,7 @@ Public Class GCadPoint
         gr.DrawRectangle(matita, New Drawing.Rectangle(CInt(bx - Width * 0.5), CInt(by - Width * 0.5), CInt(Width), CInt(Width)))
         matita.Dispose()
         brush.Dispose()
+        If CAD.PrintPreview = False Then gr.Dispose()
     End Sub
 
     ''' <summary>
@@ -262,6 +263,7 @@ Public Class GCadPoint
         ' Width is used as a pixel radius here whatever IsWidthPixel says.
         gr.FillEllipse(brush, bx - _Width, by - _Width, 2 * _Width, 2 * _Width)
         brush.Dispose()
+        If CAD.PrintPreview = False Then gr.Dispose()
     End Sub
 
     Public Overrides Function OnGrip(x As Double, y As Double) As GripResult

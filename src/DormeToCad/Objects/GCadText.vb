@@ -227,6 +227,7 @@ Namespace DormeToCad.Objects
                 Return New RectangleF With {.X = Me.InsertPoint.x, .Y = Me.InsertPoint.y, .Width = 0, .Height = 0}
             End If
             sizePix = g.MeasureString(Me.Text, fnt)
+            fnt.Dispose()
 
             ' verifica se è necessario (ed effettua se serve)
             ' la rotazione del rettangolo e ne restituisce le coordinate
