@@ -155,6 +155,18 @@ Public Class DxfTests
     End Sub
 
     <Fact>
+    Public Sub AnArcDrawnBackFromItsStartIsExportedOverTheAnglesItCovers()
+        Using h As New Host()
+            Dim path As String = IO.Path.GetTempFileName(), w As New DxfWriter()
+            w.OpenForOutput(path)
+            h.Doc.AddArc(0, 0, 5, 90, 0, Color.Red).ToDXT(w)
+            w.CloseFile()
+            Dim lines = File.ReadAllLines(path)
+            Assert.Equal({"0", "90"}, {lines(lines.Length - 3), lines(lines.Length - 1)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DxfImporterOKHandsItsValuesToGetDXFFilterData()
         Using dlg As New DxfImporter()
             dlg.List1.Items.AddRange({"0", "TERRENO", "QUOTE"})

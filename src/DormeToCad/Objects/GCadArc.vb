@@ -231,11 +231,13 @@ Public Class GCadArc
         Else : c = ClassDXF2.RGBToAcad(Me.BorderColor)
         End If
 
-        ' The branches differ only in the sign of the center y. The end angle is start plus sweep.
+        ' The branches differ only in the sign of the center y. DXF arcs run counter-clockwise, so
+        ' a negative sweep, drawn back from the start, is written from start plus sweep to start.
+        Dim a0 As Single = Math.Min(Me.StartAngle, Me.StartAngle + Me.SweepAngle)
         If Not AppUtilities.IsActive Then
-            DXFTarget.WriteArc(Me.Center.x, Me.Center.y, 0, Me.Radius, Me.StartAngle, Me.StartAngle + Me.SweepAngle, Me.LayerName, c)
+            DXFTarget.WriteArc(Me.Center.x, Me.Center.y, 0, Me.Radius, a0, a0 + Math.Abs(Me.SweepAngle), Me.LayerName, c)
         Else
-            DXFTarget.WriteArc(Me.Center.x, -Me.Center.y, 0, Me.Radius, Me.StartAngle, Me.StartAngle + Me.SweepAngle, Me.LayerName, c)
+            DXFTarget.WriteArc(Me.Center.x, -Me.Center.y, 0, Me.Radius, a0, a0 + Math.Abs(Me.SweepAngle), Me.LayerName, c)
         End If
 
     End Sub
