@@ -1085,6 +1085,7 @@ segV:
         Else
             ptSize = New SizeF(0, 0)
         End If
+        MyFont.Dispose()
 
         Dim length As Double = ptSize.Width
 

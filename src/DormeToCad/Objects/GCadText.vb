@@ -173,6 +173,7 @@ Namespace DormeToCad.Objects
         ''' </summary>
         Private Sub DrawText(ByVal grf As System.Drawing.Graphics)
             Dim fnt As Font = GetFontToShow(grf)
+            If fnt IsNot Nothing AndAlso String.IsNullOrEmpty(Me.Text) Then fnt.Dispose()
             If fnt Is Nothing OrElse String.IsNullOrEmpty(Me.Text) Then Exit Sub
             Dim x As Single = Me.InsertPoint.xPix
             Dim y As Single = Me.InsertPoint.yPix
