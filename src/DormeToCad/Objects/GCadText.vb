@@ -173,6 +173,7 @@ Namespace DormeToCad.Objects
         ''' </summary>
         Private Sub DrawText(ByVal grf As System.Drawing.Graphics)
             Dim fnt As Font = GetFontToShow(grf)
+            If fnt IsNot Nothing AndAlso String.IsNullOrEmpty(Me.Text) Then fnt.Dispose()
             If fnt Is Nothing OrElse String.IsNullOrEmpty(Me.Text) Then Exit Sub
             Dim x As Single = Me.InsertPoint.xPix
             Dim y As Single = Me.InsertPoint.yPix
@@ -227,6 +228,7 @@ Namespace DormeToCad.Objects
                 Return New RectangleF With {.X = Me.InsertPoint.x, .Y = Me.InsertPoint.y, .Width = 0, .Height = 0}
             End If
             sizePix = g.MeasureString(Me.Text, fnt)
+            fnt.Dispose()
 
             ' verifica se è necessario (ed effettua se serve)
             ' la rotazione del rettangolo e ne restituisce le coordinate
@@ -568,6 +570,7 @@ Namespace DormeToCad.Objects
             o.LayerName = Me.LayerName
             o.Visible = Me.Visible
             o.Label = Me.Label
+            o.ColorByLayer = Me.ColorByLayer
             Return o
         End Function
 
