@@ -230,9 +230,9 @@ Public Class EntityTests
                 o.ColorByLayer = True
             Next
             Dim copies = d.getAllObjects()
-            Assert.True(copies.Where(Function(o) o.Type <> ClassEnum.EnumObjectType.ECircle).All(Function(o) o.ColorByLayer))
+            Assert.True(copies.Where(Function(o) o.Type <> ClassEnum.EnumObjectType.ECircle AndAlso o.Type <> ClassEnum.EnumObjectType.EPolygon).All(Function(o) o.ColorByLayer))
             Assert.Equal(l.DashPattern, CType(copies(0), GCadLine).DashPattern)
-            For Each p In {CType(copies(3), GCadArc).Vertex(0), CType(copies(4), GCadDim).SpostaTesto, CType(copies(5), GCadBezier).StartControl}
+            For Each p In {CType(copies(4), GCadArc).Vertex(0), CType(copies(5), GCadDim).SpostaTesto, CType(copies(6), GCadBezier).StartControl}
                 p.x = 99
             Next
             Assert.Equal({0.0F, 0.0F, 0.0F}, {a.P1.x, dm.SpostaTesto.x, bz.StartControl.x})
