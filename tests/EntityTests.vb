@@ -128,6 +128,10 @@ Public Class EntityTests
             d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
             r.Draw()
             Assert.InRange(h.RedPixels(), whole \ 2, whole * 9 \ 10)
+            ' A region with an operation can be saved.
+            Dim s As New GCadRegion(New GCadPoligon({10.0, 50.0, 50.0}, {10.0, 10.0, 50.0}))
+            s.exclude(New GCadPoligon({20.0, 40.0, 40.0}, {20.0, 20.0, 40.0}))
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(New MemoryStream(), s)
         End Using
     End Sub
 

@@ -18,7 +18,7 @@ Namespace DormeToCad.Objects
 
         Public fillColor As Color = Color.Black
 
-        Private Class RegionOperation
+        <Serializable> Private Class RegionOperation
 
             Public Enum OperationKind
                 Exclude
