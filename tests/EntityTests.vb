@@ -147,6 +147,10 @@ Public Class EntityTests
             r.Draw()
             Dim outline = h.Pixels(AddressOf Host.IsRed)
             Assert.True(outline.Count > 100 AndAlso outline.Except(filled).Count() < outline.Count \ 4)
+            ' Bounds follow a negative Height and fractional corners.
+            d.dwRect(New PointF(30, 30), 40, -20, Color.Red, Color.Red, 30)
+            d.dwRect(10.4, 10.4, 10.6, 10.6, Color.Red, Color.Red)
+            Assert.Equal({1, 1}, {d.ObjectsSelectByRect(New RectangleF(68, 33, 4, 4)), d.ObjectsSelectByRect(New RectangleF(10.45, 10.45, 0.1, 0.1))})
         End Using
     End Sub
 

@@ -228,7 +228,7 @@ Namespace DormeToCad.Objects
             'matrice per impostare eventuale sistema di riferimento ruotato
             Dim _rotationMatrix As Matrix
             'Creazione di un nuovo vettore per memorizzazione Punti da aggiungere alla periferica grafica
-            Dim _pts(3) As Point
+            Dim _pts(3) As PointF
             'Vettore che mette in relazione i punti da connettere esso può assumere solo 4 valori:
             ' 0.......Move to Point       => Indica inizio della poligonale
             ' 1.......Line to Point       => Indica linea da unire
@@ -249,13 +249,12 @@ Namespace DormeToCad.Objects
 
             '------------------------------------------------------------------------------------------------------------
 
-            _pts(0) = New Point(InsertPoint.x, _InsertPoint.y - Math.Abs(Height))                        ' Punto in basso a Sinistra 0
-            ' Point holds integers, so model coordinates are rounded to whole units before the
-            ' bounds are taken. Height 10 at y = 0 spans y -10 to 0; Height -10 spans y -10 to
-            ' -20.
-            _pts(1) = New Point(InsertPoint.x + Width, _InsertPoint.y - Math.Abs(Height))               ' Punto in alto  a destra  1
-            _pts(2) = New Point(InsertPoint.x + Width, _InsertPoint.y + Height - Math.Abs(Height))      ' Punto in alto  a destra 2
-            _pts(3) = New Point(InsertPoint.x, _InsertPoint.y + Height - Math.Abs(Height))              ' Punto in basso a Sinistra 3
+            _pts(0) = New PointF(InsertPoint.x, _InsertPoint.y)                                         ' Punto in basso a Sinistra 0
+            ' The corners of Vertex, as Draw places them: Height 10 at y = 0 spans y 0 to 10;
+            ' Height -10 spans y -10 to 0.
+            _pts(1) = New PointF(InsertPoint.x + Width, _InsertPoint.y)                                 ' Punto in alto  a destra  1
+            _pts(2) = New PointF(InsertPoint.x + Width, _InsertPoint.y + Height)                        ' Punto in alto  a destra 2
+            _pts(3) = New PointF(InsertPoint.x, _InsertPoint.y + Height)                                ' Punto in basso a Sinistra 3
 
             '-------------------------------------------------------------------------------------------------------------
             ReDim _types(3)
@@ -271,7 +270,7 @@ Namespace DormeToCad.Objects
                 'assegnamento al sistema di riferimento attivo
                 _rotationMatrix.Translate(Me.InsertPoint.x, Me.InsertPoint.y)
                 'rotazione rispetto al sistema di riferimento attivo
-                _rotationMatrix.Rotate(-Angle)
+                _rotationMatrix.Rotate(Angle)
                 'riassegnamento del sistema di riferimento di partenza
                 _rotationMatrix.Translate(-Me.InsertPoint.x, -Me.InsertPoint.y)
                 'trasformazione dei punti del rettangolo rispetto al sistema di riferimento attivo
@@ -284,15 +283,13 @@ Namespace DormeToCad.Objects
 
             '-------------------------------------------------------------------------------------------------------------
 #Disable Warning BC42016
-            ' Y is the bottom of the bounds, the larger Y value, not the top: bounds from Y 0 to
-            ' 10 return Y 10 with height 10.
-            Return New RectangleF(_r.Left, _r.Bottom, _r.Width, _r.Height)
+            Return New RectangleF(_r.Left, _r.Top, _r.Width, _r.Height)
 #Enable Warning BC42016
         End Function
 
         ''' <summary>
-        ''' The same bounds as Rectangle, but in screen pixels; the gradient fill uses it as the
-        ''' brush rectangle. Y is again the bottom of the bounds.
+        ''' Bounds in screen pixels; the gradient fill uses them as the brush rectangle. Y is the
+        ''' bottom of the bounds, not the top.
         ''' </summary>
         Public Overrides Function RectangleDrawn() As RectangleF
             'matrice per impostare eventuale sistema di riferimento ruotato
