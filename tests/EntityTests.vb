@@ -109,6 +109,28 @@ Public Class EntityTests
             d.dwPicture(20, 20, file, 30, 30)
             d.dwPicture(60, 20, img, 30, 30)
             Assert.Equal(2, d.ObjectsSelectByRect(New RectangleF(0, 0, 100, 100)))
+            Dim px = Function(x As Double, y As Double) d.BMP.GetPixel(h.Pix(x, y).X, h.Pix(x, y).Y)
+            ' At half opacity, tiles stay in their box after a stretched draw elsewhere, and the
+            ' natural size is faded too.
+            Dim t = d.dwPicture(20, 20, img, 30, 30, 1)
+            t.Draw()
+            t.X = 60 : t.Stretch = 3 : t.AlphaPercent = 50
+            d.Cls()
+            t.Draw()
+            Assert.False(Host.IsRed(px(35, 35)))
+            t.Stretch = 0
+            d.Cls()
+            t.Draw()
+            Assert.Equal({True, False}, {Host.IsRed(px(62, 48)), px(62, 48).ToArgb() = Color.Red.ToArgb()})
+            ' Zoom fits a 400x300 picture in a wide box, leaving its sides empty.
+            Using wide As New Bitmap(400, 300)
+                Using g = Graphics.FromImage(wide)
+                    g.Clear(Color.Red)
+                End Using
+                d.Cls()
+                d.dwPicture(20, 20, wide, 40, 20, 6).Draw()
+                Assert.Equal({False, True}, {Host.IsRed(px(22, 30)), Host.IsRed(px(40, 30))})
+            End Using
         End Using
     End Sub
 

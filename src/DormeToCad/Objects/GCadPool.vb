@@ -197,7 +197,7 @@ Namespace DormeToCad.Objects
     Private Sub DrawZoom(ByVal posX As Single, ByVal posY As Single, ByVal w As Single, ByVal h As Single, ByVal gr As Drawing.Graphics)
         Dim state As GraphicsState
         Dim fitHeight As Boolean = h >= w
-        Dim portrait As Boolean = Me.DIB.Height >= Me.DIB.Width
+        Dim portrait As Boolean = Me.DIB.Height * w >= Me.DIB.Width * h
 
         If fitHeight Then
             If portrait Then
@@ -307,7 +307,6 @@ Namespace DormeToCad.Objects
 
         If Me.AlphaPercent <> 100 Then
             immagine_coltexture = SetImageOpacity(Me.DIB, AlphaPercent)
-            gr.DrawImage(immagine_coltexture, rect_dest, rect_source, Drawing.GraphicsUnit.Pixel)
             brush_texture = New Drawing.TextureBrush(immagine_coltexture)
         Else
             brush_texture = New Drawing.TextureBrush(Me.DIB)
@@ -341,12 +340,13 @@ Namespace DormeToCad.Objects
         Else
             tmp3 = h
         End If
+        Dim immagine As Drawing.Image = If(Me.AlphaPercent <> 100, SetImageOpacity(Me.DIB, AlphaPercent), Me.DIB)
         If Me.DIB.Width < w AndAlso Me.DIB.Height < h Then
             ' yCentered puts the image halfway down the box instead of at the top.
             If Me.yCentered = True Then
-                gr.DrawImage(Me.DIB, posX, posY - tmp3 + h * 0.5F - Me.DIB.Height * 0.5F, Me.DIB.Width, Me.DIB.Height)
+                gr.DrawImage(immagine, posX, posY - tmp3 + h * 0.5F - Me.DIB.Height * 0.5F, Me.DIB.Width, Me.DIB.Height)
             Else
-                gr.DrawImage(Me.DIB, posX, posY - tmp3, Me.DIB.Width, Me.DIB.Height)
+                gr.DrawImage(immagine, posX, posY - tmp3, Me.DIB.Width, Me.DIB.Height)
 
             End If
         Else
@@ -358,8 +358,9 @@ Namespace DormeToCad.Objects
                 rect_dest = New Drawing.RectangleF(posX, posY - tmp3, Math.Min(w, Me.DIB.Width), Math.Min(h, (Me.DIB.Height)))
 
             End If
-            gr.DrawImage(Me.DIB, rect_dest, rect_source, Drawing.GraphicsUnit.Pixel)
+            gr.DrawImage(immagine, rect_dest, rect_source, Drawing.GraphicsUnit.Pixel)
         End If
+        If Me.AlphaPercent <> 100 Then immagine.Dispose()
     End Sub
 
     ''' <summary>
