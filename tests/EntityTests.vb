@@ -173,6 +173,11 @@ Public Class EntityTests
             d.dwRect(New PointF(30, 30), 40, -20, Color.Red, Color.Red, 30)
             d.dwRect(10.4, 10.4, 10.6, 10.6, Color.Red, Color.Red)
             Assert.Equal({1, 1}, {d.ObjectsSelectByRect(New RectangleF(68, 33, 4, 4)), d.ObjectsSelectByRect(New RectangleF(10.45, 10.45, 0.1, 0.1))})
+            ' A gradient fill with a negative Height lies inside its border.
+            d.Cls()
+            r.Angle = 0 : r.Height = -20 : r.FillMode = EnumFill.Gradient : r.GradientColor1 = Color.Red : r.GradientColor2 = Color.Red
+            r.Draw()
+            Assert.True(Host.IsRed(d.BMP.GetPixel(h.Pix(50, 20).X, h.Pix(50, 20).Y)))
         End Using
     End Sub
 

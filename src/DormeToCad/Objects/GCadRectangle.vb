@@ -517,7 +517,7 @@ Namespace DormeToCad.Objects
                             Dim _GradientBrush As New LinearGradientBrush(RectangleDrawn(), Color.FromArgb(CInt(Me._Transparency * 2.55), Me._GradientColor1), Color.FromArgb(CInt(Me._Transparency * 2.55), Me._GradientColor2), Me._GradientMode)
                             If Angle = 0 Then
                                 _Gr.DrawRectangle(_pen, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
-                                _Gr.FillRectangle(_GradientBrush, _dX - LX, _dY - _DrawHeight, _DrawWidth, _DrawHeight)
+                                _Gr.FillRectangle(_GradientBrush, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
                             Else
                                 _DrawSaveGr = _Gr.Save
                                 _Gr.TranslateTransform(_dX, _dY, MatrixOrder.Append)
