@@ -194,6 +194,24 @@ Public Class EntityTests
     End Sub
 
     <Fact>
+    Public Sub BitmapFillsOfCircleAndRectangleAtTransparency90AreNearlyOpaque()
+        Using h As New Host(), img As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(img)
+                g.Clear(Color.Red)
+            End Using
+            Dim file = Path.GetTempFileName() & ".png"
+            img.Save(file)
+            Dim d = h.Doc
+            Dim c = d.AddCircle(30, 50, 15, Color.Black, file), r = d.AddRect(60, 40, 90, 60, Color.Black, file)
+            c.Transparency = 90
+            r.Transparency = 90
+            c.Draw()
+            r.Draw()
+            Assert.Equal({True, True}, {Host.IsRed(d.BMP.GetPixel(h.Pix(30, 50).X, h.Pix(30, 50).Y)), Host.IsRed(d.BMP.GetPixel(h.Pix(75, 50).X, h.Pix(75, 50).Y))})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TextMetricsGrowWithSizeAndText()
         Using h As New Host()
             Dim d = h.Doc

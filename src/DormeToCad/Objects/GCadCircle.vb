@@ -118,7 +118,7 @@ Public Class GCadCircle
                     myColorMatrixElements = {New Single() {1.0F, 0, 0, 0, 0},
                         New Single() {0, 1.0F, 0, 0, 0},
                         New Single() {0, 0, 1.0F, 0, 0},
-                        New Single() {0, 0, 0, 1.0F - Transparency / 100.0F, 0},
+                        New Single() {0, 0, 0, Transparency / 100.0F, 0},
                         New Single() {0, 0, 0, 0, 1.0F}}
 
                     myColorMatrix = New Imaging.ColorMatrix(myColorMatrixElements)

@@ -431,15 +431,15 @@ Namespace DormeToCad.Objects
                     ' this method catches it.
                     _TmpBitmap = New Bitmap(New Bitmap(FillTexture))
                     _TmpTextureBrush = New TextureBrush(_TmpBitmap, WrapMode.Tile)
-                    ' The bitmap path scales alpha by 1 - Transparency / 100, so Transparency 40
-                    ' multiplies alpha by 0.6. At 100 this step is skipped and the texture is
-                    ' drawn as loaded.
+                    ' The bitmap path scales alpha by Transparency / 100, as the other fills do, so
+                    ' Transparency 40 multiplies alpha by 0.4. At 100 this step is skipped and the
+                    ' texture is drawn as loaded.
                     If Transparency <> 100 Then
                         Dim _neWma As Bitmap = _TmpBitmap.[Clone]()
                         Dim _Matrix As Single()() = {New Single() {1, 0, 0, 0, 0},
                                                      New Single() {0, 1, 0, 0, 0},
                                                      New Single() {0, 0, 1, 0, 0},
-                                                     New Single() {0, 0, 0, CSng(1 - Transparency / 100), 0},
+                                                     New Single() {0, 0, 0, CSng(Transparency / 100), 0},
                                                      New Single() {0, 0, 0, 0, 1}}
                         Dim _graphics As Graphics
                         Dim _cma As New ColorMatrix(_Matrix)
