@@ -105,7 +105,10 @@ Public Class GCadCircle
                 g.DrawEllipse(laoPenPer, rec)
                 Call laoPenPer.Dispose()
             Case ClassEnum.EnumFill.Bitmap
-                Dim _bitImage As Drawing.Bitmap = New Drawing.Bitmap(New Drawing.Bitmap(FillTexture))
+                Dim _bitImage As Drawing.Bitmap
+                Using _File As New Drawing.Bitmap(FillTexture)
+                    _bitImage = New Drawing.Bitmap(_File)
+                End Using
                 Dim mybrush As Drawing.TextureBrush = New Drawing.TextureBrush(_bitImage)
                 If Transparency <> 100.0F Then
                     Dim bmp As Bitmap = _bitImage.Clone()
@@ -132,7 +135,11 @@ Public Class GCadCircle
                     ' rather than keeping the source pixels.
                     grTrasp.Clear(Color.White)
                     grTrasp.DrawImage(_bitImage, New Drawing.Rectangle(0, 0, _bitImage.Width, _bitImage.Height), 0, 0, _bitImage.Width, _bitImage.Height, GraphicsUnit.Pixel, myimageattributes)
+                    grTrasp.Dispose()
+                    myimageattributes.Dispose()
+                    mybrush.Dispose()
                     mybrush = New TextureBrush(bmp)
+                    bmp.Dispose()
                 End If
 
                 Dim objOtrasf As New Matrix

@@ -429,7 +429,9 @@ Namespace DormeToCad.Objects
                 Case ClassEnum.EnumFill.Bitmap                  'Riempimento con Bitmap
                     ' This throws if FillTexture does not name a readable image, and nothing in
                     ' this method catches it.
-                    _TmpBitmap = New Bitmap(New Bitmap(FillTexture))
+                    Using _File As New Bitmap(FillTexture)
+                        _TmpBitmap = New Bitmap(_File)
+                    End Using
                     _TmpTextureBrush = New TextureBrush(_TmpBitmap, WrapMode.Tile)
                     ' The bitmap path scales alpha by Transparency / 100, as the other fills do, so
                     ' Transparency 40 multiplies alpha by 0.4. At 100 this step is skipped and the
@@ -451,7 +453,11 @@ Namespace DormeToCad.Objects
                         ' see-through.
                         _graphics.Clear(Color.White)
                         _graphics.DrawImage(_TmpBitmap, New Rectangle(0, 0, _TmpBitmap.Width, _TmpBitmap.Height), 0, 0, _TmpBitmap.Width, _TmpBitmap.Height, GraphicsUnit.Pixel, _ia)
+                        _graphics.Dispose()
+                        _ia.Dispose()
+                        _TmpTextureBrush.Dispose()
                         _TmpTextureBrush = New TextureBrush(_neWma)
+                        _neWma.Dispose()
                     End If
 
                     With New Drawing2D.Matrix
