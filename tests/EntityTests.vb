@@ -259,6 +259,10 @@ Public Class EntityTests
             Assert.Equal({ClassEnum.EnumObjectType.ELine, ClassEnum.EnumObjectType.EPoint}, c.Entities.Select(Function(o) o.Type).ToArray())
             Assert.NotSame(l, c.Entities(0))
             Assert.Equal(90.0F, CType(c.Entities(0), GCadLine).P1.x)
+            ' A clone keeps a dashed border, and a text frame's border and its width.
+            Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash}.Clone(), GCadRectangle)
+            Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3}.Clone(), GCadPrintToRect)
+            Assert.Equal({True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3})
         End Using
     End Sub
 

@@ -380,6 +380,8 @@ Namespace DormeToCad.Objects
             p.TextColor = TextColor
             p.Justification = Justification
             p.VAlign = VAlign
+            p.showBorder = showBorder
+            p.BorderWidth = BorderWidth
             p.Visible = Visible
 
             Return p
