@@ -182,6 +182,16 @@ Public Class EntityTests
     End Sub
 
     <Fact>
+    Public Sub ClosedBezierPolygonIsOneSmoothCurveBulgingPastItsSides()
+        Using h As New Host()
+            Dim p As New GCadPoligon({30.0, 70.0, 70.0, 30.0, 30.0}, {30.0, 30.0, 70.0, 70.0, 30.0}) With {.IsBezier = True, .BezierType = ClassEnum.EnumBezierType.NetFramework, .BorderColor = Color.Red}
+            p.Draw()
+            Dim red = h.Pixels(AddressOf Host.IsRed)
+            Assert.True(red.Any(Function(q) q.X = h.Pix(50, 0).X AndAlso q.Y > h.Pix(0, 26).Y) AndAlso red.Any(Function(q) q.Y = h.Pix(0, 50).Y AndAlso q.X < h.Pix(26, 0).X))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GradientCircleRunsFromTheFirstColourToTheSecondAcrossItself()
         Using h As New Host()
             Dim d = h.Doc

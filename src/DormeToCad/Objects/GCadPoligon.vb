@@ -393,6 +393,7 @@ Namespace DormeToCad.Objects
                         ' Equality is tested on pixel coordinates, so the first and last vertices
                         ' must map to exactly the same screen point to get a closed curve.
                         If arrPointF(0).Equals(arrPointF(UBound(arrPointF))) Then
+                            ReDim Preserve arrPointF(n - 2)
                             gr.DrawClosedCurve(pen, arrPointF)
                         Else
                             gr.DrawCurve(pen, arrPointF)
