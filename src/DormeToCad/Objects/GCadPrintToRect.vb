@@ -184,12 +184,14 @@ Namespace DormeToCad.Objects
                 ' outline are not drawn either. Example: w = 20, Eye = 2, PrinterScaleUser = 4
                 ' gives 10 pixels.
                 If newWidth < 1 OrElse newWidth > 500 Then
+                    b.Dispose()
                     Exit Sub
                 End If
                 FFont = New System.Drawing.Font(Font.Name, newWidth, Font.Style, GraphicsUnit.Pixel)
             Else
                 newWidth = w
                 If newWidth < 1 OrElse newWidth > 500 Then
+                    b.Dispose()
                     Exit Sub
                 End If
                 FFont = New System.Drawing.Font(Font.Name, newWidth, Font.Style, GraphicsUnit.Pixel)
@@ -274,6 +276,7 @@ Namespace DormeToCad.Objects
             End Select
 
             gr.DrawString(Text, FFont, b, prect, format)
+            format.Dispose()
 
 
             ' The border is drawn only after the saved state is restored, so it uses the restored

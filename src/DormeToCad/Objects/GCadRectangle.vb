@@ -545,6 +545,8 @@ Namespace DormeToCad.Objects
                     ' all of Draw, so grips and the debug cross are not drawn either.
                     If Not _hIsContent AndAlso File.Exists(_hPName) = False Then
 
+                        If Not CAD.PrintPreview Then _Gr.Dispose()
+                        _pen.Dispose()
                         Exit Sub
 
                     End If
