@@ -273,6 +273,9 @@ Public Class EntityTests
             Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash}.Clone(), GCadRectangle)
             Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3}.Clone(), GCadPrintToRect)
             Assert.Equal({True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3})
+            ' Text frames, pictures and regions keep their layer.
+            Dim copies = {New GCadPrintToRect With {.LayerName = "Walls"}, New GCadPool With {.LayerName = "Walls"}, New GCadRegion(New GCadPoligon({0.0, 1.0, 1.0}, {0.0, 0.0, 1.0})) With {.LayerName = "Walls"}}.Select(Function(o) CType(o.Clone(), GCadObjBase).LayerName)
+            Assert.Equal({"Walls", "Walls", "Walls"}, copies)
         End Using
     End Sub
 

@@ -163,8 +163,12 @@ Namespace DormeToCad.Objects
 
             Next
 
-            ' Visible is copied by hand because the constructors here do not set it.
+            ' Visible and the names are copied by hand because the constructors here do not set
+            ' them.
             res.Visible = Me.Visible
+            res.LayerName = Me.LayerName
+            res.Name = Me.Name
+            res.Tag = Me.Tag
 
             Return res
 

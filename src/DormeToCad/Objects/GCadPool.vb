@@ -415,7 +415,7 @@ Namespace DormeToCad.Objects
     Public Overrides Function Clone() As Object
         ' The image is cloned so that the copy and the original never share one Image.
         ' AlphaPercent passes through the clamp again.
-        Return New GCadPool() With {.X = Me.X, .Y = Me.Y, .Width = Me.Width, .Height = Me.Height, .DIB = If(Me.DIB Is Nothing, Nothing, CType(Me.DIB.Clone(), Drawing.Image)), .File = Me.File, .Stretch = Me.Stretch, .BackColor = Me.BackColor, .ForeColor = Me.ForeColor, .MaskColor = Me.MaskColor, .yCentered = Me.yCentered, .AlphaPercent = Me.AlphaPercent, .Visible = Me.Visible}
+        Return New GCadPool() With {.X = Me.X, .Y = Me.Y, .Width = Me.Width, .Height = Me.Height, .DIB = If(Me.DIB Is Nothing, Nothing, CType(Me.DIB.Clone(), Drawing.Image)), .File = Me.File, .Stretch = Me.Stretch, .BackColor = Me.BackColor, .ForeColor = Me.ForeColor, .MaskColor = Me.MaskColor, .yCentered = Me.yCentered, .AlphaPercent = Me.AlphaPercent, .LayerName = Me.LayerName, .Name = Me.Name, .Tag = Me.Tag, .Visible = Me.Visible}
     End Function
 
     Public Overrides Sub ToDXT(ByRef DXFTarget As DxfWriter)

@@ -385,6 +385,9 @@ Namespace DormeToCad.Objects
             p.VAlign = VAlign
             p.showBorder = showBorder
             p.BorderWidth = BorderWidth
+            p.LayerName = LayerName
+            p.Name = Name
+            p.Tag = Tag
             p.Visible = Visible
 
             Return p
