@@ -109,6 +109,28 @@ Public Class EntityTests
             d.dwPicture(20, 20, file, 30, 30)
             d.dwPicture(60, 20, img, 30, 30)
             Assert.Equal(2, d.ObjectsSelectByRect(New RectangleF(0, 0, 100, 100)))
+            Dim px = Function(x As Double, y As Double) d.BMP.GetPixel(h.Pix(x, y).X, h.Pix(x, y).Y)
+            ' At half opacity, tiles stay in their box after a stretched draw elsewhere, and the
+            ' natural size is faded too.
+            Dim t = d.dwPicture(20, 20, img, 30, 30, 1)
+            t.Draw()
+            t.X = 60 : t.Stretch = 3 : t.AlphaPercent = 50
+            d.Cls()
+            t.Draw()
+            Assert.False(Host.IsRed(px(35, 35)))
+            t.Stretch = 0
+            d.Cls()
+            t.Draw()
+            Assert.Equal({True, False}, {Host.IsRed(px(62, 48)), px(62, 48).ToArgb() = Color.Red.ToArgb()})
+            ' Zoom fits a 400x300 picture in a wide box, leaving its sides empty.
+            Using wide As New Bitmap(400, 300)
+                Using g = Graphics.FromImage(wide)
+                    g.Clear(Color.Red)
+                End Using
+                d.Cls()
+                d.dwPicture(20, 20, wide, 40, 20, 6).Draw()
+                Assert.Equal({False, True}, {Host.IsRed(px(22, 30)), Host.IsRed(px(40, 30))})
+            End Using
         End Using
     End Sub
 
@@ -128,6 +150,10 @@ Public Class EntityTests
             d.BMP = New Bitmap(d.BMP.Width, d.BMP.Height)
             r.Draw()
             Assert.InRange(h.RedPixels(), whole \ 2, whole * 9 \ 10)
+            ' A region with an operation can be saved.
+            Dim s As New GCadRegion(New GCadPoligon({10.0, 50.0, 50.0}, {10.0, 10.0, 50.0}))
+            s.exclude(New GCadPoligon({20.0, 40.0, 40.0}, {20.0, 20.0, 40.0}))
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(New MemoryStream(), s)
         End Using
     End Sub
 
@@ -143,6 +169,25 @@ Public Class EntityTests
             r.Draw()
             Dim outline = h.Pixels(AddressOf Host.IsRed)
             Assert.True(outline.Count > 100 AndAlso outline.Except(filled).Count() < outline.Count \ 4)
+            ' Bounds follow a negative Height and fractional corners.
+            d.dwRect(New PointF(30, 30), 40, -20, Color.Red, Color.Red, 30)
+            d.dwRect(10.4, 10.4, 10.6, 10.6, Color.Red, Color.Red)
+            Assert.Equal({1, 1}, {d.ObjectsSelectByRect(New RectangleF(68, 33, 4, 4)), d.ObjectsSelectByRect(New RectangleF(10.45, 10.45, 0.1, 0.1))})
+            ' A gradient fill with a negative Height lies inside its border.
+            d.Cls()
+            r.Angle = 0 : r.Height = -20 : r.FillMode = EnumFill.Gradient : r.GradientColor1 = Color.Red : r.GradientColor2 = Color.Red
+            r.Draw()
+            Assert.True(Host.IsRed(d.BMP.GetPixel(h.Pix(50, 20).X, h.Pix(50, 20).Y)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosedBezierPolygonIsOneSmoothCurveBulgingPastItsSides()
+        Using h As New Host()
+            Dim p As New GCadPoligon({30.0, 70.0, 70.0, 30.0, 30.0}, {30.0, 30.0, 70.0, 70.0, 30.0}) With {.IsBezier = True, .BezierType = ClassEnum.EnumBezierType.NetFramework, .BorderColor = Color.Red}
+            p.Draw()
+            Dim red = h.Pixels(AddressOf Host.IsRed)
+            Assert.True(red.Any(Function(q) q.X = h.Pix(50, 0).X AndAlso q.Y > h.Pix(0, 26).Y) AndAlso red.Any(Function(q) q.Y = h.Pix(0, 50).Y AndAlso q.X < h.Pix(26, 0).X))
         End Using
     End Sub
 
@@ -155,6 +200,24 @@ Public Class EntityTests
             Dim y = CInt(d.yToPix(50))
             Dim left = d.BMP.GetPixel(CInt(d.xToPix(33)), y), right = d.BMP.GetPixel(CInt(d.xToPix(67)), y)
             Assert.True(left.R > left.B + 100 AndAlso right.B > right.R + 100)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BitmapFillsOfCircleAndRectangleAtTransparency90AreNearlyOpaque()
+        Using h As New Host(), img As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(img)
+                g.Clear(Color.Red)
+            End Using
+            Dim file = Path.GetTempFileName() & ".png"
+            img.Save(file)
+            Dim d = h.Doc
+            Dim c = d.AddCircle(30, 50, 15, Color.Black, file), r = d.AddRect(60, 40, 90, 60, Color.Black, file)
+            c.Transparency = 90
+            r.Transparency = 90
+            c.Draw()
+            r.Draw()
+            Assert.Equal({True, True}, {Host.IsRed(d.BMP.GetPixel(h.Pix(30, 50).X, h.Pix(30, 50).Y)), Host.IsRed(d.BMP.GetPixel(h.Pix(75, 50).X, h.Pix(75, 50).Y))})
         End Using
     End Sub
 
@@ -236,6 +299,13 @@ Public Class EntityTests
                 p.x = 99
             Next
             Assert.Equal({0.0F, 0.0F, 0.0F}, {a.P1.x, dm.SpostaTesto.x, bz.StartControl.x})
+            ' A clone keeps a dashed border, and a text frame's border and its width.
+            Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash}.Clone(), GCadRectangle)
+            Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3}.Clone(), GCadPrintToRect)
+            Assert.Equal({True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3})
+            ' Text frames, pictures and regions keep their layer.
+            Dim layers = {New GCadPrintToRect With {.LayerName = "Walls"}, New GCadPool With {.LayerName = "Walls"}, New GCadRegion(New GCadPoligon({0.0, 1.0, 1.0}, {0.0, 0.0, 1.0})) With {.LayerName = "Walls"}}.Select(Function(o) CType(o.Clone(), GCadObjBase).LayerName)
+            Assert.Equal({"Walls", "Walls", "Walls"}, layers)
         End Using
     End Sub
 

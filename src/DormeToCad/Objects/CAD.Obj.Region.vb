@@ -18,7 +18,7 @@ Namespace DormeToCad.Objects
 
         Public fillColor As Color = Color.Black
 
-        Private Class RegionOperation
+        <Serializable> Private Class RegionOperation
 
             Public Enum OperationKind
                 Exclude
@@ -163,8 +163,12 @@ Namespace DormeToCad.Objects
 
             Next
 
-            ' Visible is copied by hand because the constructors here do not set it.
+            ' Visible and the names are copied by hand because the constructors here do not set
+            ' them.
             res.Visible = Me.Visible
+            res.LayerName = Me.LayerName
+            res.Name = Me.Name
+            res.Tag = Me.Tag
 
             Return res
 

@@ -228,7 +228,7 @@ Namespace DormeToCad.Objects
             'matrice per impostare eventuale sistema di riferimento ruotato
             Dim _rotationMatrix As Matrix
             'Creazione di un nuovo vettore per memorizzazione Punti da aggiungere alla periferica grafica
-            Dim _pts(3) As Point
+            Dim _pts(3) As PointF
             'Vettore che mette in relazione i punti da connettere esso può assumere solo 4 valori:
             ' 0.......Move to Point       => Indica inizio della poligonale
             ' 1.......Line to Point       => Indica linea da unire
@@ -249,13 +249,12 @@ Namespace DormeToCad.Objects
 
             '------------------------------------------------------------------------------------------------------------
 
-            _pts(0) = New Point(InsertPoint.x, _InsertPoint.y - Math.Abs(Height))                        ' Punto in basso a Sinistra 0
-            ' Point holds integers, so model coordinates are rounded to whole units before the
-            ' bounds are taken. Height 10 at y = 0 spans y -10 to 0; Height -10 spans y -10 to
-            ' -20.
-            _pts(1) = New Point(InsertPoint.x + Width, _InsertPoint.y - Math.Abs(Height))               ' Punto in alto  a destra  1
-            _pts(2) = New Point(InsertPoint.x + Width, _InsertPoint.y + Height - Math.Abs(Height))      ' Punto in alto  a destra 2
-            _pts(3) = New Point(InsertPoint.x, _InsertPoint.y + Height - Math.Abs(Height))              ' Punto in basso a Sinistra 3
+            _pts(0) = New PointF(InsertPoint.x, _InsertPoint.y)                                         ' Punto in basso a Sinistra 0
+            ' The corners of Vertex, as Draw places them: Height 10 at y = 0 spans y 0 to 10;
+            ' Height -10 spans y -10 to 0.
+            _pts(1) = New PointF(InsertPoint.x + Width, _InsertPoint.y)                                 ' Punto in alto  a destra  1
+            _pts(2) = New PointF(InsertPoint.x + Width, _InsertPoint.y + Height)                        ' Punto in alto  a destra 2
+            _pts(3) = New PointF(InsertPoint.x, _InsertPoint.y + Height)                                ' Punto in basso a Sinistra 3
 
             '-------------------------------------------------------------------------------------------------------------
             ReDim _types(3)
@@ -271,7 +270,7 @@ Namespace DormeToCad.Objects
                 'assegnamento al sistema di riferimento attivo
                 _rotationMatrix.Translate(Me.InsertPoint.x, Me.InsertPoint.y)
                 'rotazione rispetto al sistema di riferimento attivo
-                _rotationMatrix.Rotate(-Angle)
+                _rotationMatrix.Rotate(Angle)
                 'riassegnamento del sistema di riferimento di partenza
                 _rotationMatrix.Translate(-Me.InsertPoint.x, -Me.InsertPoint.y)
                 'trasformazione dei punti del rettangolo rispetto al sistema di riferimento attivo
@@ -284,15 +283,13 @@ Namespace DormeToCad.Objects
 
             '-------------------------------------------------------------------------------------------------------------
 #Disable Warning BC42016
-            ' Y is the bottom of the bounds, the larger Y value, not the top: bounds from Y 0 to
-            ' 10 return Y 10 with height 10.
-            Return New RectangleF(_r.Left, _r.Bottom, _r.Width, _r.Height)
+            Return New RectangleF(_r.Left, _r.Top, _r.Width, _r.Height)
 #Enable Warning BC42016
         End Function
 
         ''' <summary>
-        ''' The same bounds as Rectangle, but in screen pixels; the gradient fill uses it as the
-        ''' brush rectangle. Y is again the bottom of the bounds.
+        ''' Bounds in screen pixels; the gradient fill uses them as the brush rectangle. Y is the
+        ''' bottom of the bounds, not the top.
         ''' </summary>
         Public Overrides Function RectangleDrawn() As RectangleF
             'matrice per impostare eventuale sistema di riferimento ruotato
@@ -432,17 +429,19 @@ Namespace DormeToCad.Objects
                 Case ClassEnum.EnumFill.Bitmap                  'Riempimento con Bitmap
                     ' This throws if FillTexture does not name a readable image, and nothing in
                     ' this method catches it.
-                    _TmpBitmap = New Bitmap(New Bitmap(FillTexture))
+                    Using _File As New Bitmap(FillTexture)
+                        _TmpBitmap = New Bitmap(_File)
+                    End Using
                     _TmpTextureBrush = New TextureBrush(_TmpBitmap, WrapMode.Tile)
-                    ' The bitmap path scales alpha by 1 - Transparency / 100, so Transparency 40
-                    ' multiplies alpha by 0.6. At 100 this step is skipped and the texture is
-                    ' drawn as loaded.
+                    ' The bitmap path scales alpha by Transparency / 100, as the other fills do, so
+                    ' Transparency 40 multiplies alpha by 0.4. At 100 this step is skipped and the
+                    ' texture is drawn as loaded.
                     If Transparency <> 100 Then
                         Dim _neWma As Bitmap = _TmpBitmap.[Clone]()
                         Dim _Matrix As Single()() = {New Single() {1, 0, 0, 0, 0},
                                                      New Single() {0, 1, 0, 0, 0},
                                                      New Single() {0, 0, 1, 0, 0},
-                                                     New Single() {0, 0, 0, CSng(1 - Transparency / 100), 0},
+                                                     New Single() {0, 0, 0, CSng(Transparency / 100), 0},
                                                      New Single() {0, 0, 0, 0, 1}}
                         Dim _graphics As Graphics
                         Dim _cma As New ColorMatrix(_Matrix)
@@ -454,7 +453,11 @@ Namespace DormeToCad.Objects
                         ' see-through.
                         _graphics.Clear(Color.White)
                         _graphics.DrawImage(_TmpBitmap, New Rectangle(0, 0, _TmpBitmap.Width, _TmpBitmap.Height), 0, 0, _TmpBitmap.Width, _TmpBitmap.Height, GraphicsUnit.Pixel, _ia)
+                        _graphics.Dispose()
+                        _ia.Dispose()
+                        _TmpTextureBrush.Dispose()
                         _TmpTextureBrush = New TextureBrush(_neWma)
+                        _neWma.Dispose()
                     End If
 
                     With New Drawing2D.Matrix
@@ -520,7 +523,7 @@ Namespace DormeToCad.Objects
                             Dim _GradientBrush As New LinearGradientBrush(RectangleDrawn(), Color.FromArgb(CInt(Me._Transparency * 2.55), Me._GradientColor1), Color.FromArgb(CInt(Me._Transparency * 2.55), Me._GradientColor2), Me._GradientMode)
                             If Angle = 0 Then
                                 _Gr.DrawRectangle(_pen, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
-                                _Gr.FillRectangle(_GradientBrush, _dX - LX, _dY - _DrawHeight, _DrawWidth, _DrawHeight)
+                                _Gr.FillRectangle(_GradientBrush, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
                             Else
                                 _DrawSaveGr = _Gr.Save
                                 _Gr.TranslateTransform(_dX, _dY, MatrixOrder.Append)
@@ -542,6 +545,8 @@ Namespace DormeToCad.Objects
                     ' all of Draw, so grips and the debug cross are not drawn either.
                     If Not _hIsContent AndAlso File.Exists(_hPName) = False Then
 
+                        If Not CAD.PrintPreview Then _Gr.Dispose()
+                        _pen.Dispose()
                         Exit Sub
 
                     End If
@@ -901,7 +906,7 @@ Namespace DormeToCad.Objects
         ''' </summary>
         Public Overrides Function Clone() As Object
             Dim x As New GCadRectangle With {.InsertPoint = CType(Me.InsertPoint.Clone(), GCadPoint), .Angle = Me.Angle, .Width = Me.Width, .Height = Me.Height,
-            .FillMode = Me.FillMode, .FillColor = Me.FillColor, .BorderColor = Me.BorderColor, .FillTexture = Me.FillTexture, .GradientColor1 = Me.GradientColor1, .GradientColor2 = Me.GradientColor2, .GradientMode = Me.GradientMode, .Transparency = Me.Transparency,
+            .FillMode = Me.FillMode, .FillColor = Me.FillColor, .BorderColor = Me.BorderColor, .BorderStyle = Me.BorderStyle, .FillTexture = Me.FillTexture, .GradientColor1 = Me.GradientColor1, .GradientColor2 = Me.GradientColor2, .GradientMode = Me.GradientMode, .Transparency = Me.Transparency,
             .LayerName = Me.LayerName, .Name = Me.Name, .Tag = Me.Tag, ._hPName = Me._hPName, ._hPAngle = Me._hPAngle, ._hPLineColor = Me._hPLineColor, ._hPBackColor = Me._hPBackColor, ._hPFactor = Me._hPFactor, .IsPixelWidth = Me.IsPixelWidth, .BorderWidth = Me.BorderWidth, ._hIsContent = Me._hIsContent, .Visible = Me.Visible
             }
             Return x
