@@ -256,9 +256,11 @@ Public Class EntityTests
             Dim walls = d.Layers.Last()
             walls.Visible = False
             Assert.Null(d.GetEntityFromPoint(px, py))
-            ' The colour goes to the layer's objects, then the redraw meets the licence refusal.
+            ' The colour goes to the layer's objects, which keep their colour source, then the
+            ' redraw meets the licence refusal.
+            l.ColorByLayer = True
             Assert.NotNull(Host.AnswerDialogs(Sub() walls.Color = Color.Blue))
-            Assert.Equal(Color.Blue.ToArgb(), l.Colore.ToArgb())
+            Assert.Equal({Color.Blue.ToArgb(), 1}, {l.Colore.ToArgb(), If(l.ColorByLayer, 1, 0)})
             d.NewDocument()
             Assert.Equal("Default", d.AddLine(10, 50, 90, 50, Color.Red).LayerName)
         End Using
@@ -289,20 +291,21 @@ Public Class EntityTests
             Dim a = d.AddArc3P(0, 0, 10, 10, 20, 0, Color.Red), dm = d.AddDim(0, 0, 10, 0, EnumQuoteType.ELinear, 1, 2, Color.Red), bz As New GCadBezier
             d.Entities.Add(bz)
             d.AddText("T", 0, 0, 2, 0, Color.Red)
+            d.dwArrow(0, 0, 5, 5, 0, 1, Color.Red)
             For Each o In d.Entities
                 o.ColorByLayer = True
             Next
             Dim copies = d.getAllObjects()
-            Assert.True(copies.Where(Function(o) o.Type <> ClassEnum.EnumObjectType.ECircle AndAlso o.Type <> ClassEnum.EnumObjectType.EPolygon).All(Function(o) o.ColorByLayer))
+            Assert.True(copies.All(Function(o) o.ColorByLayer))
             Assert.Equal(l.DashPattern, CType(copies(0), GCadLine).DashPattern)
             For Each p In {CType(copies(4), GCadArc).Vertex(0), CType(copies(5), GCadDim).SpostaTesto, CType(copies(6), GCadBezier).StartControl}
                 p.x = 99
             Next
             Assert.Equal({0.0F, 0.0F, 0.0F}, {a.P1.x, dm.SpostaTesto.x, bz.StartControl.x})
-            ' A clone keeps a dashed border, and a text frame's border and its width.
-            Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash}.Clone(), GCadRectangle)
-            Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3}.Clone(), GCadPrintToRect)
-            Assert.Equal({True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3})
+            ' A clone keeps a dashed border, and a text frame's border and its width, and their layer colour.
+            Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash, .ColorByLayer = True}.Clone(), GCadRectangle)
+            Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3, .ColorByLayer = True}.Clone(), GCadPrintToRect)
+            Assert.Equal({True, True, True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3, r.ColorByLayer, t.ColorByLayer})
             ' Text frames, pictures and regions keep their layer.
             Dim layers = {New GCadPrintToRect With {.LayerName = "Walls"}, New GCadPool With {.LayerName = "Walls"}, New GCadRegion(New GCadPoligon({0.0, 1.0, 1.0}, {0.0, 0.0, 1.0})) With {.LayerName = "Walls"}}.Select(Function(o) CType(o.Clone(), GCadObjBase).LayerName)
             Assert.Equal({"Walls", "Walls", "Walls"}, layers)

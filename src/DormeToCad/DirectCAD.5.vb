@@ -249,7 +249,11 @@ Partial Public Class DirectCAD
                     Case ClassEnum.EnumObjectType.EDim
                         DirectCast(obj, DormetoCad.Objects.GCadDim).Color = l.Color
                     Case ClassEnum.EnumObjectType.ELine
+                        ' The Colore setter turns ColorByLayer off; a line coloured by its layer
+                        ' stays so.
+                        Dim byLayer As Boolean = obj.ColorByLayer
                         DirectCast(obj, DormetoCad.Objects.GCadLine).Colore = l.Color
+                        obj.ColorByLayer = byLayer
                     Case ClassEnum.EnumObjectType.EPolygon
                         DirectCast(obj, DormetoCad.Objects.GCadPoligon).BorderColor = l.Color
                     Case ClassEnum.EnumObjectType.ERectangle

@@ -123,6 +123,7 @@ Namespace DormeToCad.Objects
             Arrow.Width = Width
             Arrow.LayerName = LayerName
             Arrow.Visible = Visible
+            Arrow.ColorByLayer = ColorByLayer
             Return Arrow
         End Function
 

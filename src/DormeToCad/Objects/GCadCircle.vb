@@ -343,6 +343,7 @@ Public Class GCadCircle
         copy.LayerName = Me.LayerName
         copy.Name = Me.Name
         copy.Visible = Me.Visible
+        copy.ColorByLayer = Me.ColorByLayer
 
         Return copy
     End Function

@@ -533,7 +533,7 @@ Namespace DormeToCad.Objects
                 .GradientMode = Me.GradientMode, .BorderWidth = Me.BorderWidth,
                 .LayerName = Me.LayerName, .IsBezier = Me.IsBezier,
                 .IsPolyLine = Me.IsPolyLine, .BorderStyle = Me.BorderStyle, .BezierType = Me.BezierType,
-                .Name = Me.Name, .Tag = Me.Tag, .Visible = Me.Visible
+                .Name = Me.Name, .Tag = Me.Tag, .Visible = Me.Visible, .ColorByLayer = Me.ColorByLayer
             }
             Dim i As Integer
             Dim last = UBound(_Vertici)

@@ -389,6 +389,7 @@ Namespace DormeToCad.Objects
             p.Name = Name
             p.Tag = Tag
             p.Visible = Visible
+            p.ColorByLayer = ColorByLayer
 
             Return p
         End Function

@@ -907,7 +907,7 @@ Namespace DormeToCad.Objects
         Public Overrides Function Clone() As Object
             Dim x As New GCadRectangle With {.InsertPoint = CType(Me.InsertPoint.Clone(), GCadPoint), .Angle = Me.Angle, .Width = Me.Width, .Height = Me.Height,
             .FillMode = Me.FillMode, .FillColor = Me.FillColor, .BorderColor = Me.BorderColor, .BorderStyle = Me.BorderStyle, .FillTexture = Me.FillTexture, .GradientColor1 = Me.GradientColor1, .GradientColor2 = Me.GradientColor2, .GradientMode = Me.GradientMode, .Transparency = Me.Transparency,
-            .LayerName = Me.LayerName, .Name = Me.Name, .Tag = Me.Tag, ._hPName = Me._hPName, ._hPAngle = Me._hPAngle, ._hPLineColor = Me._hPLineColor, ._hPBackColor = Me._hPBackColor, ._hPFactor = Me._hPFactor, .IsPixelWidth = Me.IsPixelWidth, .BorderWidth = Me.BorderWidth, ._hIsContent = Me._hIsContent, .Visible = Me.Visible
+            .LayerName = Me.LayerName, .Name = Me.Name, .Tag = Me.Tag, ._hPName = Me._hPName, ._hPAngle = Me._hPAngle, ._hPLineColor = Me._hPLineColor, ._hPBackColor = Me._hPBackColor, ._hPFactor = Me._hPFactor, .IsPixelWidth = Me.IsPixelWidth, .BorderWidth = Me.BorderWidth, ._hIsContent = Me._hIsContent, .Visible = Me.Visible, .ColorByLayer = Me.ColorByLayer
             }
             Return x
         End Function
