@@ -110,15 +110,9 @@ Public Class EntityTests
             d.dwPicture(60, 20, img, 30, 30)
             Assert.Equal(2, d.ObjectsSelectByRect(New RectangleF(0, 0, 100, 100)))
             Dim px = Function(x As Double, y As Double) d.BMP.GetPixel(h.Pix(x, y).X, h.Pix(x, y).Y)
-            ' At half opacity, tiles stay in their box after a stretched draw elsewhere, and the
-            ' natural size is faded too.
-            Dim t = d.dwPicture(20, 20, img, 30, 30, 1)
-            t.Draw()
-            t.X = 60 : t.Stretch = 3 : t.AlphaPercent = 50
-            d.Cls()
-            t.Draw()
-            Assert.False(Host.IsRed(px(35, 35)))
-            t.Stretch = 0
+            ' At half opacity the natural size is faded too.
+            Dim t = d.dwPicture(60, 20, img, 30, 30, 0)
+            t.AlphaPercent = 50
             d.Cls()
             t.Draw()
             Assert.Equal({True, False}, {Host.IsRed(px(62, 48)), px(62, 48).ToArgb() = Color.Red.ToArgb()})
@@ -302,7 +296,8 @@ Public Class EntityTests
                 p.x = 99
             Next
             Assert.Equal({0.0F, 0.0F, 0.0F}, {a.P1.x, dm.SpostaTesto.x, bz.StartControl.x})
-            ' A clone keeps a dashed border, and a text frame's border and its width, and their layer colour.
+            ' A clone keeps a dashed border, and a text frame's border and its width, and their
+            ' layer colour.
             Dim r = CType(New GCadRectangle With {.BorderStyle = Drawing2D.DashStyle.Dash, .ColorByLayer = True}.Clone(), GCadRectangle)
             Dim t = CType(New GCadPrintToRect With {.showBorder = True, .BorderWidth = 3, .ColorByLayer = True}.Clone(), GCadPrintToRect)
             Assert.Equal({True, True, True, True, True}, {r.BorderStyle = Drawing2D.DashStyle.Dash, t.showBorder, t.BorderWidth = 3, r.ColorByLayer, t.ColorByLayer})

@@ -307,6 +307,7 @@ Namespace DormeToCad.Objects
 
         If Me.AlphaPercent <> 100 Then
             immagine_coltexture = SetImageOpacity(Me.DIB, AlphaPercent)
+            gr.DrawImage(immagine_coltexture, rect_dest, rect_source, Drawing.GraphicsUnit.Pixel)
             brush_texture = New Drawing.TextureBrush(immagine_coltexture)
         Else
             brush_texture = New Drawing.TextureBrush(Me.DIB)
