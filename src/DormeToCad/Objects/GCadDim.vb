@@ -1002,6 +1002,7 @@ segV:
 
             Case EnumQuoteType.EAngle
 
+                Stop
                 GeoMath.az(p_0PixCoord, p_1PixCoord, p_2PixCoord)
 
                 Dim segmentLength As Single = GeoMath.DistanceDouble(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X, p_2PixCoord.Y)
