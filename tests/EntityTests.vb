@@ -125,6 +125,15 @@ Public Class EntityTests
                 d.dwPicture(20, 20, wide, 40, 20, 6).Draw()
                 Assert.Equal({False, True}, {Host.IsRed(px(22, 30)), Host.IsRed(px(40, 30))})
             End Using
+            ' The picture as the bitmap fill of a circle and a rectangle at Transparency 90 stays
+            ' nearly opaque.
+            d.Cls()
+            Dim c = d.AddCircle(30, 50, 15, Color.Black, file), r = d.AddRect(60, 40, 90, 60, Color.Black, file)
+            c.Transparency = 90
+            r.Transparency = 90
+            c.Draw()
+            r.Draw()
+            Assert.Equal({True, True}, {Host.IsRed(px(30, 50)), Host.IsRed(px(75, 50))})
         End Using
     End Sub
 
@@ -194,24 +203,6 @@ Public Class EntityTests
             Dim y = CInt(d.yToPix(50))
             Dim left = d.BMP.GetPixel(CInt(d.xToPix(33)), y), right = d.BMP.GetPixel(CInt(d.xToPix(67)), y)
             Assert.True(left.R > left.B + 100 AndAlso right.B > right.R + 100)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub BitmapFillsOfCircleAndRectangleAtTransparency90AreNearlyOpaque()
-        Using h As New Host(), img As New Bitmap(8, 8)
-            Using g = Graphics.FromImage(img)
-                g.Clear(Color.Red)
-            End Using
-            Dim file = Path.GetTempFileName() & ".png"
-            img.Save(file)
-            Dim d = h.Doc
-            Dim c = d.AddCircle(30, 50, 15, Color.Black, file), r = d.AddRect(60, 40, 90, 60, Color.Black, file)
-            c.Transparency = 90
-            r.Transparency = 90
-            c.Draw()
-            r.Draw()
-            Assert.Equal({True, True}, {Host.IsRed(d.BMP.GetPixel(h.Pix(30, 50).X, h.Pix(30, 50).Y)), Host.IsRed(d.BMP.GetPixel(h.Pix(75, 50).X, h.Pix(75, 50).Y))})
         End Using
     End Sub
 
