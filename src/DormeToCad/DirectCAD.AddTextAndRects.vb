@@ -222,7 +222,7 @@ Partial Public Class DirectCAD
         End Function
 
         Public Function GetAngle(ln As GCadLine) As Single
-            Return GeoMath.TriangleArea(New System.Drawing.PointF(ln.P0.x, ln.P0.y), New System.Drawing.PointF(ln.P1.x, ln.P1.y), New System.Drawing.PointF(ln.P1.x, ln.P0.y))
+            Return GeoMath.DirectionAngle(New System.Drawing.PointF(ln.P0.x, ln.P0.y), New System.Drawing.PointF(ln.P1.x, ln.P1.y), New System.Drawing.PointF(ln.P1.x, ln.P0.y))
         End Function
 
     End Class

@@ -303,7 +303,7 @@ Partial Public Class DirectCAD
         p2.Y = yPixToPt(y2)
         p3.X = p2.X
         p3.Y = p1.Y
-        Angle = GeoMath.TriangleArea(p1, p2, p3) - 180
+        Angle = GeoMath.DirectionAngle(p1, p2, p3) - 180
         ' The distance is in drawing units, since both points have been converted from pixels.
         d = Math.Sqrt(Math.Pow(p2.X - p1.X, 2) + Math.Pow(p2.Y - p1.Y, 2))
     End Sub

@@ -70,7 +70,7 @@ Namespace DormeToCad
         ''' <summary>
         ''' The same angle as AngleAtVertex, for points, in [0, 360).
         ''' </summary>
-        Public Shared Function TriangleArea(o As PointF, p As PointF, r As PointF) As Single
+        Public Shared Function DirectionAngle(o As PointF, p As PointF, r As PointF) As Single
             Dim a As Single = AngleAtVertex(New Coord With {.X = o.X, .Y = o.Y}, New Coord With {.X = p.X, .Y = p.Y}, Nothing)
             If a < 0 Then a += 360
             Return a
@@ -79,7 +79,7 @@ Namespace DormeToCad
         ''' <summary>
         ''' Angle at b between b→a and b→c, in [0, 180].
         ''' </summary>
-        Public Shared Function az(a As Coord, b As Coord, c As Coord) As Double
+        Public Shared Function AngleBetween(a As Coord, b As Coord, c As Coord) As Double
             Dim d As Double = Math.Abs(AngleAtVertex(b, a, Nothing) - AngleAtVertex(b, c, Nothing))
             If d > 180 Then d = 360 - d
             Return d
@@ -89,7 +89,7 @@ Namespace DormeToCad
         ''' Foot of the perpendicular from (px, py) on the infinite line through (x1, y1) and
         ''' (x2, y2). A line of zero length gives its first point.
         ''' </summary>
-        Public Shared Function bz(x1 As Double, y1 As Double, x2 As Double, y2 As Double, px As Double, py As Double) As Coord
+        Public Shared Function PerpendicularFoot(x1 As Double, y1 As Double, x2 As Double, y2 As Double, px As Double, py As Double) As Coord
             Dim result As Coord
             Dim dx As Double = x2 - x1, dy As Double = y2 - y1
             Dim len2 As Double = dx * dx + dy * dy
@@ -383,15 +383,15 @@ Namespace DormeToCad
         ''' <summary>
         ''' Radians to degrees.
         ''' </summary>
-        Public Shared Function a(radians As Double) As Single
+        Public Shared Function RadiansToDegrees(radians As Double) As Single
             Return CoordHelper.SinglToRadian(CSng(radians))
         End Function
 
-        Public Shared Function e(p As GCadPoint) As Coord
+        Public Shared Function PointToCoord(p As GCadPoint) As Coord
             Return CoordHelper.GCadPntToCoord(p)
         End Function
 
-        Friend Shared ReadOnly Property Instance As StrokeFont
+        Friend Shared ReadOnly Property DefaultStrokeFont As StrokeFont
             Get
                 Return CoordHelper.DefaultStrokeFont
             End Get

@@ -83,7 +83,7 @@ Partial Public Class GCadDim
 
     Public ReadOnly Property Angle As Single
         Get
-            Return GeometryHelper.a(Math.Atan2(P1.x - P0.x, -P1.y + P0.y)) - 90
+            Return GeometryHelper.RadiansToDegrees(Math.Atan2(P1.x - P0.x, -P1.y + P0.y)) - 90
         End Get
     End Property
 
@@ -472,8 +472,8 @@ segV:
                 DY = P1.X - P2.X
                 offY = P1.Y - P2.Y
 
-                Vt = GeoMath.bz(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P0.X, P0.Y)
-                Vt1 = GeoMath.bz(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P1.X, P1.Y)
+                Vt = GeoMath.PerpendicularFoot(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P0.X, P0.Y)
+                Vt1 = GeoMath.PerpendicularFoot(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P1.X, P1.Y)
 
                 V0 = P0
                 V1 = Vt
@@ -634,7 +634,7 @@ segV:
                     P2.x = P1.x
                     P2.y = P1.y
 
-                    GeoMath.bz(P0.x, P0.y, P1.x, P1.y, P2.x, P2.y)
+                    GeoMath.PerpendicularFoot(P0.x, P0.y, P1.x, P1.y, P2.x, P2.y)
 
                     baseLine = New GCadLine
                     baseLine.P0 = P0
@@ -747,9 +747,9 @@ segV:
         XLen = CAD.xToPix(TmpD) - CAD.xToPix(0.0)
         If XLen < 1 Then XLen = 3
 
-        X0 = GeometryHelper.e(Vertex(0))
-        X1 = GeometryHelper.e(Vertex(1))
-        X2 = GeometryHelper.e(Vertex(2))
+        X0 = GeometryHelper.PointToCoord(Vertex(0))
+        X1 = GeometryHelper.PointToCoord(Vertex(1))
+        X2 = GeometryHelper.PointToCoord(Vertex(2))
 
         p_0PixCoord = CAD.CoordRealToPixCoord(X0)
         p_1PixCoord = CAD.CoordRealToPixCoord(X1)
@@ -906,8 +906,8 @@ segV:
                 offY = X1.Y - X2.Y
 
                 ' Same construction as in Quota2Linee, in real coordinates.
-                InizioQuota = GeoMath.bz(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X0.X, X0.Y)
-                FineQuota = GeoMath.bz(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X1.X, X1.Y)
+                InizioQuota = GeoMath.PerpendicularFoot(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X0.X, X0.Y)
+                FineQuota = GeoMath.PerpendicularFoot(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X1.X, X1.Y)
 
                 MyDim = GeoMath.DistanceDouble(X0.X, X0.Y, X1.X, X1.Y)
 
@@ -1003,7 +1003,7 @@ segV:
             Case EnumQuoteType.EAngle
 
                 Stop
-                GeoMath.az(p_0PixCoord, p_1PixCoord, p_2PixCoord)
+                GeoMath.AngleBetween(p_0PixCoord, p_1PixCoord, p_2PixCoord)
 
                 Dim segmentLength As Single = GeoMath.DistanceDouble(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X, p_2PixCoord.Y)
                 DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X, p_2PixCoord.Y, isDXF)

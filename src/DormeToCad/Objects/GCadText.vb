@@ -388,7 +388,7 @@ Namespace DormeToCad.Objects
 
             AltX = 230
             AltY = 200
-            numd = GeometryHelper.Instance.GetAdvance(cAdd)
+            numd = GeometryHelper.DefaultStrokeFont.GetAdvance(cAdd)
 
             If numd >= 1 Then
                 ' disegna ogni valore
@@ -401,7 +401,7 @@ Namespace DormeToCad.Objects
                     While z <= cont
 
                         ' rileva le coordinate del punto successivo
-                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.Instance.GetPointAt(cAdd, z)
+                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.DefaultStrokeFont.GetPointAt(cAdd, z)
                         Dim xSingle As Single = myPoint.X
                         Dim ySingle As Single = myPoint.Y
 
