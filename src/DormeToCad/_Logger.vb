@@ -23,7 +23,7 @@ Public Class _Logger
 
     End Function
 
-    Private Sub Log(a As String, b As String)
+    Private Sub Log(level As String, msg As String)
         ' Debug state is checked on every call, so logging follows DebugOn as it changes at
         ' runtime.
         If AppUtilities.CadInstance Is Nothing Then
@@ -37,7 +37,7 @@ Public Class _Logger
 
             ' Appends when the file exists, otherwise creates it.
             Using xWriter As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(Me.FileName, Me.Exists())
-                xWriter.WriteLine(DateTime.Now.ToString(StringTable.a(5932)) & StringTable.a(5950) & a & StringTable.a(5950) & b)
+                xWriter.WriteLine(DateTime.Now.ToString(StringTable.a(5932)) & StringTable.a(5950) & level & StringTable.a(5950) & msg)
                 xWriter.Close()
             End Using
 
