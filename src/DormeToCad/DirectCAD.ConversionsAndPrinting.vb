@@ -397,14 +397,14 @@ Namespace DormeToCad
         ''' </summary>
         Friend Sub StartPrint(ByVal pageObjects As List(Of List(Of Objects.GCadObjBase)), ByVal pageOrder As Queue(Of Short))
             AddHandler PrintDocument.PrintPage, AddressOf Me.OnPrintQueuedPage
-            _objectStack = pageObjects
-            _keyQueue = pageOrder
+            _pageObjects = pageObjects
+            _pageOrder = pageOrder
             PrintDocument.Print()
             RemoveHandler PrintDocument.PrintPage, AddressOf Me.OnPrintQueuedPage
         End Sub
         Private Sub OnPrintQueuedPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
             ' An empty queue makes Dequeue throw. An index outside pageObjects throws as well.
-            ImportObjects(_objectStack(_keyQueue.Dequeue()), False)
+            ImportObjects(_pageObjects(_pageOrder.Dequeue()), False)
 
             ' The zoom runs after the import, so it applies with this page's objects loaded.
             Zoom(DirectCAD.CmdViewing.VIEW_ZOOM_PRINTING)
@@ -427,7 +427,7 @@ Namespace DormeToCad
 
             ' Another page is requested only while entries remain, so the job ends after the last
             ' index.
-            If _keyQueue.Count > 0 Then
+            If _pageOrder.Count > 0 Then
 
                 e.HasMorePages = True
 

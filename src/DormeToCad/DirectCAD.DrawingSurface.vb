@@ -576,10 +576,10 @@ Namespace DormeToCad
         Public Sub SetResize(ByVal ClientSize As System.Drawing.Size)
 
             Try
-                ' The viewport box is inset by ObjectCounter on every side. With a client size of
-                ' 800x600 and ObjectCounter = 10, the box is 10,10 to 790,590. Both viewport calls
+                ' The viewport box is inset by ViewportMargin on every side. With a client size of
+                ' 800x600 and ViewportMargin = 10, the box is 10,10 to 790,590. Both viewport calls
                 ' run before the new client size is stored.
-                Call SetBoxViewPort(ObjectCounter, ObjectCounter, ClientSize.Width - ObjectCounter, ClientSize.Height - ObjectCounter) 'Setta il rettangolo perimetrale
+                Call SetBoxViewPort(ViewportMargin, ViewportMargin, ClientSize.Width - ViewportMargin, ClientSize.Height - ViewportMargin) 'Setta il rettangolo perimetrale
                 Call SetViewPort() 'Setta la vista
                 ' The size is stored only if both viewport calls succeed. If either throws, the
                 ' old size stays and DrawAll is skipped, because the exception is discarded.

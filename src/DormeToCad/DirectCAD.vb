@@ -102,20 +102,20 @@ Namespace DormeToCad
         Private ClipBoxPoints As RectangleF
         Friend _clientWidth, _clientHeight As Integer
         Private _documentName As String
-        Private _isSessionOpen As Boolean
+        Private _isDirty As Boolean
         Private _drawingName As String
         Private _tolerancePixels As Integer
         Private _lineStyleIndex As Integer
         Private _isShapeOpen As Boolean
         Private _drawImmediately As Boolean
         Private _cursorPen As Pen
-        Private ObjectCounter As Integer
+        Private ViewportMargin As Integer
         Dim _imageCache As Dictionary(Of String, Image)
         Dim _isPrinting As Boolean
         Dim _pageWidth As Integer
         Dim _pageHeight As Integer
-        Dim _objectStack As List(Of List(Of Objects.GCadObjBase))
-        Dim _keyQueue As Queue(Of Short)
+        Dim _pageObjects As List(Of List(Of Objects.GCadObjBase))
+        Dim _pageOrder As Queue(Of Short)
         Dim _objects As List(Of Objects.GCadObjBase)
         Friend DrawingCanvas As Canvas
 
@@ -183,10 +183,10 @@ Namespace DormeToCad
 
         Friend Property IsDirty As Boolean
             Get
-                Return _isSessionOpen
+                Return _isDirty
             End Get
             Set(value As Boolean)
-                _isSessionOpen = value
+                _isDirty = value
             End Set
         End Property
 
@@ -396,7 +396,7 @@ Namespace DormeToCad
             ' The tolerance is measured in screen pixels, not world units.
             _tolerancePixels = 10 'Pixel
             Me._lineStyleIndex = 0
-            ObjectCounter = 0
+            ViewportMargin = 0
             _imageCache = New Dictionary(Of String, Image)
             _isPrinting = False
             PrintPreview = False
@@ -427,7 +427,7 @@ Namespace DormeToCad
             _drawingName = GCadRS.GetResource(482, "GCADENGINE")
             _tolerancePixels = 10 'Pixel
             Me._lineStyleIndex = 0
-            ObjectCounter = 0
+            ViewportMargin = 0
             _imageCache = New Dictionary(Of String, Image)
             _isPrinting = False
             PrintPreview = False
