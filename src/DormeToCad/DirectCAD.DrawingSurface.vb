@@ -82,7 +82,7 @@ Namespace DormeToCad
         ''' <param name="a">Angolo di rotazione antiorario</param>
         ''' <param name="AlignH">Allineamento Orizzontale del punto di inserimento</param>
         ''' <param name="AlignV">Allineamento Verticale del punto di inserimento</param>
-        Private Sub DrawText2(ByRef txt As String, ByRef x As Single, ByRef y As Single, ByRef h As Single, ByRef a As Single,
+        Private Sub DrawTextAtPixel(ByRef txt As String, ByRef x As Single, ByRef y As Single, ByRef h As Single, ByRef a As Single,
                  Optional ByVal AlignH As GCadText.HEnumAlign = GCadText.HEnumAlign.Left, Optional ByVal AlignV As GCadText.VEnumAlign = GCadText.VEnumAlign.Middle)
 
             Dim t As New GCadText
@@ -159,13 +159,13 @@ Namespace DormeToCad
         ''' <summary>
         ''' Vedi GBox.ToRk
         ''' </summary>
-        Private Sub AddPoint2(ByRef Pg As RkObj, ByRef w As Double, ByRef h As Double)
+        Private Sub AddRkPoint(ByRef Pg As RkObj, ByRef x As Double, ByRef y As Double)
             ' npt is both the count and the upper bound of PT. Each call grows the array by one
             ' element, copying it.
             Pg.npt = Pg.npt + 1
             ReDim Preserve Pg.PT(Pg.npt)
-            Pg.PT(Pg.npt).X = w
-            Pg.PT(Pg.npt).Y = h
+            Pg.PT(Pg.npt).X = x
+            Pg.PT(Pg.npt).Y = y
         End Sub
 
         ''' <summary>
@@ -247,7 +247,7 @@ Namespace DormeToCad
         ''' Restituisce il controllo all'oggetto immagine definito nella lista dei BMP, se l'oggetto è già caricato.
         ''' </summary>
         ''' <param name="sPath">File Name</param>
-        Private Function LoadImage(ByVal sPath As String, Optional ByVal _img_ As System.Drawing.Image = Nothing) As System.Drawing.Image
+        Private Function LoadImage(ByVal sPath As String, Optional ByVal img As System.Drawing.Image = Nothing) As System.Drawing.Image
 
             ' With no cache, nothing is loaded, and Nothing is returned even when an image is
             ' supplied.
@@ -260,38 +260,38 @@ Namespace DormeToCad
             If Not _imageCache.ContainsKey(sPath) Then
                 ' Image.FromFile keeps the file locked while the image lives, and a cached image
                 ' lives as long as the cache.
-                If _img_ Is Nothing Then _img_ = Drawing.Image.FromFile(sPath)
+                If img Is Nothing Then img = Drawing.Image.FromFile(sPath)
 
                 ' Tag 274 is the EXIF Orientation tag. Only one rotation is applied (Exit For),
                 ' mirrored orientations are left unchanged, and the tag is not reset after
                 ' rotating. A caller-supplied image is rotated in place and then held by the
                 ' cache.
-                For Each i As PropertyItem In _img_.PropertyItems
+                For Each i As PropertyItem In img.PropertyItems
 
                     Select Case i.Id
                         Case 5029, 274
 
                             ' Only the first byte of the value is read. The orientations handled
                             ' here (3, 6, 8) fit in it.
-                            Dim ImgO As Integer = i.Value(0)
+                            Dim orientation As Integer = i.Value(0)
 
-                            Select Case ImgO
+                            Select Case orientation
                                 Case 6
 
                                     'horizontal
-                                    _img_.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                                    img.RotateFlip(RotateFlipType.Rotate90FlipNone)
                                     Exit For
 
                                 Case 8
 
                                     'back
-                                    _img_.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                                    img.RotateFlip(RotateFlipType.Rotate270FlipNone)
                                     Exit For
 
                                 Case 3
 
                                     'upside down
-                                    _img_.RotateFlip(RotateFlipType.Rotate180FlipNone)
+                                    img.RotateFlip(RotateFlipType.Rotate180FlipNone)
                                     Exit For
 
                             End Select
@@ -300,9 +300,9 @@ Namespace DormeToCad
 
                 Next
 
-                _imageCache.Add(sPath, _img_)
+                _imageCache.Add(sPath, img)
 
-                Return _img_
+                Return img
 
             Else
                 Return _imageCache.Item(sPath)
@@ -472,17 +472,17 @@ Namespace DormeToCad
         ''' Erases the bitmap and the drawing the lay on that bitmap.
         ''' </summary>
         Private Sub RecreateBitmap()
-            Dim e As New Size(_clientWidth, _clientHeight)
+            Dim size As New Size(_clientWidth, _clientHeight)
 
             ' A Bitmap cannot have a zero dimension, so if either side is zero both become 1. For
             ' example, 800x0 becomes 1x1.
-            If e.Height = 0 OrElse e.Width = 0 Then e.Height = 1 : e.Width = 1
+            If size.Height = 0 OrElse size.Width = 0 Then size.Height = 1 : size.Width = 1
 
             ' The old bitmap is disposed here, so any reference to it (such as one received
             ' through PaintComplete) becomes unusable after a resize.
             If Me.BMP IsNot Nothing Then BMP.Dispose()
 
-            BMP = New Bitmap(e.Width, e.Height)
+            BMP = New Bitmap(size.Width, size.Height)
         End Sub
 
         ''' <summary>
@@ -530,12 +530,12 @@ Namespace DormeToCad
             ' Until Init sets ViewReady, the call does nothing and the previous view is kept.
             If ViewReady Then
 
-                Dim tempo As Double
+                Dim tmp As Double
 
                 ' The bounds are ByRef, so a reversed pair is swapped in the caller's variables
                 ' too. After the swaps the rectangle never has a negative width or height.
-                If xmin > xmax Then tempo = xmax : xmax = xmin : xmin = tempo 'Swap di xmin e xmax
-                If ymin > ymax Then tempo = ymax : ymax = ymin : ymin = tempo 'Swap di ymin e ymax
+                If xmin > xmax Then tmp = xmax : xmax = xmin : xmin = tmp 'Swap di xmin e xmax
+                If ymin > ymax Then tmp = ymax : ymax = ymin : ymin = tmp 'Swap di ymin e ymax
 
                 ' Only one previous view is kept; each call overwrites it.
                 _previousViewRect = _viewRect
