@@ -11,16 +11,16 @@ Partial Public Class DirectCAD
     ''' <summary>
     ''' Filter of the DXF file dialogs.
     ''' </summary>
-    Private Const cDIRECTCAD009 As String = "DXF (*.dxf)|*.dxf"
+    Private Const DxfFileFilter As String = "DXF (*.dxf)|*.dxf"
     ''' <summary>
     ''' Font of imported DXF texts: the DXF standard style, drawn with the stroke font.
     ''' </summary>
     Private Const cStandardFont As String = "Standard"
-    Private Const FileNameLogC As String = "Log file opened"
+    Private Const LogOpenedMessage As String = "Log file opened"
     ''' <summary>
     ''' Program that shows the log file: Notepad on Windows, the desktop's opener elsewhere.
     ''' </summary>
-    Private Shared ReadOnly StrFileName As String = If(Environment.OSVersion.Platform = PlatformID.Win32NT, "notepad.exe", "xdg-open")
+    Private Shared ReadOnly LogViewer As String = If(Environment.OSVersion.Platform = PlatformID.Win32NT, "notepad.exe", "xdg-open")
 
 #Region "File"
 
@@ -30,9 +30,8 @@ Partial Public Class DirectCAD
     ''' objects are kept in either case.
     ''' </summary>
     Public Function DXFImport() As Boolean
-        Dim myRet As Boolean = False
         Dim fd As New OpenFileDialog With {
-                .Filter = cDIRECTCAD009
+                .Filter = DxfFileFilter
         }
         If fd.ShowDialog() <> DialogResult.OK Then Exit Function
 
@@ -74,14 +73,14 @@ Partial Public Class DirectCAD
                     If InStr(dxfe.Text, "\f") Then
                         dxfe.Text = dxfe.Text.Replace("\f", "")
                         While dxfe.Text.Contains(";")
-                            Dim Str1() As String = dxfe.Text.Split(";")
-                            Dim str2() As String = Str1(0).Split("|")
-                            Dim FontName As String = str2(0).Replace("f", "")
-                            Dim b4 As Boolean = CBool(str2(1).Replace("b", ""))
-                            Dim i4 As Boolean = CBool(str2(2).Replace("i", ""))
-                            Dim c As Boolean = CBool(str2(3).Replace("c", ""))
-                            TextDXF = Str1(1)
-                            dxfe.Text = dxfe.Text.Replace(Str1(0) & ";", "")
+                            Dim parts() As String = dxfe.Text.Split(";")
+                            Dim fields() As String = parts(0).Split("|")
+                            Dim FontName As String = fields(0).Replace("f", "")
+                            Dim isBold As Boolean = CBool(fields(1).Replace("b", ""))
+                            Dim isItalic As Boolean = CBool(fields(2).Replace("i", ""))
+                            Dim c As Boolean = CBool(fields(3).Replace("c", ""))
+                            TextDXF = parts(1)
+                            dxfe.Text = dxfe.Text.Replace(parts(0) & ";", "")
                         End While
                     Else
                         TextDXF = dxfe.Text
@@ -104,17 +103,17 @@ Partial Public Class DirectCAD
                     t.ColorByLayer = dxfe.ColorByLayer
 
                 Case ClassDXF2.EnumTipo.Arc, ClassDXF2.EnumTipo.EArcc
-                    Dim startarc As Double
+                    Dim sweep As Double
                     ' This makes the sweep positive when the arc crosses 0 degrees. For example,
                     ' start 350 and end 10 gives 10 + 360 - 350 = 20, so the end passed on is 370.
                     If dxfe.Angle2 < dxfe.Angle Then
-                        startarc = Abs(dxfe.Angle2 + 360 - dxfe.Angle)
+                        sweep = Abs(dxfe.Angle2 + 360 - dxfe.Angle)
                     Else
-                        startarc = Abs(dxfe.Angle2 - dxfe.Angle)
+                        sweep = Abs(dxfe.Angle2 - dxfe.Angle)
                     End If
                     ' The arc radius is carried in the TextHeight field.
                     Dim ar = Me.AddArc(dxfe.Vert(0).X, dxfe.Vert(0).Y, dxfe.TextHeight, dxfe.Angle,
-                                  dxfe.Angle + startarc, Color.FromArgb(dxfe.Color))
+                                  dxfe.Angle + sweep, Color.FromArgb(dxfe.Color))
                     ar.LayerName = dxfe.Layer
                     ar.ColorByLayer = dxfe.ColorByLayer
                 Case ClassDXF2.EnumTipo.ECircle
@@ -158,8 +157,7 @@ Partial Public Class DirectCAD
         Call Me.Zoom(CmdViewing.VIEW_ZOOM_EXTENTS)
 
 
-        myRet = True
-        Return myRet
+        Return True
     End Function
 
     ''' <summary>
@@ -168,7 +166,7 @@ Partial Public Class DirectCAD
     ''' </summary>
     Public Function DXFExportGUI(ByVal fileName As String) As String
         If String.IsNullOrEmpty(fileName) Then
-            Using fd As New SaveFileDialog With {.Filter = cDIRECTCAD009}
+            Using fd As New SaveFileDialog With {.Filter = DxfFileFilter}
                 If fd.ShowDialog() <> DialogResult.OK Then Return ""
                 fileName = fd.FileName
             End Using
@@ -194,8 +192,8 @@ Partial Public Class DirectCAD
     End Function
 
     Public Sub ShowLog()
-        AppUtilities.Logger.Info(FileNameLogC)
-        System.Diagnostics.Process.Start(StrFileName, AppUtilities.Logger.FileName)
+        AppUtilities.Logger.Info(LogOpenedMessage)
+        System.Diagnostics.Process.Start(LogViewer, AppUtilities.Logger.FileName)
     End Sub
 
     Public Sub ShowObjectsProperties(parent As Form)
@@ -282,7 +280,6 @@ Partial Public Class DirectCAD
         Dim p1 As New PointF
         Dim p2 As New PointF
         Dim p3 As New PointF
-        Dim x As Single
         gr = Graphics.FromImage(BMP)
         p = New Pen(Brushes.Black) With {
                 .DashStyle = DashStyle.Dash
@@ -293,13 +290,9 @@ Partial Public Class DirectCAD
         OnObjectInvalidated(Me, EventArgs.Empty)
         BMP = CType(B.Clone(), Bitmap)
         B.Dispose()
-        x = x1
-        p1.X = xPixToPt(x)
-        x1 = x
+        p1.X = xPixToPt(x1)
         p1.Y = yPixToPt(y1)
-        x = x2
-        p2.X = xPixToPt(x)
-        x2 = x
+        p2.X = xPixToPt(x2)
         p2.Y = yPixToPt(y2)
         p3.X = p2.X
         p3.Y = p1.Y
