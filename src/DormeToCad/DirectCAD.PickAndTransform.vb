@@ -16,8 +16,8 @@ Namespace DormeToCad
 
             ' The mouse pixel position is converted once here, so IsInside is called with the
             ' converted values.
-            Dim d0 As Single = xPixToPt(x)
-            Dim d1 As Single = yPixToPt(y)
+            Dim worldX As Single = xPixToPt(x)
+            Dim worldY As Single = yPixToPt(y)
 
             Dim list As New List(Of GCadObjBase)
 
@@ -77,7 +77,7 @@ Namespace DormeToCad
             list.Reverse()
 
             For Each m As GCadObjBase In list
-                If m.IsInside(d0, d1) Then
+                If m.IsInside(worldX, worldY) Then
                     Return m
                 End If
             Next

@@ -123,16 +123,16 @@ Partial Public Class DirectCAD
             End If
             Dim CoordsSource() As Coord
             Dim NP = pp.Length
-            Dim p2 As Integer
+            Dim k As Integer
             ReDim CoordsSource(NP - 1)
 
-            p2 = 0
-            While p2 <= (NP - 1)
+            k = 0
+            While k <= (NP - 1)
                 ' A Nothing entry in pp leaves a default Coord at that index.
-                If pp(p2) IsNot Nothing Then
-                    CoordsSource(p2) = GCadPointToCoord(pp(p2))
+                If pp(k) IsNot Nothing Then
+                    CoordsSource(k) = GCadPointToCoord(pp(k))
                 End If
-                p2 += 1
+                k += 1
             End While
 
             Dim Box As Box
@@ -170,15 +170,14 @@ Partial Public Class DirectCAD
             End Select
 
             ' The last sampled coord is dropped, so 41 coords become 40 output points.
-            Dim OutputDoc(vertici.Length - 2) As Objects.GCadPoint
+            Dim points(vertici.Length - 2) As Objects.GCadPoint
             i = 0
             While i <= vertici.Length - 2
-                OutputDoc(i) = New Objects.GCadPoint()
-                OutputDoc(i) = CoordToGCadPoint(vertici(i))
+                points(i) = CoordToGCadPoint(vertici(i))
                 i += 1
             End While
 
-            Return OutputDoc
+            Return points
         Catch ex As ArgumentException
             AppUtilities.Logger.Err(ex.Message)
         End Try
