@@ -104,16 +104,16 @@ Partial Public Class DirectCAD
     ''' (millimetres in the print handlers): strings in black in their font, lines as hairlines.
     ''' </summary>
     Public Sub DrawPrePrint()
-        Dim tp As String = "", strv As String = "", fntn As String = "", fnts, x, y, x1, y1, x2, y2 As Single
+        Dim kind As String = "", text As String = "", fontName As String = "", fontSize, x, y, x1, y1, x2, y2 As Single
         For i As Integer = 1 To mDLG.PrePrintCount
-            mDLG.GetPPData(i, tp, strv, fntn, fnts, x, y, x1, y1, x2, y2)
-            If tp = StringTable.GetString(5516) Then
+            mDLG.GetPPData(i, kind, text, fontName, fontSize, x, y, x1, y1, x2, y2)
+            If kind = StringTable.GetString(5516) Then
                 ' Placed through the transform, as GCadText.DrawText does: Mono's DrawString
                 ' takes its point in device units when PageUnit is not Pixel.
                 Dim state As Drawing2D.GraphicsState = PrintGr.Save()
                 PrintGr.TranslateTransform(x, y)
-                Using f As New Font(fntn, fnts)
-                    PrintGr.DrawString(strv, f, Brushes.Black, 0, 0)
+                Using f As New Font(fontName, fontSize)
+                    PrintGr.DrawString(text, f, Brushes.Black, 0, 0)
                 End Using
                 PrintGr.Restore(state)
             Else
@@ -169,55 +169,55 @@ Partial Public Class DirectCAD
         Next o
     End Sub
     Public Function ObjectsSelectByLayer(layname As String) As Integer
-        Dim nreturn As Integer
+        Dim count As Integer
         Dim l As String
         ' Layer names are compared case-insensitively. Objects on other layers keep their current
         ' selection.
         l = layname.ToLower
         For Each o As GCadObjBase In _objects
             If o.LayerName IsNot Nothing AndAlso o.LayerName.ToLower = l Then
-                nreturn += 1
+                count += 1
                 o.ShowGrips = True
             End If
         Next o
-        Return nreturn
+        Return count
     End Function
 
     Public Function ObjectsSelectByRect(rec As RectangleF) As Integer
-        Dim nreturn As Integer
+        Dim count As Integer
         Dim pPoints As Objects.GCadPoint()
         Dim c, ind As Integer
-        Dim e As GCadObjBase
+        Dim obj As GCadObjBase
         For j = 0 To _objects.Count - 1
-            e = _objects(j)
-            Select Case e.Type
+            obj = _objects(j)
+            Select Case obj.Type
                 ' These types are tested by their bounding rectangle overlapping rec; all other
                 ' types need at least one vertex inside rec.
                 Case ClassEnum.EnumObjectType.EPoint, ClassEnum.EnumObjectType.EImage, ClassEnum.EnumObjectType.ERectangle, ClassEnum.EnumObjectType.EText
-                    If e.Rectangle.IntersectsWith(rec) Then
-                        nreturn += 1
-                        e.ShowGrips = True
+                    If obj.Rectangle.IntersectsWith(rec) Then
+                        count += 1
+                        obj.ShowGrips = True
                     End If
                 Case Else
-                    pPoints = e.Vertex
+                    pPoints = obj.Vertex
                     c = pPoints.Length - 1
                     For ind = 0 To c
                         ' Null vertices are skipped, and Exit For ensures an object is counted
                         ' once even when several vertices are inside.
                         If pPoints(ind) IsNot Nothing Then
                             If rec.Contains(pPoints(ind).x, pPoints(ind).y) Then
-                                nreturn += 1
-                                e.ShowGrips = True
+                                count += 1
+                                obj.ShowGrips = True
                                 Exit For
                             End If
                         End If
                     Next
             End Select
         Next
-        Return nreturn
+        Return count
     End Function
     Public Function getAllObjects() As List(Of GCadObjBase)
-        Dim strike As List(Of GCadObjBase) = New List(Of GCadObjBase)
+        Dim clones As List(Of GCadObjBase) = New List(Of GCadObjBase)
         Dim pt As GCadPoint
 
         ' Object types not listed below, such as EImage, are left out of the returned list.
@@ -225,46 +225,46 @@ Partial Public Class DirectCAD
             Select Case o.Type
                 Case ClassEnum.EnumObjectType.EPoint
                     pt = CType(o, GCadPoint)
-                    strike.Add(pt.Clone())
+                    clones.Add(pt.Clone())
                 Case ClassEnum.EnumObjectType.ELine
                     Dim objLine As GCadLine = CType(o, GCadLine)
-                    strike.Add(objLine.Clone())
+                    clones.Add(objLine.Clone())
                 Case ClassEnum.EnumObjectType.EText
                     Dim objText As GCadText = CType(o, GCadText)
-                    strike.Add(objText.Clone())
+                    clones.Add(objText.Clone())
                 Case ClassEnum.EnumObjectType.ECircle
                     Dim objCircle As GCadCircle = CType(o, GCadCircle)
-                    strike.Add(objCircle.Clone())
+                    clones.Add(objCircle.Clone())
                 Case ClassEnum.EnumObjectType.EArc
                     Dim objArc As GCadArc = CType(o, GCadArc)
-                    strike.Add(objArc.Clone())
+                    clones.Add(objArc.Clone())
                 Case ClassEnum.EnumObjectType.EPolygon
                     Dim objPoli As GCadPoligon = CType(o, GCadPoligon)
-                    strike.Add(objPoli.Clone())
+                    clones.Add(objPoli.Clone())
                 Case ClassEnum.EnumObjectType.EDim
                     Dim objDim As GCadDim = CType(o, GCadDim)
-                    strike.Add(objDim.Clone())
+                    clones.Add(objDim.Clone())
                 Case ClassEnum.EnumObjectType.EBezier
                     Dim objBez As GCadBezier = CType(o, GCadBezier)
-                    strike.Add(objBez.Clone())
+                    clones.Add(objBez.Clone())
                 Case ClassEnum.EnumObjectType.ERectangle
                     Dim objRect As GCadRectangle = CType(o, GCadRectangle)
-                    strike.Add(objRect.Clone())
+                    clones.Add(objRect.Clone())
                 Case ClassEnum.EnumObjectType.EArrow
                     Dim objArr As GCadArrow = CType(o, GCadArrow)
-                    strike.Add(objArr.Clone())
+                    clones.Add(objArr.Clone())
                 Case ClassEnum.EnumObjectType.EPrintToText
                     Dim objPrint As GCadPrintToRect = CType(o, GCadPrintToRect)
-                    strike.Add(objPrint.Clone())
+                    clones.Add(objPrint.Clone())
                 Case ClassEnum.EnumObjectType.EPool
                     Dim objPool As GCadPool = CType(o, GCadPool)
-                    strike.Add(objPool.Clone())
+                    clones.Add(objPool.Clone())
                 Case ClassEnum.EnumObjectType.ERegion
                     Dim objReg As GCadRegion = CType(o, GCadRegion)
-                    strike.Add(objReg.Clone())
+                    clones.Add(objReg.Clone())
             End Select
         Next
-        Return strike
+        Return clones
     End Function
     Friend Function GetDpiX() As Single
         ' Requires _hostForm to be set; the DPI is read from the host form.
