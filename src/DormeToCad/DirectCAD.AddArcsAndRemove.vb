@@ -77,8 +77,8 @@ Namespace DormeToCad
 		Public Sub RemoveSelectedObjects()
 			Dim ob As GCadObjBase
 			Dim dv As GCadDim
-			Dim cnt As Object
-			Dim col As New Collection
+			Dim id As Object
+			Dim ids As New Collection
 			' Selected dimensions with a vector font are gathered by their ID text, so the objects
 			' tagged with that ID go as well.
 			For Each ob In _objects
@@ -86,14 +86,14 @@ Namespace DormeToCad
 					If ob.ShowGrips = True Then
 						dv = ob
 						If dv.VectorFont = True Then
-							col.Add(dv.ID.ToString)
+							ids.Add(dv.ID.ToString)
 						End If
 					End If
 				End If
 			Next
 			' Each ID removes only the first object whose Tag matches it.
-			For Each cnt In col
-				RemoveObjectByTag(cnt)
+			For Each id In ids
+				RemoveObjectByTag(id)
 			Next
 			' Runs after the loops so the list is not changed while it is being enumerated. It
 			' removes every object whose grips are shown.

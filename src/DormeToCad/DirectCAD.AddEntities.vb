@@ -28,18 +28,18 @@ Partial Public Class DirectCAD
         ' The layer list is emptied first, so the copy holds exactly this instance's layers, in
         ' the same order.
         NewCad.Layers.Clear()
-        For Each il As GCadLayer In Layers
-            NewCad.Layers.Add(il)
+        For Each layer As GCadLayer In Layers
+            NewCad.Layers.Add(layer)
         Next
         ' Runs after the layers are filled and before any objects are added to NewCad._objects.
         NewCad.NewDocument(False)
-        For Each ig As GCadObjBase In _objects
-            If ig.Type = EnumObjectType.EPoint Then
-                Dim p = CType(ig, GCadPoint)
+        For Each obj As GCadObjBase In _objects
+            If obj.Type = EnumObjectType.EPoint Then
+                Dim p = CType(obj, GCadPoint)
                 NewCad._objects.Add(p.Clone())
             End If
-            If ig.Type = EnumObjectType.ELine Then
-                Dim p = CType(ig, GCadLine)
+            If obj.Type = EnumObjectType.ELine Then
+                Dim p = CType(obj, GCadLine)
                 NewCad._objects.Add(p.Clone())
             End If
         Next
@@ -183,8 +183,7 @@ Partial Public Class DirectCAD
     Public Function AddBezier(pt() As GCadPoint, BorderColor As Color, BezierType As EnumBezierType) As GCadPoligon
         Dim g = New GCadPoligon
         For i As Integer = 0 To pt.Length - 1
-            Dim pe = pt(i)
-            g.AddVertex(pe)
+            g.AddVertex(pt(i))
         Next
         g.IsBezier = True
         g.BorderColor = BorderColor
