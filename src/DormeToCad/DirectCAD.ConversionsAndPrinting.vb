@@ -114,23 +114,17 @@ Namespace DormeToCad
         Public Function CoordPixToRealPointF(ByVal p As Coord) As System.Drawing.PointF
 
 
-            Dim point2 As New System.Drawing.PointF(CType(xPixToPt(p.X), Single), CType(yPixToPt(CType(p.Y, Single)), Single))
-            Return point2
+            Return New System.Drawing.PointF(xPixToPt(p.X), yPixToPt(p.Y))
         End Function
         Public Function CoordRealToPixPointF(ByVal p As Coord) As System.Drawing.PointF
-            Dim point2 As New System.Drawing.PointF(CType(xToPix(p.X), Single), CType(yToPix(p.Y), Single))
-            Return point2
+            Return New System.Drawing.PointF(xToPix(p.X), yToPix(p.Y))
         End Function
 
         Public Function XYRealToPixPointF(ByVal xReal As Double, ByVal yReal As Double) As System.Drawing.PointF
-            Dim r As System.Drawing.PointF
-            r = New System.Drawing.PointF(xToPix(xReal), yToPix(yReal))
-            Return r
+            Return New System.Drawing.PointF(xToPix(xReal), yToPix(yReal))
         End Function
         Public Function XYPixToRealPointF(ByVal xPix As Single, ByVal yPix As Single) As System.Drawing.PointF
-            Dim r As System.Drawing.PointF
-            r = New System.Drawing.PointF(CType(xPixToPt(xPix), Single), CType(yPixToPt(yPix), Single))
-            Return r
+            Return New System.Drawing.PointF(xPixToPt(xPix), yPixToPt(yPix))
         End Function
         Public Function XYRealToPixCoord(ByVal xPix As Single, ByVal yPix As Single) As Coord
 
@@ -346,9 +340,9 @@ Namespace DormeToCad
 
                     ' Scale 1 maps one world unit to one page unit, which is a millimetre because
                     ' the print handlers set PageUnit to Millimeter.
-                    Me.Eye = CDbl(1) : PEye.Y = CDbl(1)
+                    Me.Eye = 1 : PEye.Y = 1
                     Me._pageWidth = zoomX
-                    PEye.X = CDbl(1)
+                    PEye.X = 1
                     _pageHeight = zoomY
                 Else
 
