@@ -132,9 +132,9 @@ Partial Public Class DirectCAD
         ' A missing file returns Nothing before any shape is created or buffered.
         If Not File.Exists(FileName) Then Return Nothing
 
-        Dim minPi As GCadPool
-        minPi = New GCadPool
-        With minPi
+        Dim picture As GCadPool
+        picture = New GCadPool
+        With picture
             .X = x
             .Y = y
             .File = FileName
@@ -148,23 +148,23 @@ Partial Public Class DirectCAD
             .yCentered = yCentered
         End With
         If (Me.UseBuffer OrElse Me._bufferPaused) AndAlso Not Me._drawImmediately Then
-            _objects.Add(minPi)
+            _objects.Add(picture)
         ElseIf Me._dxfMode Then
-            minPi.ToDXT(_dxfWriter)
+            picture.ToDXT(_dxfWriter)
         Else
-            minPi.Draw()
+            picture.Draw()
             If (Not Me._drawImmediately) Then RaiseEvent PaintComplete(Me, BMP)
 
         End If
-        Return minPi
+        Return picture
     End Function
 
     Function dwPicture(ByVal x As Double, ByVal y As Double, ByVal Img As Drawing.Image, ByVal Width As Double, ByVal Height As Double, Optional Stretch As Integer = 0, Optional MaskColor As Drawing.Color = Nothing, Optional ModifyBackColor As Drawing.Color = Nothing, Optional ModifyForeColor As Drawing.Color = Nothing, Optional yCentered As Boolean = False) As GCadPool
         If Img Is Nothing Then Return Nothing
 
-        Dim minPi As GCadPool
-        minPi = New GCadPool
-        With minPi
+        Dim picture As GCadPool
+        picture = New GCadPool
+        With picture
             .X = x
             .Y = y
             ' The name is built from the image hash code, for example hash 12345 gives "img12345".
@@ -174,22 +174,22 @@ Partial Public Class DirectCAD
             .Height = Height
             .Stretch = Stretch
             ' A clone is passed, so the stored picture does not share the caller's Image instance.
-            .DIB = LoadImage(minPi.File, CType(Img.Clone, System.Drawing.Image))
+            .DIB = LoadImage(picture.File, CType(Img.Clone, System.Drawing.Image))
             .MaskColor = MaskColor
             .BackColor = ModifyBackColor
             .ForeColor = ModifyForeColor
             .yCentered = yCentered
         End With
         If (Me.UseBuffer OrElse Me._bufferPaused) AndAlso Not Me._drawImmediately Then
-            _objects.Add(minPi)
+            _objects.Add(picture)
         ElseIf Me._dxfMode Then
-            minPi.ToDXT(_dxfWriter)
+            picture.ToDXT(_dxfWriter)
         Else
-            minPi.Draw()
+            picture.Draw()
             If (Not Me._drawImmediately) Then RaiseEvent PaintComplete(Me, BMP)
 
         End If
-        Return minPi
+        Return picture
     End Function
 
 
