@@ -20,7 +20,7 @@ Partial Public Class DirectCAD
         ' Nothing throws.
         Item.LayerName = CurrentLayer.LayerName
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         _objects.Add(Item)
 
         Return Item
@@ -52,7 +52,7 @@ Partial Public Class DirectCAD
         Item.Text = Text
         Item.LayerName = CurrentLayer.LayerName
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         Item.Font = New Font("Arial", 20)
 
         _objects.Add(Item)
@@ -104,7 +104,7 @@ Partial Public Class DirectCAD
         ' The handler is attached before the first Invalidate, so that call reaches
         ' OnObjectInvalidated.
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         _objects.Add(Item)
         ' Invalidate runs after the add, so the object is already in _objects when it fires.
         Item.Invalidate()
@@ -129,7 +129,7 @@ Partial Public Class DirectCAD
         Item.BorderWidth = DefaultBorderWidth
         Item.LayerName = CurrentLayer.LayerName
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         _objects.Add(Item)
         Item.Invalidate()
         Return Item
@@ -154,7 +154,7 @@ Partial Public Class DirectCAD
         Item.BorderWidth = DefaultBorderWidth
         Item.LayerName = CurrentLayer.LayerName
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         _objects.Add(Item)
         Item.Invalidate()
         Return Item
@@ -184,7 +184,7 @@ Partial Public Class DirectCAD
         Item.BorderWidth = DefaultBorderWidth
         Item.LayerName = CurrentLayer.LayerName
         AddHandler Item.Invalidated, AddressOf OnObjectInvalidated
-        Item.CAD = Me 'Me tel [Me] to [CAD]
+        Item.CAD = Me
         _objects.Add(Item)
         Item.Invalidate()
         Return Item
