@@ -42,20 +42,20 @@ Public Class HatchPattern
     End Function
 
     ''' <summary>
-    ''' Here fileName holds the pattern text itself, which also serves as the cache key.
+    ''' Here patternContent holds the pattern text itself, which also serves as the cache key.
     ''' </summary>
-    Private Shared Function GetPatternFromContent(ByVal fileName As String, Optional ByVal angle As Single = 0, Optional ByVal lineColor As Color = Nothing, Optional ByVal backColor As Color = Nothing, Optional ByVal factor As Single = 1.0F) As TextureBrush
+    Private Shared Function GetPatternFromContent(ByVal patternContent As String, Optional ByVal angle As Single = 0, Optional ByVal lineColor As Color = Nothing, Optional ByVal backColor As Color = Nothing, Optional ByVal factor As Single = 1.0F) As TextureBrush
 
-        If Not _patterns.ContainsKey(fileName) Then
-            _patterns.Add(fileName, New PatternEntry(fileName, angle, lineColor, backColor, factor, True))
+        If Not _patterns.ContainsKey(patternContent) Then
+            _patterns.Add(patternContent, New PatternEntry(patternContent, angle, lineColor, backColor, factor, True))
         Else
-            If Not (angle <> _patterns(fileName).Angle OrElse lineColor <> _patterns(fileName).LineColor OrElse backColor <> _patterns(fileName).BackColor OrElse factor <> _patterns(fileName).Scale) Then
-                Return _patterns(fileName).CreateBrush()
+            If Not (angle <> _patterns(patternContent).Angle OrElse lineColor <> _patterns(patternContent).LineColor OrElse backColor <> _patterns(patternContent).BackColor OrElse factor <> _patterns(patternContent).Scale) Then
+                Return _patterns(patternContent).CreateBrush()
             End If
-            _patterns(fileName).Update(angle, lineColor, backColor, factor)
+            _patterns(patternContent).Update(angle, lineColor, backColor, factor)
         End If
 
-        Return _patterns(fileName).CreateBrush()
+        Return _patterns(patternContent).CreateBrush()
     End Function
 
     '''<summary>
@@ -135,7 +135,7 @@ Public Class HatchPattern
         ' used when load from file
         Private Sub LoadFromFile()
             Dim line As String
-            Dim pp As Single()
+            Dim fields As Single()
             '' open the reader
             Dim sr As New IO.StreamReader(Source)
             '' read until the end of the stream
@@ -155,20 +155,20 @@ Public Class HatchPattern
                 '' check the length
                 If values.Length < 5 Then Continue Do
                 '' create the current hatch line
-                ReDim pp(values.Length - 1)
+                ReDim fields(values.Length - 1)
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
                     ' Every field, the angle too, is read with the fixed culture. A value that
                     ' does not parse throws out of the constructor.
                     If i = 0 Then
-                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
+                        fields(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     Else
-                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
+                        fields(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(5892)))
                     End If
                 Next
 
                 '' add to the list
-                _lines.Add(pp)
+                _lines.Add(fields)
             Loop
             '' close the stream
             sr.Dispose()
@@ -177,7 +177,7 @@ Public Class HatchPattern
         ' used when content is passed
         Private Sub LoadFromContent()
             Dim line As String
-            Dim pp As Single()
+            Dim fields As Single()
             '' open the reader
             Dim sr As IO.StringReader = New System.IO.StringReader(Source)
             '' read until the end of the stream
@@ -195,18 +195,18 @@ Public Class HatchPattern
                 '' check the length
                 If values.Length < 5 Then Continue Do
                 '' create the current hatch line
-                ReDim pp(values.Length - 1)
+                ReDim fields(values.Length - 1)
 
                 '' read the values
                 For i As Integer = 0 To values.Length - 1
                     If i = 0 Then
-                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
+                        fields(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     Else
-                        pp(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
+                        fields(i) = Single.Parse(values(i), New Globalization.CultureInfo(ResourceStrings.a(7371)))
                     End If
                 Next
                 '' add to the list
-                _lines.Add(pp)
+                _lines.Add(fields)
             Loop
             '' close the stream
             sr.Dispose()
@@ -257,53 +257,53 @@ Public Class HatchPattern
         ''' lines and are measured by their offsets only.
         ''' </summary>
         Private Function MeasurePattern() As SizeF
-            Dim num As Single, size As Single
+            Dim maxX As Single, maxY As Single
 
             ' get the largest pattern size
             For Each line In _lines
 
                 Dim rad = CSng(line(0) * Math.PI / 180)
                 Dim sn = CSng(Math.Sin(rad)), cs = CSng(Math.Cos(rad))
-                Dim fact = 0.0F
-                Dim f = 0.0F
-                Dim g = 0.0F
+                Dim period = 0.0F
+                Dim dx = 0.0F
+                Dim dy = 0.0F
 
                 '' check the line length
                 If line.Length > 5 Then
                     ' calculate the space factor
                     For current As Integer = 5 To line.Length - 1
-                        ' Gaps count by absolute value, so fact is the full length of one dash
+                        ' Gaps count by absolute value, so period is the full length of one dash
                         ' period.
-                        fact += Math.Abs(line(current))
+                        period += Math.Abs(line(current))
                     Next
 
-                    If fact > 0 Then
+                    If period > 0 Then
 
                         ' get the current position
-                        f += fact * cs
-                        g += fact * sn
-                        If f > num Then num = f
-                        If g > size Then size = g
+                        dx += period * cs
+                        dy += period * sn
+                        If dx > maxX Then maxX = dx
+                        If dy > maxY Then maxY = dy
                     End If
                 End If
 
                 ' obtain the current pattern size
-                f = Math.Abs(line(3) * cs)
-                g = Math.Abs(line(3) * sn)
-                If f > num Then num = f
-                If g > size Then size = g
+                dx = Math.Abs(line(3) * cs)
+                dy = Math.Abs(line(3) * sn)
+                If dx > maxX Then maxX = dx
+                If dy > maxY Then maxY = dy
                 ' Field 4 is measured across the line, hence the extra 90 degrees.
-                f = CSng(Math.Abs(line(4) * Math.Cos(rad + Math.PI / 2)))
-                g = CSng(Math.Abs(line(4) * Math.Sin(rad + Math.PI / 2)))
+                dx = CSng(Math.Abs(line(4) * Math.Cos(rad + Math.PI / 2)))
+                dy = CSng(Math.Abs(line(4) * Math.Sin(rad + Math.PI / 2)))
 
-                If f > num Then
-                    num = f
+                If dx > maxX Then
+                    maxX = dx
                 End If
 
-                If g > size Then size = g
+                If dy > maxY Then maxY = dy
             Next
 
-            Return New SizeF(GeoMath.DistanceSingle(0.0F, 0.0F, num, 0.0F), GeoMath.DistanceSingle(0.0F, 0.0F, 0.0F, size))
+            Return New SizeF(GeoMath.DistanceSingle(0.0F, 0.0F, maxX, 0.0F), GeoMath.DistanceSingle(0.0F, 0.0F, 0.0F, maxY))
         End Function
 
         Private Sub DrawPattern()
