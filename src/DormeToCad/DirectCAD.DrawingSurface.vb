@@ -111,47 +111,47 @@ Namespace DormeToCad
         ''' <param name="C">Colore Poligono</param>
         Private Sub DrawPointSegments(ByVal pts() As PointF, ByVal NP As Integer, ByVal C As Color)
 
-            Dim I As Integer, S0 As Integer
+            Dim I As Integer, savedWidth As Integer
             ' These arrays have five slots, but only 0 to 2 are filled, and the count passed to
             ' dwPolyGon is 3.
-            Dim ar0(4) As Double, ar1(4) As Double
-            Dim p1 As Double, p2 As Double, w1 As Double, w2 As Double
+            Dim xs(4) As Double, ys(4) As Double
+            Dim x1 As Double, y1 As Double, x2 As Double, y2 As Double
 
             ' Cases 0 and 1 read pts(0) to pts(2), so they need at least three points. Values
             ' other than 0, 1 and 3 draw nothing.
             Select Case NP
 
                 Case 0
-                    p1 = pts(0).X
-                    p2 = pts(0).Y
-                    w1 = pts(1).X
-                    w2 = pts(1).Y
-                    dwLine(p1, p2, w1, w2, C, DashStyle.Solid)
-                    p1 = pts(0).X
-                    p2 = pts(0).Y
-                    w1 = pts(2).X
-                    w2 = pts(2).Y
-                    dwLine(p1, p2, w1, w2, C, DashStyle.Solid)
+                    x1 = pts(0).X
+                    y1 = pts(0).Y
+                    x2 = pts(1).X
+                    y2 = pts(1).Y
+                    dwLine(x1, y1, x2, y2, C, DashStyle.Solid)
+                    x1 = pts(0).X
+                    y1 = pts(0).Y
+                    x2 = pts(2).X
+                    y2 = pts(2).Y
+                    dwLine(x1, y1, x2, y2, C, DashStyle.Solid)
 
                 Case 1
                     For I = 0 To 2
-                        ar0(I) = pts(I).X : ar1(I) = pts(I).Y
+                        xs(I) = pts(I).X : ys(I) = pts(I).Y
                     Next I
-                    dwPolyGon(ar0, ar1, 3, Color.Black, C, "")
+                    dwPolyGon(xs, ys, 3, Color.Black, C, "")
 
                 Case 2
 
                 Case 3
                     ' CInt rounds half to even, so a fractional width comes back altered. For
                     ' example, 1.5 is restored as 2, and 2.5 is also restored as 2.
-                    S0 = CInt(DrawWidth)
-                    p1 = pts(0).X
-                    p2 = pts(0).Y
-                    w1 = pts(1).X
-                    w2 = pts(1).Y
+                    savedWidth = CInt(DrawWidth)
+                    x1 = pts(0).X
+                    y1 = pts(0).Y
+                    x2 = pts(1).X
+                    y2 = pts(1).Y
                     DrawWidth = 2
-                    dwLine(p1, p2, w1, w2, C, DashStyle.Solid)
-                    DrawWidth = S0
+                    dwLine(x1, y1, x2, y2, C, DashStyle.Solid)
+                    DrawWidth = savedWidth
             End Select
 
         End Sub
