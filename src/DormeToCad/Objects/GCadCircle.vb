@@ -1,10 +1,6 @@
 Option Explicit On
 Option Infer On
 Imports System.Drawing.Drawing2D
-Imports Dormeto.QG.DormeToCad.Classi
-Imports Dormeto.xDirectCad.DormeToCad.Base
-Imports Dormeto.xDirectCad.DormeToCad.[Enum]
-Imports Dormeto.xDirectCad.DormeToCad.Functions
 
 Namespace DormeToCad.Objects
 <Serializable>

@@ -1,10 +1,4 @@
-Imports Dormeto.xDirectCad.Geometries
-Imports Dormeto.xDirectCad.Geometrie
 Imports Dormeto.xDirectCad.Globals
-Imports Dormeto.xDirectCad.Operations
-Imports Dormeto.xDirectCad.DormeToCad.Utility
-Imports Dormeto.xDirectCad.DormeToCad.Services
-Imports Dormeto.Geometrie
 
 Namespace DormeToCad.Objects
 
