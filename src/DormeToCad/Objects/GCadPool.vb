@@ -41,9 +41,9 @@ Namespace DormeToCad.Objects
     ''' <summary>
     ''' These are scratch values shared by the draw routines. Each call overwrites them.
     ''' </summary>
-    Dim tmp1 As Single
-    Dim tmp2 As Single
-    Dim tmp3 As Single
+    Dim boxAspect As Single
+    Dim imageAspect As Single
+    Dim yShift As Single
     Dim rect_source As Drawing.RectangleF
     Dim rect_dest As Drawing.RectangleF
     Dim _rectangle As Drawing.RectangleF
@@ -149,20 +149,20 @@ Namespace DormeToCad.Objects
     ''' 200x100 box, the source becomes 400x200 and fills the box without distortion.
     ''' </summary>
     Private Sub DrawStretch(ByVal posX As Single, ByVal posY As Single, ByVal w As Single, ByVal h As Single, ByVal gr As Drawing.Graphics)
-        tmp1 = w / h
-        tmp2 = Me.DIB.Width / Me.DIB.Height
+        boxAspect = w / h
+        imageAspect = Me.DIB.Width / Me.DIB.Height
 
         If w >= h Then
             If Me.DIB.Width < Me.DIB.Height Then
                 rect_source = New Drawing.RectangleF(0, 0, Me.DIB.Width, Me.DIB.Width * h / w)
-            ElseIf tmp1 <= tmp2 Then
+            ElseIf boxAspect <= imageAspect Then
                 rect_source = New Drawing.RectangleF(0, 0, Me.DIB.Height * w / h, Me.DIB.Height)
             Else
                 rect_source = New Drawing.RectangleF(0, 0, Me.DIB.Width, Me.DIB.Width * h / w)
             End If
         Else
             If Me.DIB.Width <= Me.DIB.Height Then
-                If tmp1 >= tmp2 Then
+                If boxAspect >= imageAspect Then
                     rect_source = New Drawing.RectangleF(0, 0, Me.DIB.Width, Me.DIB.Width * h / w)
                 Else
                     rect_source = New Drawing.RectangleF(0, 0, Me.DIB.Height * w / h, Me.DIB.Height)
@@ -246,14 +246,14 @@ Namespace DormeToCad.Objects
     ''' </summary>
     Private Sub DrawFill(ByVal posX As Single, ByVal posY As Single, ByVal w As Single, ByVal h As Single, ByVal gr As Drawing.Graphics)
 
-        tmp1 = w / h
-        tmp2 = Me.DIB.Width / Me.DIB.Height
+        boxAspect = w / h
+        imageAspect = Me.DIB.Width / Me.DIB.Height
 
         ' When not active, posY is the bottom edge, so the image is moved up by its height.
         If AppUtilities.IsActive Then
-            tmp3 = 0
+            yShift = 0
         Else
-            tmp3 = h
+            yShift = h
         End If
         Dim temp_immagine As Drawing.Image
         If Me.AlphaPercent <> 100 Then
@@ -263,34 +263,34 @@ Namespace DormeToCad.Objects
         End If
         If w >= h Then
             If temp_immagine.Width < temp_immagine.Height Then
-                gr.DrawImage(temp_immagine, posX, posY - tmp3, h / temp_immagine.Height * temp_immagine.Width, h)
-            ElseIf tmp1 <= tmp2 Then
+                gr.DrawImage(temp_immagine, posX, posY - yShift, h / temp_immagine.Height * temp_immagine.Width, h)
+            ElseIf boxAspect <= imageAspect Then
                 If Me.yCentered = True Then
-                    gr.DrawImage(temp_immagine, posX, posY - tmp3 + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
+                    gr.DrawImage(temp_immagine, posX, posY - yShift + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
                 Else
-                    gr.DrawImage(temp_immagine, posX, posY - tmp3, w, w / temp_immagine.Width * temp_immagine.Height)
+                    gr.DrawImage(temp_immagine, posX, posY - yShift, w, w / temp_immagine.Width * temp_immagine.Height)
                 End If
             Else
-                gr.DrawImage(temp_immagine, posX, posY - tmp3, h / temp_immagine.Height * temp_immagine.Width, h)
+                gr.DrawImage(temp_immagine, posX, posY - yShift, h / temp_immagine.Height * temp_immagine.Width, h)
             End If
         Else
             If temp_immagine.Width >= temp_immagine.Height Then
                 If Me.yCentered = True Then
-                    gr.DrawImage(temp_immagine, posX, posY - tmp3 + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
+                    gr.DrawImage(temp_immagine, posX, posY - yShift + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
                 Else
-                    gr.DrawImage(temp_immagine, posX, posY - tmp3, w, w / temp_immagine.Width * temp_immagine.Height)
+                    gr.DrawImage(temp_immagine, posX, posY - yShift, w, w / temp_immagine.Width * temp_immagine.Height)
                 End If
             Else
 
-                If tmp1 >= tmp2 Then
+                If boxAspect >= imageAspect Then
 
-                    gr.DrawImage(temp_immagine, posX, posY - tmp3, h / temp_immagine.Height * temp_immagine.Width, h)
+                    gr.DrawImage(temp_immagine, posX, posY - yShift, h / temp_immagine.Height * temp_immagine.Width, h)
                 Else
 
                     If Me.yCentered = True Then
-                        gr.DrawImage(temp_immagine, posX, posY - tmp3 + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
+                        gr.DrawImage(temp_immagine, posX, posY - yShift + h * 0.5F - (w / temp_immagine.Width * temp_immagine.Height) * 0.5F, w, w / temp_immagine.Width * temp_immagine.Height)
                     Else
-                        gr.DrawImage(temp_immagine, posX, posY - tmp3, w, w / temp_immagine.Width * temp_immagine.Height)
+                        gr.DrawImage(temp_immagine, posX, posY - yShift, w, w / temp_immagine.Width * temp_immagine.Height)
                     End If
                 End If
             End If
@@ -337,26 +337,26 @@ Namespace DormeToCad.Objects
     Private Sub DrawAutoSize(ByVal posX As Single, ByVal posY As Single, ByVal w As Single, ByVal h As Single, ByVal gr As Drawing.Graphics)
 
         If AppUtilities.IsActive Then
-            tmp3 = 0
+            yShift = 0
         Else
-            tmp3 = h
+            yShift = h
         End If
         Dim immagine As Drawing.Image = If(Me.AlphaPercent <> 100, SetImageOpacity(Me.DIB, AlphaPercent), Me.DIB)
         If Me.DIB.Width < w AndAlso Me.DIB.Height < h Then
             ' yCentered puts the image halfway down the box instead of at the top.
             If Me.yCentered = True Then
-                gr.DrawImage(immagine, posX, posY - tmp3 + h * 0.5F - Me.DIB.Height * 0.5F, Me.DIB.Width, Me.DIB.Height)
+                gr.DrawImage(immagine, posX, posY - yShift + h * 0.5F - Me.DIB.Height * 0.5F, Me.DIB.Width, Me.DIB.Height)
             Else
-                gr.DrawImage(immagine, posX, posY - tmp3, Me.DIB.Width, Me.DIB.Height)
+                gr.DrawImage(immagine, posX, posY - yShift, Me.DIB.Width, Me.DIB.Height)
 
             End If
         Else
             If Me.yCentered = True Then
                 rect_source = New Drawing.RectangleF(0, 0, Math.Min(w, Me.DIB.Width), Math.Min(h, Me.DIB.Height))
-                rect_dest = New Drawing.RectangleF(posX, posY - tmp3 + h * 0.5F - Math.Min(h, (Me.DIB.Height)) * 0.5F, Math.Min(w, Me.DIB.Width), Math.Min(h, (Me.DIB.Height)))
+                rect_dest = New Drawing.RectangleF(posX, posY - yShift + h * 0.5F - Math.Min(h, (Me.DIB.Height)) * 0.5F, Math.Min(w, Me.DIB.Width), Math.Min(h, (Me.DIB.Height)))
             Else
                 rect_source = New Drawing.RectangleF(0, 0, Math.Min(w, Me.DIB.Width), Math.Min(h, Me.DIB.Height))
-                rect_dest = New Drawing.RectangleF(posX, posY - tmp3, Math.Min(w, Me.DIB.Width), Math.Min(h, (Me.DIB.Height)))
+                rect_dest = New Drawing.RectangleF(posX, posY - yShift, Math.Min(w, Me.DIB.Width), Math.Min(h, (Me.DIB.Height)))
 
             End If
             gr.DrawImage(immagine, rect_dest, rect_source, Drawing.GraphicsUnit.Pixel)
