@@ -114,7 +114,7 @@ Namespace DormeToCad.Objects
                     DrawAutoSize(posX, posY, W, H, gr)
             End Select
 
-            If Me.CAD.DebugOn Then DiplaySnapBound(gr)
+            If Me.CAD.DebugOn Then DisplaySnapBound(gr)
             If Me.CAD.PrintPreview = False Then gr.Dispose()
 
         End If
@@ -368,7 +368,7 @@ Namespace DormeToCad.Objects
     ''' Debug outline of Rectangle(), converted from drawing units to pixels and drawn with a
     ''' semi-transparent dashed 3-pixel pen.
     ''' </summary>
-    Private Sub DiplaySnapBound(ByVal gr As Drawing.Graphics)
+    Private Sub DisplaySnapBound(ByVal gr As Drawing.Graphics)
         _rectangle = Me.Rectangle()
 
         _corner1 = New Drawing.PointF(CAD.xToPix(_rectangle.X), CAD.yToPix(_rectangle.Y))
@@ -405,8 +405,7 @@ Namespace DormeToCad.Objects
     End Function
 
     Public Overrides Function OnGrip(ByVal pointX As Double, ByVal pointY As Double) As GripResult
-        Dim result As GripResult
-        Return result
+        Return Nothing
     End Function
 
     Protected Overrides Function IsFilled() As Boolean
