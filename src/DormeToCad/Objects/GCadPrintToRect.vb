@@ -156,15 +156,10 @@ Namespace DormeToCad.Objects
         ''' edges.
         ''' </summary>
         Public Overrides Function Rectangle() As RectangleF
-            Dim w, w1 As Single
-
-            w = XLeft
-            w1 = YBottom
-
             Dim Width = GeoMath.DistanceSingle(XRight, 0, XLeft, 0)
             Dim Height = GeoMath.DistanceSingle(0, YBottom, 0, YTop)
 
-            Rectangle = New RectangleF(w, w1, Width, Height)
+            Rectangle = New RectangleF(XLeft, YBottom, Width, Height)
 
         End Function
         Public Overrides Sub Draw()
@@ -173,28 +168,28 @@ Namespace DormeToCad.Objects
             Dim FFont As System.Drawing.Font
             ' Font.Size is treated as a drawing-space height and converted to pixels against the
             ' origin; Abs keeps it positive whichever way the Y axis runs.
-            Dim w As Single = Math.Abs(BaseYToPix(Font.Size) - BaseYToPix(0))
+            Dim pixelSize As Single = Math.Abs(BaseYToPix(Font.Size) - BaseYToPix(0))
             Dim b As Brush = New SolidBrush(Me.TextColor)
 
-            Dim newWidth As Single
+            Dim fontSize As Single
 
             If CAD.PrintPreview Then
-                newWidth = w * CAD.Eye / CAD.PrinterScaleUser
+                fontSize = pixelSize * CAD.Eye / CAD.PrinterScaleUser
                 ' Sizes under 1 or over 500 pixels skip the whole draw, so the border and debug
-                ' outline are not drawn either. Example: w = 20, Eye = 2, PrinterScaleUser = 4
-                ' gives 10 pixels.
-                If newWidth < 1 OrElse newWidth > 500 Then
+                ' outline are not drawn either. Example: pixelSize = 20, Eye = 2, PrinterScaleUser
+                ' = 4 gives 10 pixels.
+                If fontSize < 1 OrElse fontSize > 500 Then
                     b.Dispose()
                     Exit Sub
                 End If
-                FFont = New System.Drawing.Font(Font.Name, newWidth, Font.Style, GraphicsUnit.Pixel)
+                FFont = New System.Drawing.Font(Font.Name, fontSize, Font.Style, GraphicsUnit.Pixel)
             Else
-                newWidth = w
-                If newWidth < 1 OrElse newWidth > 500 Then
+                fontSize = pixelSize
+                If fontSize < 1 OrElse fontSize > 500 Then
                     b.Dispose()
                     Exit Sub
                 End If
-                FFont = New System.Drawing.Font(Font.Name, newWidth, Font.Style, GraphicsUnit.Pixel)
+                FFont = New System.Drawing.Font(Font.Name, fontSize, Font.Style, GraphicsUnit.Pixel)
             End If
 
             Dim gr As Graphics
@@ -215,41 +210,17 @@ Namespace DormeToCad.Objects
             ' The rectangle's top pixel row comes from YBottom on this branch and from YTop on the
             ' other, matching the two Y anchors used in ToDXT.
             If AppUtilities.IsActive Then
-                Dim w1 As Single
-                Dim w2 As Single
-                Dim w3 As Single
-                Dim w4 As Single
-                w1 = CAD.xToPix(XLeft)
-                w2 = CAD.yToPix(YBottom)
-                w3 = CAD.xToPix(XRight)
-                Dim w5 As Single = 0
-                Dim w6 As Single = CAD.xToPix(XLeft)
-                Dim w7 As Single = 0
-                Dim Larg = GeoMath.DistanceSingle(w3, w5, w6, w7)
-                w4 = 0
-                w5 = CAD.yToPix(YTop)
-                w6 = 0
-                w7 = CAD.yToPix(YBottom)
-                Dim Alt = GeoMath.DistanceSingle(w4, w5, w6, w7)
-                prect = New RectangleF(w1, w2, Larg, Alt)
+                Dim left As Single = CAD.xToPix(XLeft)
+                Dim top As Single = CAD.yToPix(YBottom)
+                Dim width = GeoMath.DistanceSingle(CAD.xToPix(XRight), 0, CAD.xToPix(XLeft), 0)
+                Dim height = GeoMath.DistanceSingle(0, CAD.yToPix(YTop), 0, CAD.yToPix(YBottom))
+                prect = New RectangleF(left, top, width, height)
             Else
-                Dim w1 As Single
-                Dim w2 As Single
-                Dim w3 As Single
-                Dim w4 As Single
-                w1 = CAD.xToPix(XLeft)
-                w2 = CAD.yToPix(YTop)
-                w3 = CAD.xToPix(XRight)
-                Dim w5 As Single = 0
-                Dim w6 As Single = CAD.xToPix(XLeft)
-                Dim w7 As Single = 0
-                Dim Larg = GeoMath.DistanceSingle(w3, w5, w6, w7)
-                w4 = 0
-                w5 = CAD.yToPix(YBottom)
-                w6 = 0
-                w7 = CAD.yToPix(YTop)
-                Dim Alt = GeoMath.DistanceSingle(w4, w5, w6, w7)
-                prect = New RectangleF(w1, w2, Larg, Alt)
+                Dim left As Single = CAD.xToPix(XLeft)
+                Dim top As Single = CAD.yToPix(YTop)
+                Dim width = GeoMath.DistanceSingle(CAD.xToPix(XRight), 0, CAD.xToPix(XLeft), 0)
+                Dim height = GeoMath.DistanceSingle(0, CAD.yToPix(YBottom), 0, CAD.yToPix(YTop))
+                prect = New RectangleF(left, top, width, height)
 
             End If
 
