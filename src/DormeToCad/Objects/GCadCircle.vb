@@ -73,12 +73,12 @@ Public Class GCadCircle
         Dim y1 As Single = _Center.yPix
         ' The radius is measured as a pixel difference from the pixel of 0, so any axis offset
         ' cancels. Abs keeps it positive on a flipped axis.
-        Dim t1 As Single = (Math.Abs(BaseXToPix(_Radius) - BaseXToPix(0.0#)))
-        Dim laoPenPer As Drawing.Pen
+        Dim r As Single = (Math.Abs(BaseXToPix(_Radius) - BaseXToPix(0.0#)))
+        Dim borderPen As Drawing.Pen
 
-        laoPenPer = New Drawing.Pen(_BorderColor, BorderWidth)
+        borderPen = New Drawing.Pen(_BorderColor, BorderWidth)
 
-        Dim rec As New RectangleF(x1 - t1, y1 - t1, 2 * t1, 2 * t1)
+        Dim rec As New RectangleF(x1 - r, y1 - r, 2 * r, 2 * r)
 
         Dim g As Graphics
 
@@ -88,18 +88,18 @@ Public Class GCadCircle
             g = CAD.PrintGr
             ' In print preview the pen width is rescaled for the printer. For example, width 2 at
             ' DpiX 600 with PrinterScaleUser 300 gives 1.
-            laoPenPer.Width = (_BorderWidth / g.DpiX) * CAD.PrinterScaleUser
+            borderPen.Width = (_BorderWidth / g.DpiX) * CAD.PrinterScaleUser
         Else
             g = Graphics.FromImage(CAD.BMP)
             g.SmoothingMode = (CAD.DrawingCanvas.DrawSmoothingMode)
         End If
 
-        g.DrawEllipse(laoPenPer, rec)
+        g.DrawEllipse(borderPen, rec)
 
         Select Case FillMode
             Case ClassEnum.EnumFill.None
-                g.DrawEllipse(laoPenPer, rec)
-                Call laoPenPer.Dispose()
+                g.DrawEllipse(borderPen, rec)
+                Call borderPen.Dispose()
             Case ClassEnum.EnumFill.Bitmap
                 Dim _bitImage As Drawing.Bitmap
                 Using _File As New Drawing.Bitmap(FillTexture)
@@ -138,30 +138,30 @@ Public Class GCadCircle
                     bmp.Dispose()
                 End If
 
-                Dim objOtrasf As New Matrix
+                Dim textureShift As New Matrix
                 ' The texture is anchored at the first grip's pixel position, so the pattern moves
                 ' with the circle instead of staying fixed to the canvas.
-                objOtrasf.Translate((Vertex(0).xPix), (Vertex(0).yPix))
-                mybrush.MultiplyTransform(objOtrasf)
+                textureShift.Translate((Vertex(0).xPix), (Vertex(0).yPix))
+                mybrush.MultiplyTransform(textureShift)
                 Dim sclX, sclY As Single
 
                 sclX = 1.0
                 sclY = 1.0
 
-                laoPenPer = New Pen(BorderColor)
+                borderPen = New Pen(BorderColor)
 
-                laoPenPer.Width = BorderWidth
+                borderPen.Width = BorderWidth
 
                 If CAD.PrintPreview Then
-                    laoPenPer.Width = (laoPenPer.Width / g.DpiX) * CAD.PrinterScaleUser
+                    borderPen.Width = (borderPen.Width / g.DpiX) * CAD.PrinterScaleUser
                     sclX = 0.26458332F
                     sclY = 0.26458332F
                     mybrush.ScaleTransform(sclX, sclY)
                 End If
 
                 g.FillEllipse(mybrush, rec)
-                g.DrawEllipse(laoPenPer, rec)
-                laoPenPer.Dispose()
+                g.DrawEllipse(borderPen, rec)
+                borderPen.Dispose()
                 mybrush.Dispose()
                 _bitImage.Dispose()
             Case ClassEnum.EnumFill.Color
@@ -169,14 +169,14 @@ Public Class GCadCircle
                 ' The alpha rule is the same as for the gradient: Transparency 100 is opaque (255)
                 ' and 40 gives alpha 102.
                 Dim bufferFill As New Drawing.SolidBrush(Drawing.Color.FromArgb(_Transparency * 2.55, FillColor))
-                laoPenPer = New Drawing.Pen(BorderColor)
-                laoPenPer.Width = BorderWidth
+                borderPen = New Drawing.Pen(BorderColor)
+                borderPen.Width = BorderWidth
                 If CAD.PrintPreview Then
-                    laoPenPer.Width = (laoPenPer.Width / g.DpiX) * CAD.PrinterScaleUser
+                    borderPen.Width = (borderPen.Width / g.DpiX) * CAD.PrinterScaleUser
                 End If
                 g.FillEllipse(bufferFill, rec)
-                g.DrawEllipse(laoPenPer, rec)
-                laoPenPer.Dispose()
+                g.DrawEllipse(borderPen, rec)
+                borderPen.Dispose()
                 bufferFill.Dispose()
             Case ClassEnum.EnumFill.Gradient
 
@@ -186,10 +186,10 @@ Public Class GCadCircle
                 ' throws; 100 gives 255 and 50 gives 127.5, which rounds to 128.
                 Dim mybrush As Drawing.Drawing2D.LinearGradientBrush = New Drawing.Drawing2D.LinearGradientBrush(RectangleDrawn, Drawing.Color.FromArgb(_Transparency * 2.55, _GradientColor1), Drawing.Color.FromArgb(_Transparency * 2.55, _GradientColor2), _GradientMode)
 
-                laoPenPer = New Drawing.Pen(BorderColor)
-                laoPenPer.Width = BorderWidth
+                borderPen = New Drawing.Pen(BorderColor)
+                borderPen.Width = BorderWidth
                 If CAD.PrintPreview Then
-                    laoPenPer.Width = (laoPenPer.Width / g.DpiX) * CAD.PrinterScaleUser
+                    borderPen.Width = (borderPen.Width / g.DpiX) * CAD.PrinterScaleUser
                 End If
 
                 ' In print preview g is the shared CAD.PrintGr, so this smoothing setting stays in
@@ -197,8 +197,8 @@ Public Class GCadCircle
                 g.SmoothingMode = SmoothingMode.AntiAlias
 
                 g.FillEllipse(mybrush, rec)
-                g.DrawEllipse(laoPenPer, rec)
-                laoPenPer.Dispose()
+                g.DrawEllipse(borderPen, rec)
+                borderPen.Dispose()
                 mybrush.Dispose()
         End Select
 
@@ -280,8 +280,8 @@ Public Class GCadCircle
         ' The distance from the click to the centre, minus the radius, all in pixels. Only clicks
         ' near the outline hit, not the interior: with a 50 px radius and TollerancePixel 6, hits
         ' fall between 47 and 53 px.
-        Dim z = Math.Abs((Math.Sqrt((Math.Pow((BaseXToPix(x) - Me.Center.xPix()), 2.0) + Math.Pow((BaseYToPix(y) - Me.Center.yPix()), 2.0))) - (BaseXToPix(Me.Radius) - BaseXToPix(0.0#))))
-        If z < (CAD.TollerancePixel / 2) Then
+        Dim distanceToOutline = Math.Abs((Math.Sqrt((Math.Pow((BaseXToPix(x) - Me.Center.xPix()), 2.0) + Math.Pow((BaseYToPix(y) - Me.Center.yPix()), 2.0))) - (BaseXToPix(Me.Radius) - BaseXToPix(0.0#))))
+        If distanceToOutline < (CAD.TollerancePixel / 2) Then
             Return True
         Else
             Return False
@@ -348,13 +348,13 @@ Public Class GCadCircle
         Get
             Dim NumVertici = 64
             Dim points() As GCadPoint
-            Dim intAngle, strAngle As Double
+            Dim angle, angleStep As Double
             Dim j As Integer
 
             ' This gives 64 points 5.625° apart, starting at angle 0 (rightmost). The first point
             ' is not repeated at the end.
-            strAngle = (2 * Math.PI) / NumVertici
-            intAngle = 0
+            angleStep = (2 * Math.PI) / NumVertici
+            angle = 0
 
             ReDim points(NumVertici - 1)
 
@@ -362,10 +362,10 @@ Public Class GCadCircle
 
                 points(j) = New GCadPoint
 
-                points(j).x = Center.x + Radius * Math.Cos(intAngle)
-                points(j).y = Center.y + Radius * Math.Sin(intAngle)
+                points(j).x = Center.x + Radius * Math.Cos(angle)
+                points(j).y = Center.y + Radius * Math.Sin(angle)
 
-                intAngle += strAngle
+                angle += angleStep
 
             Next
 
