@@ -563,10 +563,10 @@ Namespace DormeToCad.Objects
                 ' point (PathPointType.Line) and the last also closes it (CloseSubpath), without
                 ' which Mono gives an empty region. The region therefore follows straight edges
                 ' between screen points, not the smoothed Bezier curve.
-                typ(i) = If(i = 0, 0, 1)
+                typ(i) = If(i = 0, PathPointType.Start, PathPointType.Line)
                 i += 1
             End While
-            typ(i - 1) = typ(i - 1) Or 128
+            typ(i - 1) = typ(i - 1) Or PathPointType.CloseSubpath
 
             Return New Region(New GraphicsPath(pts, typ))
 
