@@ -408,11 +408,11 @@ Namespace DormeToCad.Objects
                         xyval(i).Y = arrPointF(i).Y
                     Next
 
-                    Dim cross() As Coord
+                    Dim curve() As Coord
 
-                    ' cross has n * BezierQuality + 1 elements. The chosen GeoMath routine fills
+                    ' curve has n * BezierQuality + 1 elements. The chosen GeoMath routine fills
                     ' it with the smoothed curve in pixel coordinates.
-                    ReDim cross(n * CAD.BezierQuality)
+                    ReDim curve(n * CAD.BezierQuality)
 
                     For i As Integer = 0 To n - 1
                         xyval(i).X = arrPointF(i).X
@@ -420,28 +420,28 @@ Namespace DormeToCad.Objects
 
                     Select Case Me.BezierType
                         Case EnumBezierType.T_Spline
-                            GeoMath.ComputeRationalSpline(xyval, UBound(xyval), cross)
+                            GeoMath.ComputeRationalSpline(xyval, UBound(xyval), curve)
                         Case EnumBezierType.C_Spline
-                            GeoMath.ComputeBSplinePoints(xyval, cross)
+                            GeoMath.ComputeBSplinePoints(xyval, curve)
                         Case EnumBezierType.BezierA
-                            GeoMath.ComputeSplineCurve(xyval, cross)
+                            GeoMath.ComputeSplineCurve(xyval, curve)
                         Case EnumBezierType.BezierP
-                            GeoMath.ComputeBezierPoints(xyval, cross)
+                            GeoMath.ComputeBezierPoints(xyval, curve)
                         Case EnumBezierType.B_Spline
-                            GeoMath.ComputeBezierCurve(xyval, UBound(xyval), cross)
+                            GeoMath.ComputeBezierCurve(xyval, UBound(xyval), curve)
                     End Select
 
-                    ' Only the first cross.Length - 1 computed points are drawn; with 4 vertices
-                    ' and BezierQuality 10, cross holds 41 points and 40 are joined.
-                    Dim arrPointBezier(cross.Length - 2) As PointF
-                    For i As Integer = 0 To cross.Length - 2
-                        arrPointBezier(i).Y = cross(i).Y
+                    ' Only the first curve.Length - 1 computed points are drawn; with 4 vertices
+                    ' and BezierQuality 10, curve holds 41 points and 40 are joined.
+                    Dim arrPointBezier(curve.Length - 2) As PointF
+                    For i As Integer = 0 To curve.Length - 2
+                        arrPointBezier(i).Y = curve(i).Y
                     Next
                     ' Curves built by GeoMath are always stroked 1 pixel wide, whatever
                     ' BorderWidth is. DashStyle and color still apply.
                     pen.Width = 1
-                    For i As Integer = 0 To cross.Length - 2
-                        arrPointBezier(i).X = cross(i).X
+                    For i As Integer = 0 To curve.Length - 2
+                        arrPointBezier(i).X = curve(i).X
                     Next
                     gr.DrawLines(pen, arrPointBezier)
                 End If
