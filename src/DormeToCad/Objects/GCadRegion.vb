@@ -7,7 +7,7 @@ Namespace DormeToCad.Objects
 
         ' Attributes
 #Disable Warning BC42105 ' La funzione non restituisce un valore in tutti i percorsi del codice. Si sarà sicuri che il valore restituito non sia un riferimento Null?
-        Private [base] As GCadObjBase
+        Private base As GCadObjBase
 
         ''' <summary>
         ''' Operations are replayed in insertion order on every Draw, so order matters: excluding a
@@ -84,23 +84,23 @@ Namespace DormeToCad.Objects
         Public Overrides Sub Draw()
             ' This conversion cannot fail, because the constructor stores only IRegionable
             ' objects.
-            Dim D As IRegionable = base
-            Dim r = D.GetRegion
+            Dim shape As IRegionable = base
+            Dim r = shape.GetRegion
 
             For Each op In OpList
 
-                D = op.Operand
+                shape = op.Operand
 
                 Select Case op.Kind
 
                     Case RegionOperation.OperationKind.Exclude
-                        r.Exclude(D.GetRegion)
+                        r.Exclude(shape.GetRegion)
 
                     Case RegionOperation.OperationKind.Union
-                        r.Union(D.GetRegion)
+                        r.Union(shape.GetRegion)
 
                     Case RegionOperation.OperationKind.Intersect
-                        r.Intersect(D.GetRegion)
+                        r.Intersect(shape.GetRegion)
 
                     Case Else
                         Throw New NotImplementedException
