@@ -437,7 +437,7 @@ Namespace DormeToCad.Objects
                     ' Transparency 40 multiplies alpha by 0.4. At 100 this step is skipped and the
                     ' texture is drawn as loaded.
                     If Transparency <> 100 Then
-                        Dim _neWma As Bitmap = _TmpBitmap.[Clone]()
+                        Dim fadedBitmap As Bitmap = _TmpBitmap.[Clone]()
                         Dim _Matrix As Single()() = {New Single() {1, 0, 0, 0, 0},
                                                      New Single() {0, 1, 0, 0, 0},
                                                      New Single() {0, 0, 1, 0, 0},
@@ -447,7 +447,7 @@ Namespace DormeToCad.Objects
                         Dim _cma As New ColorMatrix(_Matrix)
                         Dim _ia As New ImageAttributes()
                         _ia.SetColorMatrix(_cma, ColorMatrixFlag.[Default], ColorAdjustType.Bitmap)
-                        _graphics = Global.System.Drawing.Graphics.FromImage(_neWma)
+                        _graphics = Global.System.Drawing.Graphics.FromImage(fadedBitmap)
                         ' The clone is cleared to white before the faded image is drawn on it, so
                         ' the fade blends the texture with white rather than leaving it
                         ' see-through.
@@ -456,8 +456,8 @@ Namespace DormeToCad.Objects
                         _graphics.Dispose()
                         _ia.Dispose()
                         _TmpTextureBrush.Dispose()
-                        _TmpTextureBrush = New TextureBrush(_neWma)
-                        _neWma.Dispose()
+                        _TmpTextureBrush = New TextureBrush(fadedBitmap)
+                        fadedBitmap.Dispose()
                     End If
 
                     With New Drawing2D.Matrix
@@ -468,7 +468,7 @@ Namespace DormeToCad.Objects
                         If CAD.PrintPreview Then
                             ' In print the tile is scaled by the same factor on both axes as the
                             ' page.
-                            _TmpTextureBrush.ScaleTransform(PSU(CAD, _Gr), PSU(CAD, _Gr))
+                            _TmpTextureBrush.ScaleTransform(PrintTextureScale(CAD, _Gr), PrintTextureScale(CAD, _Gr))
                         End If
                         If Angle = 0 Then
                             ' The fill is painted after the border here, so it covers the inner
@@ -558,7 +558,7 @@ Namespace DormeToCad.Objects
                     Try
 
                         If CAD.PrintPreview Then
-                            _hPBrush.ScaleTransform(PSU(CAD, _Gr), PSU(CAD, _Gr))
+                            _hPBrush.ScaleTransform(PrintTextureScale(CAD, _Gr), PrintTextureScale(CAD, _Gr))
                         End If
                         If Angle = 0 Then
                             _Gr.FillRectangle(_hPBrush, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
@@ -592,7 +592,7 @@ Namespace DormeToCad.Objects
         ''' Scale of texture and hatch tiles on the print page: screen DPI over printer DPI, times
         ''' the user print scale.
         ''' </summary>
-        Private Function PSU(ByVal cad As DirectCAD, ByVal g As Graphics) As Single
+        Private Function PrintTextureScale(ByVal cad As DirectCAD, ByVal g As Graphics) As Single
             Return cad.GetDpiX() / g.DpiX * cad.PrinterScaleUser
         End Function
 
