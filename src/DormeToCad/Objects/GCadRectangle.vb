@@ -387,7 +387,7 @@ Namespace DormeToCad.Objects
                     _pen.Width = _pen.Width / _Gr.DpiX * CAD.PrinterScaleUser
                 End If
             Else
-                _Gr = Global.System.Drawing.Graphics.FromImage(CAD.BMP)
+                _Gr = Graphics.FromImage(CAD.BMP)
                 _Gr.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
             End If
 
@@ -437,17 +437,17 @@ Namespace DormeToCad.Objects
                     ' Transparency 40 multiplies alpha by 0.4. At 100 this step is skipped and the
                     ' texture is drawn as loaded.
                     If Transparency <> 100 Then
-                        Dim fadedBitmap As Bitmap = _TmpBitmap.[Clone]()
+                        Dim fadedBitmap As Bitmap = _TmpBitmap.Clone()
                         Dim _Matrix As Single()() = {New Single() {1, 0, 0, 0, 0},
                                                      New Single() {0, 1, 0, 0, 0},
                                                      New Single() {0, 0, 1, 0, 0},
-                                                     New Single() {0, 0, 0, CSng(Transparency / 100), 0},
+                                                     New Single() {0, 0, 0, Transparency / 100, 0},
                                                      New Single() {0, 0, 0, 0, 1}}
                         Dim _graphics As Graphics
                         Dim _cma As New ColorMatrix(_Matrix)
                         Dim _ia As New ImageAttributes()
                         _ia.SetColorMatrix(_cma, ColorMatrixFlag.[Default], ColorAdjustType.Bitmap)
-                        _graphics = Global.System.Drawing.Graphics.FromImage(fadedBitmap)
+                        _graphics = Graphics.FromImage(fadedBitmap)
                         ' The clone is cleared to white before the faded image is drawn on it, so
                         ' the fade blends the texture with white rather than leaving it
                         ' see-through.
@@ -460,37 +460,35 @@ Namespace DormeToCad.Objects
                         fadedBitmap.Dispose()
                     End If
 
-                    With New Drawing2D.Matrix
-                        ' The brush origin is moved to the rectangle corner so the tile pattern
-                        ' moves with the rectangle instead of staying fixed to the page.
-                        _TmpTextureBrush.TranslateTransform(_dX - LX, _dY - LY)
+                    ' The brush origin is moved to the rectangle corner so the tile pattern
+                    ' moves with the rectangle instead of staying fixed to the page.
+                    _TmpTextureBrush.TranslateTransform(_dX - LX, _dY - LY)
 
-                        If CAD.PrintPreview Then
-                            ' In print the tile is scaled by the same factor on both axes as the
-                            ' page.
-                            _TmpTextureBrush.ScaleTransform(PrintTextureScale(CAD, _Gr), PrintTextureScale(CAD, _Gr))
-                        End If
-                        If Angle = 0 Then
-                            ' The fill is painted after the border here, so it covers the inner
-                            ' half of the stroke; the Color and Hatch fills paint first and the
-                            ' border stays on top.
-                            _Gr.DrawRectangle(_pen, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
-                            _Gr.FillRectangle(_TmpTextureBrush, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
+                    If CAD.PrintPreview Then
+                        ' In print the tile is scaled by the same factor on both axes as the
+                        ' page.
+                        _TmpTextureBrush.ScaleTransform(PrintTextureScale(CAD, _Gr), PrintTextureScale(CAD, _Gr))
+                    End If
+                    If Angle = 0 Then
+                        ' The fill is painted after the border here, so it covers the inner
+                        ' half of the stroke; the Color and Hatch fills paint first and the
+                        ' border stays on top.
+                        _Gr.DrawRectangle(_pen, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
+                        _Gr.FillRectangle(_TmpTextureBrush, _dX - LX, _dY - LY, _DrawWidth, _DrawHeight)
+                    Else
+                        _DrawSaveGr = _Gr.Save
+                        _Gr.TranslateTransform(_dX, _dY, MatrixOrder.Append)
+                        ' The rotation sign follows IsActive, matching the vertical flip
+                        ' chosen for LY.
+                        If Not AppUtilities.IsActive Then
+                            _Gr.RotateTransform(-Angle)
                         Else
-                            _DrawSaveGr = _Gr.Save
-                            _Gr.TranslateTransform(_dX, _dY, MatrixOrder.Append)
-                            ' The rotation sign follows IsActive, matching the vertical flip
-                            ' chosen for LY.
-                            If Not AppUtilities.IsActive Then
-                                _Gr.RotateTransform(-Angle)
-                            Else
-                                _Gr.RotateTransform(Angle)
-                            End If
-                            _Gr.DrawRectangle(_pen, -LX, -LY, _DrawWidth, _DrawHeight)
-                            _Gr.FillRectangle(_TmpTextureBrush, -LX, -LY, _DrawWidth, _DrawHeight)
-                            _Gr.Restore(_DrawSaveGr)
+                            _Gr.RotateTransform(Angle)
                         End If
-                    End With
+                        _Gr.DrawRectangle(_pen, -LX, -LY, _DrawWidth, _DrawHeight)
+                        _Gr.FillRectangle(_TmpTextureBrush, -LX, -LY, _DrawWidth, _DrawHeight)
+                        _Gr.Restore(_DrawSaveGr)
+                    End If
                     _TmpTextureBrush.Dispose()
                     _TmpBitmap.Dispose()
                 Case ClassEnum.EnumFill.Color                   'Riempimento con  Colori 
@@ -905,11 +903,10 @@ Namespace DormeToCad.Objects
         ''' The insertion point is cloned, so moving the copy does not move the original.
         ''' </summary>
         Public Overrides Function Clone() As Object
-            Dim x As New GCadRectangle With {.InsertPoint = CType(Me.InsertPoint.Clone(), GCadPoint), .Angle = Me.Angle, .Width = Me.Width, .Height = Me.Height,
+            Return New GCadRectangle With {.InsertPoint = CType(Me.InsertPoint.Clone(), GCadPoint), .Angle = Me.Angle, .Width = Me.Width, .Height = Me.Height,
             .FillMode = Me.FillMode, .FillColor = Me.FillColor, .BorderColor = Me.BorderColor, .BorderStyle = Me.BorderStyle, .FillTexture = Me.FillTexture, .GradientColor1 = Me.GradientColor1, .GradientColor2 = Me.GradientColor2, .GradientMode = Me.GradientMode, .Transparency = Me.Transparency,
             .LayerName = Me.LayerName, .Name = Me.Name, .Tag = Me.Tag, ._hPName = Me._hPName, ._hPAngle = Me._hPAngle, ._hPLineColor = Me._hPLineColor, ._hPBackColor = Me._hPBackColor, ._hPFactor = Me._hPFactor, .IsPixelWidth = Me.IsPixelWidth, .BorderWidth = Me.BorderWidth, ._hIsContent = Me._hIsContent, .Visible = Me.Visible, .ColorByLayer = Me.ColorByLayer
             }
-            Return x
         End Function
 
 #End Region
