@@ -497,23 +497,23 @@ Namespace DormeToCad.Objects
         End Sub
 
         Public Overrides Function OnGrip(ByVal x As Double, ByVal y As Double) As GripResult
-            Dim g As GripResult = Nothing
+            Dim result As GripResult = Nothing
             ' With grips hidden, the default GripResult is returned and no vertex is tested.
-            If Not ShowGrips Then Return g
+            If Not ShowGrips Then Return result
             Dim v As GCadPoint() = Vertex
             For i As Integer = 0 To v.Length - 1
                 ' Grips are forced on for each vertex so its own OnGrip test can report a hit.
                 v(i).ShowGrips = True
-                g = v(i).OnGrip(x, y)
+                result = v(i).OnGrip(x, y)
                 ' The first vertex whose grip is hit wins. ObjID and VertIdx let the caller know
                 ' which polygon and vertex to move.
-                If g.Valid Then
-                    g.ObjID = Me.ID
-                    g.VertIdx = i
-                    Return g
+                If result.Valid Then
+                    result.ObjID = Me.ID
+                    result.VertIdx = i
+                    Return result
                 End If
             Next
-            Return g
+            Return result
         End Function
 
         Public Function VertexCount() As Integer
