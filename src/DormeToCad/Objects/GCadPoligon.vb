@@ -408,11 +408,11 @@ Namespace DormeToCad.Objects
                         xyval(i).Y = arrPointF(i).Y
                     Next
 
-                    Dim cross() As Coord
+                    Dim curve() As Coord
 
-                    ' cross has n * BezierQuality + 1 elements. The chosen GeoMath routine fills
+                    ' curve has n * BezierQuality + 1 elements. The chosen GeoMath routine fills
                     ' it with the smoothed curve in pixel coordinates.
-                    ReDim cross(n * CAD.BezierQuality)
+                    ReDim curve(n * CAD.BezierQuality)
 
                     For i As Integer = 0 To n - 1
                         xyval(i).X = arrPointF(i).X
@@ -420,28 +420,28 @@ Namespace DormeToCad.Objects
 
                     Select Case Me.BezierType
                         Case EnumBezierType.T_Spline
-                            GeoMath.ComputeRationalSpline(xyval, UBound(xyval), cross)
+                            GeoMath.ComputeRationalSpline(xyval, UBound(xyval), curve)
                         Case EnumBezierType.C_Spline
-                            GeoMath.ComputeBSplinePoints(xyval, cross)
+                            GeoMath.ComputeBSplinePoints(xyval, curve)
                         Case EnumBezierType.BezierA
-                            GeoMath.ComputeSplineCurve(xyval, cross)
+                            GeoMath.ComputeSplineCurve(xyval, curve)
                         Case EnumBezierType.BezierP
-                            GeoMath.ComputeBezierPoints(xyval, cross)
+                            GeoMath.ComputeBezierPoints(xyval, curve)
                         Case EnumBezierType.B_Spline
-                            GeoMath.ComputeBezierCurve(xyval, UBound(xyval), cross)
+                            GeoMath.ComputeBezierCurve(xyval, UBound(xyval), curve)
                     End Select
 
-                    ' Only the first cross.Length - 1 computed points are drawn; with 4 vertices
-                    ' and BezierQuality 10, cross holds 41 points and 40 are joined.
-                    Dim arrPointBezier(cross.Length - 2) As PointF
-                    For i As Integer = 0 To cross.Length - 2
-                        arrPointBezier(i).Y = cross(i).Y
+                    ' Only the first curve.Length - 1 computed points are drawn; with 4 vertices
+                    ' and BezierQuality 10, curve holds 41 points and 40 are joined.
+                    Dim arrPointBezier(curve.Length - 2) As PointF
+                    For i As Integer = 0 To curve.Length - 2
+                        arrPointBezier(i).Y = curve(i).Y
                     Next
                     ' Curves built by GeoMath are always stroked 1 pixel wide, whatever
                     ' BorderWidth is. DashStyle and color still apply.
                     pen.Width = 1
-                    For i As Integer = 0 To cross.Length - 2
-                        arrPointBezier(i).X = cross(i).X
+                    For i As Integer = 0 To curve.Length - 2
+                        arrPointBezier(i).X = curve(i).X
                     Next
                     gr.DrawLines(pen, arrPointBezier)
                 End If
@@ -497,23 +497,23 @@ Namespace DormeToCad.Objects
         End Sub
 
         Public Overrides Function OnGrip(ByVal x As Double, ByVal y As Double) As GripResult
-            Dim g As GripResult = Nothing
+            Dim result As GripResult = Nothing
             ' With grips hidden, the default GripResult is returned and no vertex is tested.
-            If Not ShowGrips Then Return g
+            If Not ShowGrips Then Return result
             Dim v As GCadPoint() = Vertex
             For i As Integer = 0 To v.Length - 1
                 ' Grips are forced on for each vertex so its own OnGrip test can report a hit.
                 v(i).ShowGrips = True
-                g = v(i).OnGrip(x, y)
+                result = v(i).OnGrip(x, y)
                 ' The first vertex whose grip is hit wins. ObjID and VertIdx let the caller know
                 ' which polygon and vertex to move.
-                If g.Valid Then
-                    g.ObjID = Me.ID
-                    g.VertIdx = i
-                    Return g
+                If result.Valid Then
+                    result.ObjID = Me.ID
+                    result.VertIdx = i
+                    Return result
                 End If
             Next
-            Return g
+            Return result
         End Function
 
         Public Function VertexCount() As Integer
@@ -563,10 +563,10 @@ Namespace DormeToCad.Objects
                 ' point (PathPointType.Line) and the last also closes it (CloseSubpath), without
                 ' which Mono gives an empty region. The region therefore follows straight edges
                 ' between screen points, not the smoothed Bezier curve.
-                typ(i) = If(i = 0, 0, 1)
+                typ(i) = If(i = 0, PathPointType.Start, PathPointType.Line)
                 i += 1
             End While
-            typ(i - 1) = typ(i - 1) Or 128
+            typ(i - 1) = typ(i - 1) Or PathPointType.CloseSubpath
 
             Return New Region(New GraphicsPath(pts, typ))
 
