@@ -79,7 +79,7 @@ Partial Public Class GCadDim
     ''' the helpers they call.
     ''' </summary>
     <NonSerialized()>
-    Private eq As Graphics
+    Private targetGraphics As Graphics
 
     Public ReadOnly Property Angle As Single
         Get
@@ -256,7 +256,7 @@ segV:
         ' Preview draw: the label is hidden and a zero Constants is replaced by Height/3, so
         ' Height 6 gives 2. Both are restored afterwards, so neither value persists. The caller
         ' owns myGr.
-        eq = myGr
+        targetGraphics = myGr
 
         HideText = True
 
@@ -283,12 +283,12 @@ segV:
         If CAD.PrintPreview = False Then
             ' Screen drawing gets its own Graphics over the bitmap, which is disposed at the end.
             ' Print preview borrows PrintGr, which is not disposed here.
-            eq = Graphics.FromImage(CAD.BMP)
-            eq.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
+            targetGraphics = Graphics.FromImage(CAD.BMP)
+            targetGraphics.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
         Else
-            eq = CAD.PrintGr
-            Width = Width / eq.DpiX * CAD.PrinterScaleUser
-            Height = Height / eq.DpiX * CAD.PrinterScaleUser
+            targetGraphics = CAD.PrintGr
+            Width = Width / targetGraphics.DpiX * CAD.PrinterScaleUser
+            Height = Height / targetGraphics.DpiX * CAD.PrinterScaleUser
         End If
 
         ' The text keeps its own height: GCadText scales it for print. A zero Constants takes a
@@ -316,11 +316,11 @@ segV:
 
         If CAD.DebugOn Then
             'disegna i ritagli se siamo in debug
-            DisegnaRitagli(eq)
+            DisegnaRitagli(targetGraphics)
         End If
 
         If CAD.PrintPreview = False Then
-            eq.Dispose()
+            targetGraphics.Dispose()
         End If
     End Sub
 
@@ -534,7 +534,7 @@ segV:
     End Sub
 
     ''' <summary>
-    ''' Segment given in pixels: drawn on eq, or written as a DXF LINE in drawing units, with y
+    ''' Segment given in pixels: drawn on targetGraphics, or written as a DXF LINE in drawing units, with y
     ''' negated when AppUtilities.IsActive as in the other writers.
     ''' </summary>
     Private Sub DisegnaLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, isDXF As Boolean)
@@ -543,7 +543,7 @@ segV:
             tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, tmpACAD)
         Else
             Using pen As New Pen(Me.Color, Me.Width)
-                eq.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
+                targetGraphics.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
             End Using
         End If
     End Sub
@@ -1079,10 +1079,10 @@ segV:
         MyFont = New Font(Font.Name, TextHeight, FontStyle.Regular, GraphicsUnit.Pixel)
 
         Dim ptSize As SizeF
-        ' DXF export never assigns eq, so the text is not measured here. length is zero and the
+        ' DXF export never assigns targetGraphics, so the text is not measured here. length is zero and the
         ' half-width correction is applied after the text is built, using CAD.TextWidth.
         If isDXF = False Then
-            ptSize = eq.MeasureString(testo, MyFont)
+            ptSize = targetGraphics.MeasureString(testo, MyFont)
         Else
             ptSize = New SizeF(0, 0)
         End If
@@ -1371,7 +1371,7 @@ segV:
             Case EnumQuoteSymbol.EArrow
                 If Not isDXF Then
                     Using myBrush As New SolidBrush(System.Drawing.Color.FromArgb(255, Me.Color))
-                        eq.FillPolygon(myBrush, pts)
+                        targetGraphics.FillPolygon(myBrush, pts)
                     End Using
                 Else
                     Dim oPoligono As New GCadPoligon
@@ -1392,7 +1392,7 @@ segV:
                 Dim symbolDiametro As Single = If(isDXF, qSymbolSizes * 0.5, s * 0.5)
                 If Not isDXF Then
                     Using myBrush As New SolidBrush(System.Drawing.Color.FromArgb(255, Me.Color))
-                        eq.FillEllipse(myBrush, CSng(pts(0).X - (symbolDiametro * 0.5)), CSng(pts(0).Y - (symbolDiametro * 0.5)), symbolDiametro, symbolDiametro)
+                        targetGraphics.FillEllipse(myBrush, CSng(pts(0).X - (symbolDiametro * 0.5)), CSng(pts(0).Y - (symbolDiametro * 0.5)), symbolDiametro, symbolDiametro)
                     End Using
                 Else
                     Dim oCircle As New GCadCircle
