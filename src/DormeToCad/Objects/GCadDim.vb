@@ -203,7 +203,7 @@ segV:
         decimalsToShow = 2
         distanceLinesHide = False
         ' One-element placeholder; the Vertex getter replaces it with three points on every read.
-        VV = New GCadPoint(0) {}
+        vertices = New GCadPoint(0) {}
 
         P0 = New GCadPoint
         P1 = New GCadPoint
@@ -260,7 +260,7 @@ segV:
 
         HideText = True
 
-        Dim z As Single = Constants
+        Dim savedConstants As Single = Constants
 
         If Constants = 0 Then
             Constants = Height / 3
@@ -268,7 +268,7 @@ segV:
 
         DisegnaQuota(Constants)
 
-        Constants = z
+        Constants = savedConstants
         HideText = False
     End Sub
 
@@ -277,7 +277,7 @@ segV:
     Public Overrides Sub Draw()
 
         Dim Temp_Height As Single = Height
-        Dim Temp_d As Single = Constants
+        Dim Temp_Constants As Single = Constants
         Dim Temp_Width As Single = Width
 
         If CAD.PrintPreview = False Then
@@ -302,7 +302,7 @@ segV:
         'disegna
         DisegnaQuota(Constants)
 
-        Constants = Temp_d
+        Constants = Temp_Constants
         Width = Temp_Width
 
         If ShowGrips Then
@@ -391,28 +391,28 @@ segV:
 
         Select Case CurrentQuoteType
             Case EnumQuoteType.ELinear
-                Dim InfP As Single
+                Dim overshoot As Single
 
                 If P2.X >= P0.X AndAlso P2.X <= P1.X OrElse
                     P2.X >= P1.X AndAlso P2.X <= P0.X Then 'caso 1, P2 è proiettato dentro al segmento P0 - P1
 
                     'stabilisci se il segmento P0-P1 è al di sopra 
                     'o al di sotto di P2 e se è al di sopra d diventa negativo
-                    If P0.Y < P2.Y Then InfP = Constants Else InfP = -Constants
+                    If P0.Y < P2.Y Then overshoot = Constants Else overshoot = -Constants
 
                     ' The extension line from P0 ends Constants past P2.Y, on the side away from
                     ' P0. Example: P0.Y = 0, P2.Y = 10 and Constants = 2 end it at 12.
                     V0 = P0
                     V1.X = P0.X
-                    V1.Y = P2.Y + InfP
+                    V1.Y = P2.Y + overshoot
                     CreaSegmentoDX(V0, V1, VV, numV)
 
                     'stabilisci se il segmento P0-P1 è al di sopra o al di sotto di P2
-                    If P1.Y < P2.Y Then InfP = Constants Else InfP = -Constants
+                    If P1.Y < P2.Y Then overshoot = Constants Else overshoot = -Constants
 
                     V0 = P1
                     V1.X = P1.X
-                    V1.Y = P2.Y + InfP
+                    V1.Y = P2.Y + overshoot
                     CreaSegmentoDX(V0, V1, VV, numV)
 
                     'linea dimensionale
@@ -426,28 +426,28 @@ segV:
 
                     'stabilisci se il segmento P2 è a dx o sx del segmento P0-P1
                     If P0.X > P2.X Then
-                        InfP = Constants
+                        overshoot = Constants
                     Else
-                        InfP = -Constants
+                        overshoot = -Constants
                     End If
 
                     ' Horizontal extension lines end Constants beyond P2.X on the far side, and
                     ' the dimension line is vertical at P2.X.
                     V0 = P0
-                    V1.X = P2.X - InfP
+                    V1.X = P2.X - overshoot
                     V1.Y = P0.Y
 
                     CreaSegmentoDX(V0, V1, VV, numV)
 
                     'stabilisci se il segmento P2 è a dx o sx 
                     If P1.X > P2.X Then
-                        InfP = Constants
+                        overshoot = Constants
                     Else
-                        InfP = -Constants
+                        overshoot = -Constants
                     End If
 
                     V0 = P1
-                    V1.X = P2.X - InfP
+                    V1.X = P2.X - overshoot
                     V1.Y = P1.Y
 
                     CreaSegmentoDX(V0, V1, VV, numV)
@@ -464,16 +464,16 @@ segV:
 
             Case EnumQuoteType.EAligned
 
-                Dim DY As Single
+                Dim offX As Single
 
                 ' Translating the base by P2 - P1 gives a parallel copy whose second end is P2.
-                ' Example: P0 = (0,0), P1 = (10,0) and P2 = (10,5) give DY = 0 and offY = -5, so
+                ' Example: P0 = (0,0), P1 = (10,0) and P2 = (10,5) give offX = 0 and offY = -5, so
                 ' the copy runs from (0,5) to (10,5).
-                DY = P1.X - P2.X
+                offX = P1.X - P2.X
                 offY = P1.Y - P2.Y
 
-                Vt = GeoMath.bz(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P0.X, P0.Y)
-                Vt1 = GeoMath.bz(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P1.X, P1.Y)
+                Vt = GeoMath.bz(P0.X - offX, P0.Y - offY, P1.X - offX, P1.Y - offY, P0.X, P0.Y)
+                Vt1 = GeoMath.bz(P0.X - offX, P0.Y - offY, P1.X - offX, P1.Y - offY, P1.X, P1.Y)
 
                 V0 = P0
                 V1 = Vt
@@ -509,23 +509,20 @@ segV:
 #Region "DXF EXPORT"
 
     Private tmpDXF As DxfWriter
-    Private tmpACAD As Long
+    Private dxfColor As Long
 
     ''' <summary>
     ''' tmpDXF is valid only during this call. The text and symbol writers read it, so it is set
     ''' before DisegnaQuota and cleared after. With ColorByLayer the colour value is 0.
     ''' </summary>
     Public Overrides Sub ToDXT(ByRef DXFTarget As DxfWriter)
-        Dim rgb As Long = 0
         tmpDXF = DXFTarget
 
         If ColorByLayer Then
-            rgb = 0
+            dxfColor = 0
         Else
-            rgb = ClassDXF2.RGBToAcad(Color)
+            dxfColor = ClassDXF2.RGBToAcad(Color)
         End If
-
-        tmpACAD = rgb
 
         DisegnaQuota(Constants, True)
 
@@ -540,7 +537,7 @@ segV:
     Private Sub DisegnaLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, isDXF As Boolean)
         If isDXF Then
             Dim sign As Integer = If(AppUtilities.IsActive, -1, 1)
-            tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, tmpACAD)
+            tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, dxfColor)
         Else
             Using pen As New Pen(Me.Color, Me.Width)
                 targetGraphics.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
@@ -580,7 +577,7 @@ segV:
     End Function
 
 
-    Private VV() As GCadPoint
+    Private vertices() As GCadPoint
 
     ''' <summary>
     ''' Reading Vertex changes the object. When P2 is exactly (0,0) it counts as unset and is
@@ -594,10 +591,10 @@ segV:
             Dim Changed As Boolean
             Dim baseLine As GCadLine
 
-            ReDim VV(2)
+            ReDim vertices(2)
 
-            VV(0) = DirectCast(P0.Clone(), GCadPoint)
-            VV(1) = DirectCast(P1.Clone(), GCadPoint)
+            vertices(0) = DirectCast(P0.Clone(), GCadPoint)
+            vertices(1) = DirectCast(P1.Clone(), GCadPoint)
 
             If P2.x = 0 AndAlso P2.y = 0 Then
 
@@ -645,9 +642,9 @@ segV:
 
             End If
 
-            VV(2) = DirectCast(P2.Clone(), GCadPoint)
+            vertices(2) = DirectCast(P2.Clone(), GCadPoint)
 
-            Return VV
+            Return vertices
         End Get
     End Property
 
@@ -755,7 +752,7 @@ segV:
         p_1PixCoord = CAD.CoordRealToPixCoord(X1)
         p_2PixCoord = CAD.CoordRealToPixCoord(X2)
 
-        Dim mL As Single
+        Dim overshoot As Single
 
         Select Case CurrentQuoteType
 
@@ -773,11 +770,11 @@ segV:
 
                     'stabilisci se il segmento P0-P1 è al di sopra o al di sotto di X2
                     If p_0PixCoord.Y < p_2PixCoord.Y Then
-                        ' mL takes the sign that carries the extension line past X2's y on the
+                        ' overshoot takes the sign that carries the extension line past X2's y on the
                         ' side away from the measured point.
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
 
                     'linee sulla base
@@ -786,21 +783,21 @@ segV:
                         ' line. When the distance lines are hidden, ShowDelimiters draws only a
                         ' stub 2 × XLen long centred on the dimension line. With both off nothing
                         ' is drawn.
-                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_0PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_0PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_0PixCoord.X, p_2PixCoord.Y - mL, p_0PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_2PixCoord.Y - overshoot, p_0PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     End If
 
                     If p_1PixCoord.Y < p_2PixCoord.Y Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_1PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_1PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_1PixCoord.X, p_2PixCoord.Y - mL, p_1PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_2PixCoord.Y - overshoot, p_1PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     End If
 
                     'linea dimensionale, nel punto X2
@@ -838,28 +835,28 @@ segV:
 
                     'stabilisci se il segmento X2 è a dx o sx del segmento P0-P1
                     If p_0PixCoord.X > p_2PixCoord.X Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_2PixCoord.X - mL, p_0PixCoord.Y, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_2PixCoord.X - overshoot, p_0PixCoord.Y, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_2PixCoord.X + mL, p_0PixCoord.Y, p_2PixCoord.X - mL, p_0PixCoord.Y, isDXF)
+                        DisegnaLine(p_2PixCoord.X + overshoot, p_0PixCoord.Y, p_2PixCoord.X - overshoot, p_0PixCoord.Y, isDXF)
                     End If
 
                     'stabilisci se il segmento X2 è a dx o sx 
                     If p_1PixCoord.X > p_2PixCoord.X Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X - mL, p_1PixCoord.Y, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X - overshoot, p_1PixCoord.Y, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_2PixCoord.X + mL, p_1PixCoord.Y, p_2PixCoord.X - mL, p_1PixCoord.Y, isDXF)
+                        DisegnaLine(p_2PixCoord.X + overshoot, p_1PixCoord.Y, p_2PixCoord.X - overshoot, p_1PixCoord.Y, isDXF)
                     End If
 
                     'verticale della quota
@@ -898,7 +895,7 @@ segV:
 
             Case EnumQuoteType.EAligned
 
-                Dim DY As Single = X1.X - X2.X
+                Dim offX As Single = X1.X - X2.X
                 Dim offY As Single
                 Dim InizioReale As Coord
                 Dim FineReale As Coord
@@ -906,8 +903,8 @@ segV:
                 offY = X1.Y - X2.Y
 
                 ' Same construction as in Quota2Linee, in real coordinates.
-                InizioQuota = GeoMath.bz(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X0.X, X0.Y)
-                FineQuota = GeoMath.bz(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X1.X, X1.Y)
+                InizioQuota = GeoMath.bz(X0.X - offX, X0.Y - offY, X1.X - offX, X1.Y - offY, X0.X, X0.Y)
+                FineQuota = GeoMath.bz(X0.X - offX, X0.Y - offY, X1.X - offX, X1.Y - offY, X1.X, X1.Y)
 
                 MyDim = GeoMath.DistanceDouble(X0.X, X0.Y, X1.X, X1.Y)
 
@@ -921,18 +918,18 @@ segV:
                     DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, InizioQuota.X, InizioQuota.Y, isDXF)
                     DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, FineQuota.X, FineQuota.Y, isDXF)
                 ElseIf ShowDelimiters Then
-                    mL = Math.Abs(XLen)
+                    overshoot = Math.Abs(XLen)
 
                     ' Both differences are nonzero here, so neither the base slope nor its
                     ' negative reciprocal divides by zero. A horizontal base gets vertical stubs
                     ' and a vertical base horizontal ones in the branches below.
                     If p_1PixCoord.Y <> p_0PixCoord.Y AndAlso p_1PixCoord.X <> p_0PixCoord.X Then
                         ' mPerp is the slope perpendicular to the base in pixel space, and dx2 =
-                        ' mL² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly mL long.
-                        ' Example: base slope 1 gives mPerp = -1; with mL = 3, dx2 = 4.5 and dxs ≈
+                        ' overshoot² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly overshoot long.
+                        ' Example: base slope 1 gives mPerp = -1; with overshoot = 3, dx2 = 4.5 and dxs ≈
                         ' 2.12, so each stub reaches 3 px to either side of the dimension end.
                         Dim mPerp As Single = -1 / ((p_1PixCoord.Y - p_0PixCoord.Y) / (p_1PixCoord.X - p_0PixCoord.X))
-                        Dim dx2 As Single = mL * mL / (1 + mPerp * mPerp)
+                        Dim dx2 As Single = overshoot * overshoot / (1 + mPerp * mPerp)
 
                         If dx2 > 0 Then
                             Dim dxs As Single = Math.Sqrt(dx2)
@@ -948,11 +945,11 @@ segV:
                         End If
 
                     ElseIf p_1PixCoord.Y = p_0PixCoord.Y Then
-                        DisegnaLine(InizioQuota.X, InizioQuota.Y - mL, InizioQuota.X, InizioQuota.Y + mL, isDXF)
-                        DisegnaLine(FineQuota.X, FineQuota.Y - mL, FineQuota.X, FineQuota.Y + mL, isDXF)
+                        DisegnaLine(InizioQuota.X, InizioQuota.Y - overshoot, InizioQuota.X, InizioQuota.Y + overshoot, isDXF)
+                        DisegnaLine(FineQuota.X, FineQuota.Y - overshoot, FineQuota.X, FineQuota.Y + overshoot, isDXF)
                     Else
-                        DisegnaLine(InizioQuota.X - mL, InizioQuota.Y, InizioQuota.X + mL, InizioQuota.Y, isDXF)
-                        DisegnaLine(FineQuota.X - mL, FineQuota.Y, FineQuota.X + mL, FineQuota.Y, isDXF)
+                        DisegnaLine(InizioQuota.X - overshoot, InizioQuota.Y, InizioQuota.X + overshoot, InizioQuota.Y, isDXF)
+                        DisegnaLine(FineQuota.X - overshoot, FineQuota.Y, FineQuota.X + overshoot, FineQuota.Y, isDXF)
                     End If
                 End If
 
@@ -1043,12 +1040,12 @@ segV:
     ''' The value is rounded with Math.Round's default to-even rule, so 0.125 at 2 decimals gives
     ''' 0.12, and the format repeats its digit entry decimalsToShow times.
     ''' </summary>
-    Private Function CreaStringaMisura(a As Double) As String
+    Private Function CreaStringaMisura(measure As Double) As String
         If Text Is Nothing Then Return ""
 
         If Text.Contains(StringTable.a(5414)) = False Then Return Text
 
-        Return Text.Replace(StringTable.a(5414), Math.Round(a, decimalsToShow).ToString(StringTable.a(5428) & StrDup(decimalsToShow, StringTable.a(5934))).Replace(StringTable.a(5948), StringTable.a(5983)))
+        Return Text.Replace(StringTable.a(5414), Math.Round(measure, decimalsToShow).ToString(StringTable.a(5428) & StrDup(decimalsToShow, StringTable.a(5934))).Replace(StringTable.a(5948), StringTable.a(5983)))
     End Function
 
 
@@ -1064,13 +1061,13 @@ segV:
         If HideText Then Exit Sub
         Dim C As New Coord 'Coordinata di Inserimento 
 
-        Dim P0_L As Double
-        Dim P0_DX As Double
+        Dim ShiftY As Double
+        Dim ShiftX As Double
         Dim Ox As Double, Oy As Double
         Dim sinA As Double, cosA As Double
         Dim tmpX As Double, tmpY As Double
 
-        Dim MoveOrigine As Coord, RotatedP0 As Coord, RotatedP1 As Coord, VGBP0 As Coord
+        Dim MoveOrigine As Coord, RotatedP0 As Coord, RotatedP1 As Coord, AlignedP0 As Coord
         Dim WriteAngle As Single
 
         'scrittura
@@ -1135,14 +1132,14 @@ segV:
             ' WriteAngle. The far end is pulled back by the text length, and by two text heights
             ' in y when active. Both are then rotated back and shifted. The insertion point is the
             ' midpoint of the start and that adjusted end.
-            P0_DX = GeoMath.MinDouble(P0.X, P1.X)
-            P0_L = GeoMath.MinDouble(P0.Y, P1.Y)
+            ShiftX = GeoMath.MinDouble(P0.X, P1.X)
+            ShiftY = GeoMath.MinDouble(P0.Y, P1.Y)
 
-            RotatedP0.X = P0.X - P0_DX
-            RotatedP0.Y = P0.Y - P0_L
+            RotatedP0.X = P0.X - ShiftX
+            RotatedP0.Y = P0.Y - ShiftY
 
-            RotatedP1.X = P1.X - P0_DX
-            RotatedP1.Y = P1.Y - P0_L
+            RotatedP1.X = P1.X - ShiftX
+            RotatedP1.Y = P1.Y - ShiftY
 
             If WriteAngle <> 0 Then
 
@@ -1151,8 +1148,8 @@ segV:
 
                 tmpX = cosA * RotatedP0.X - sinA * RotatedP0.Y
                 tmpY = sinA * RotatedP0.X + cosA * RotatedP0.Y
-                VGBP0.X = tmpX
-                VGBP0.Y = tmpY
+                AlignedP0.X = tmpX
+                AlignedP0.Y = tmpY
 
                 tmpX = cosA * RotatedP1.X - sinA * RotatedP1.Y
                 tmpY = sinA * RotatedP1.X + cosA * RotatedP1.Y
@@ -1176,20 +1173,20 @@ segV:
                 sinA = Math.Sin(GeoMath.DegreesToRadians(-WriteAngle))
                 cosA = Math.Cos(GeoMath.DegreesToRadians(-WriteAngle))
 
-                tmpX = cosA * VGBP0.X - sinA * VGBP0.Y
-                tmpY = sinA * VGBP0.X + cosA * VGBP0.Y
-                RotatedP0.X = tmpX + P0_DX
-                RotatedP0.Y = tmpY + P0_L
+                tmpX = cosA * AlignedP0.X - sinA * AlignedP0.Y
+                tmpY = sinA * AlignedP0.X + cosA * AlignedP0.Y
+                RotatedP0.X = tmpX + ShiftX
+                RotatedP0.Y = tmpY + ShiftY
 
                 tmpX = cosA * Ox - sinA * Oy
                 tmpY = sinA * Ox + cosA * Oy
-                RotatedP1.X = tmpX + P0_DX
-                RotatedP1.Y = tmpY + P0_L
+                RotatedP1.X = tmpX + ShiftX
+                RotatedP1.Y = tmpY + ShiftY
 
             Else
 
-                RotatedP1.X = Ox + P0_DX
-                RotatedP1.Y = Oy + P0_L
+                RotatedP1.X = Ox + ShiftX
+                RotatedP1.Y = Oy + ShiftY
 
             End If
 
@@ -1356,7 +1353,7 @@ segV:
     End Sub
 
 
-    Private Sub DisegnaVertice(symbolType As EnumQuoteSymbol, vertici() As Coord, s As Single,
+    Private Sub DisegnaVertice(symbolType As EnumQuoteSymbol, vertici() As Coord, sizePix As Single,
                                Optional isDXF As Boolean = False, Optional qSymbolSizes As Single = 0)
 
         Dim pts(vertici.Length - 1) As PointF
@@ -1386,10 +1383,10 @@ segV:
                 End If
 
             Case EnumQuoteSymbol.ECircle
-                ' Screen and DXF give the same dot: diameter s/2 pixels on screen, radius
+                ' Screen and DXF give the same dot: diameter sizePix/2 pixels on screen, radius
                 ' qSymbolSizes/4 in DXF, so half the symbol size across either way. Example: size
                 ' 4 gives a dot 2 across.
-                Dim symbolDiametro As Single = If(isDXF, qSymbolSizes * 0.5, s * 0.5)
+                Dim symbolDiametro As Single = If(isDXF, qSymbolSizes * 0.5, sizePix * 0.5)
                 If Not isDXF Then
                     Using myBrush As New SolidBrush(System.Drawing.Color.FromArgb(255, Me.Color))
                         targetGraphics.FillEllipse(myBrush, CSng(pts(0).X - (symbolDiametro * 0.5)), CSng(pts(0).Y - (symbolDiametro * 0.5)), symbolDiametro, symbolDiametro)
