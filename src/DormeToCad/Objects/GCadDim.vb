@@ -102,7 +102,6 @@ Partial Public Class GCadDim
         Dim temp As GCadPoint
         P0 = New GCadPoint
         P1 = New GCadPoint
-        temp = New GCadPoint
 
         P0.x = x0
         P0.y = y0
@@ -166,8 +165,6 @@ segV:
         P0 = New GCadPoint
         P1 = New GCadPoint
         P2 = New GCadPoint
-
-        Dim temp As New GCadPoint
 
         Me.P0.x = x0
         Me.P0.y = y0
@@ -379,17 +376,13 @@ segV:
 
         Dim numV As Integer = 0
 
-        Dim CurrentQuoteType As EnumQuoteType
-
         Dim VV(2) As Coord
 
         P0 = CAD.GCadPointToCoord(Vertex(0))
         P1 = CAD.GCadPointToCoord(Vertex(1))
         P2 = CAD.GCadPointToCoord(Vertex(2))
 
-        CurrentQuoteType = QuoteType
-
-        Select Case CurrentQuoteType
+        Select Case QuoteType
             Case EnumQuoteType.ELinear
                 Dim overshoot As Single
 
@@ -725,23 +718,11 @@ segV:
         Dim InizioQuota As Coord
         Dim FineQuota As Coord
 
-        Dim CurrentQuoteType As EnumQuoteType
-        Dim CurrentSymbolType As EnumQuoteSymbol
-        Dim Arrow As EnumSymbolPos
         Dim XLen As Single
-
-        Dim TmpD As Single
-        Dim TmpY As Single
-
-        CurrentQuoteType = QuoteType
-        TmpD = Me.Constants
-        CurrentSymbolType = SymbolType
-        Arrow = DimSymbolPos
-        TmpY = Height
 
         ' XLen is Constants converted to a pixel length. Any value under 1 pixel, including zero
         ' or negative, becomes 3, so the extension overshoot stays visible.
-        XLen = CAD.xToPix(TmpD) - CAD.xToPix(0.0)
+        XLen = CAD.xToPix(Constants) - CAD.xToPix(0.0)
         If XLen < 1 Then XLen = 3
 
         X0 = GeometryHelper.e(Vertex(0))
@@ -754,7 +735,7 @@ segV:
 
         Dim overshoot As Single
 
-        Select Case CurrentQuoteType
+        Select Case QuoteType
 
             ' ELinear: when X2 falls between the x values of X0 and X1, the dimension line is
             ' horizontal at X2's y and measures the x distance. Otherwise it is vertical at X2's x
@@ -1009,27 +990,19 @@ segV:
 
         Dim DimSTR As String = CreaStringaMisura(MyDim)
 
-        ScriviDim(DimSTR, InizioQuota, FineQuota, TmpY, isDXF)
+        ScriviDim(DimSTR, InizioQuota, FineQuota, Height, isDXF)
 
-        If CurrentQuoteType <> EnumQuoteType.EPoint Then
+        If QuoteType <> EnumQuoteType.EPoint Then
 
-            Dim x As Integer
-
-            x = 0
-
-            ' EBoth maps to 3, EP0 to 1 and EP1 to 2, and any other position draws no symbol. The
-            ' symbol size is Constants, the same value that sets the overshoot.
-            If Arrow = EnumSymbolPos.EBoth Then x = 3
-            If Arrow = EnumSymbolPos.EP0 Then x = 1
-            If Arrow = EnumSymbolPos.EP1 Then x = 2
-
-            If x > 0 Then
-                DisegnaTagli(InizioQuota, FineQuota, x, CurrentSymbolType, TmpD, isDXF)
+            ' ENone draws no symbol. The symbol size is Constants, the same value that sets the
+            ' overshoot.
+            If DimSymbolPos <> EnumSymbolPos.ENone Then
+                DisegnaTagli(InizioQuota, FineQuota, DimSymbolPos, SymbolType, Constants, isDXF)
             End If
 
         Else
             ' EPoint always gets one symbol at X0, oriented along X0 to X1.
-            DisegnaTagli(X0, X1, 1, CurrentSymbolType, TmpD, isDXF)
+            DisegnaTagli(X0, X1, EnumSymbolPos.EP0, SymbolType, Constants, isDXF)
         End If
 
     End Sub
@@ -1196,7 +1169,6 @@ segV:
         End If
 
         Dim DimensionText As New GCadText
-        DimensionText = New GCadText
 
         DimensionText.InsertPoint.x = C.X + SpostaTesto.x
         DimensionText.InsertPoint.y = C.Y + SpostaTesto.y
@@ -1227,10 +1199,10 @@ segV:
     ''' </summary>
     ''' <param name="_P0"></param>
     ''' <param name="_P1"></param>
-    ''' <param name="SymbolPos">1 = inizio, 2 = fine, 3 = entrambi</param>
+    ''' <param name="SymbolPos">EP0 = inizio, EP1 = fine, EBoth = entrambi</param>
     ''' <param name="SymbolType"></param>
     ''' <remarks></remarks>
-    Private Sub DisegnaTagli(_P0 As Coord, _P1 As Coord, SymbolPos As Integer, SymbolType As EnumQuoteSymbol, Optional qSymbolSizes As Single = 0, Optional isDXF As Boolean = False)
+    Private Sub DisegnaTagli(_P0 As Coord, _P1 As Coord, SymbolPos As EnumSymbolPos, SymbolType As EnumQuoteSymbol, Optional qSymbolSizes As Single = 0, Optional isDXF As Boolean = False)
         ' Both ends are shifted so their box starts at the origin and rotated by -Ang so the
         ' segment lies along x. Each symbol is built there in real units of size qSymbolSizes,
         ' then rotated by Ang and shifted back. MyDim is the same size in pixels.
@@ -1267,7 +1239,7 @@ segV:
 
         Ip = qSymbolSizes
 
-        If SymbolPos = 1 OrElse SymbolPos = 3 Then
+        If SymbolPos = EnumSymbolPos.EP0 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
                 ' Start arrow: tip on the start, base Ip further along the line and 2·Ip/3 wide.
@@ -1311,7 +1283,7 @@ segV:
             DisegnaVertice(SymbolType, Vertice, MyDim, isDXF, qSymbolSizes)
         End If
 
-        If SymbolPos = 2 OrElse SymbolPos = 3 Then
+        If SymbolPos = EnumSymbolPos.EP1 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
                 ' End arrow mirrors the start one: tip on the end, base Ip back toward the start.
