@@ -112,7 +112,7 @@ Namespace DormeToCad.Objects
             '======================================================================
             ' Graphic drawing for line
             '======================================================================
-            Dim gp As Graphics, x1 As Single, x2 As Single, y1 As Single, y2 As Single, col() As Single, j As Integer
+            Dim gp As Graphics, x1 As Single, x2 As Single, y1 As Single, y2 As Single, dashPix() As Single, j As Integer
 
             ' A width of zero draws nothing, not even the grips.
             If Me.LineWidth <> 0 Then
@@ -126,15 +126,15 @@ Namespace DormeToCad.Objects
 
                 If Not Me.DashPattern Is Nothing Then
 
-                    ReDim col(DashPattern.Length - 1)
+                    ReDim dashPix(DashPattern.Length - 1)
 
                     For j = 0 To DashPattern.Length - 1
                         ' Subtracting xToPix(0) cancels the view origin, leaving only the scaled
                         ' length. Abs keeps the result positive when the axis is flipped.
-                        col(j) = Math.Abs(Me.CAD.xToPix(DashPattern(j)) - Me.CAD.xToPix(0))
+                        dashPix(j) = Math.Abs(Me.CAD.xToPix(DashPattern(j)) - Me.CAD.xToPix(0))
                     Next j
 
-                    Me.pen.DashPattern = col
+                    Me.pen.DashPattern = dashPix
                 End If
 
                 If Me.IsPixelWidth Then
@@ -205,10 +205,9 @@ Namespace DormeToCad.Objects
             ' Offset of the line, size = distance
             ' Returns: a GcadLine object related to the original
             '===================================================================
-            Dim NextHalf As GCadLine, pts(2) As Coord, i1 As Short, i2 As Short, Side As Integer
-            NextHalf = CType(Me.Clone(), GCadLine)
-            ' Index 0 of pts and ptg is never used. The points sit at 1 and 2, and i1 = 2 is the
-            ' point count.
+            Dim offsetLine As GCadLine, pts(2) As Coord, pointCount As Short, offsetSide As Short, Side As Integer
+            offsetLine = CType(Me.Clone(), GCadLine)
+            ' Index 0 of pts and ptg is never used. The points sit at 1 and 2, and pointCount is 2.
             pts(1).X = P0.x
             pts(1).Y = P0.y
             pts(2).X = P1.x
@@ -222,17 +221,17 @@ Namespace DormeToCad.Objects
                 Side = 1
             End If
 
-            i1 = 2
-            i2 = CShort(Side)
-            GeoMath.ComputeOffsetPolyline(pts, i1, ptg, size, i2)
-            Side = i2
-            NextHalf.P0.x = CSng(ptg(1).X)
-            NextHalf.P0.y = CSng(ptg(1).Y)
-            NextHalf.P1.x = CSng(ptg(2).X)
-            NextHalf.P1.y = CSng(ptg(2).Y)
+            pointCount = 2
+            offsetSide = CShort(Side)
+            GeoMath.ComputeOffsetPolyline(pts, pointCount, ptg, size, offsetSide)
+            Side = offsetSide
+            offsetLine.P0.x = CSng(ptg(1).X)
+            offsetLine.P0.y = CSng(ptg(1).Y)
+            offsetLine.P1.x = CSng(ptg(2).X)
+            offsetLine.P1.y = CSng(ptg(2).Y)
 
 
-            Return NextHalf
+            Return offsetLine
         End Function
         Public Overrides Sub ToDXT(ByRef DXFTarget As DxfWriter)
             Dim Col As Long = 0
@@ -256,40 +255,41 @@ Namespace DormeToCad.Objects
 
         Public Overrides Function Clone() As Object
 
-            Clone = New GCadLine
+            Dim line As New GCadLine
 
-            CType(Clone, GCadLine).LineWidth = LineWidth
+            line.LineWidth = LineWidth
 
-            CType(Clone, GCadLine).ColorByLayer = ColorByLayer
+            line.ColorByLayer = ColorByLayer
 
             ' The field, not the Colore setter, so the ColorByLayer copied above stays.
-            CType(Clone, GCadLine)._Colore = Colore
+            line._Colore = Colore
 
-            CType(Clone, GCadLine).DashStyle = DashStyle
+            line.DashStyle = DashStyle
 
-            CType(Clone, GCadLine).DashPattern = If(DashPattern Is Nothing, Nothing, CType(DashPattern.Clone, Single()))
+            line.DashPattern = If(DashPattern Is Nothing, Nothing, CType(DashPattern.Clone, Single()))
 
-            CType(Clone, GCadLine).EndCap = EndCap
+            line.EndCap = EndCap
 
-            CType(Clone, GCadLine).Label = Label
+            line.Label = Label
 
-            CType(Clone, GCadLine).LayerName = LayerName
+            line.LayerName = LayerName
 
-            CType(Clone, GCadLine).P0 = CType(P0.Clone, GCadPoint)
+            line.P0 = CType(P0.Clone, GCadPoint)
 
-            CType(Clone, GCadLine).P1 = CType(P1.Clone, GCadPoint)
+            line.P1 = CType(P1.Clone, GCadPoint)
 
-            CType(Clone, GCadLine).pen = pen
+            line.pen = pen
 
-            CType(Clone, GCadLine).StartCap = StartCap
+            line.StartCap = StartCap
 
-            CType(Clone, GCadLine).Tag = Tag
+            line.Tag = Tag
 
-            CType(Clone, GCadLine).Name = Name
+            line.Name = Name
 
-            CType(Clone, GCadLine).IsPixelWidth = IsPixelWidth
+            line.IsPixelWidth = IsPixelWidth
 
-            CType(Clone, GCadLine).Visible = Visible
+            line.Visible = Visible
+            Return line
         End Function
 
         Public Overrides ReadOnly Property Vertex() As GCadPoint()
