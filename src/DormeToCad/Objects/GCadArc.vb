@@ -26,7 +26,7 @@ Public Class GCadArc
     ''' Three grip points, indices 0 to 2. Vertex fills them with SetVertex and hands out this
     ''' same array.
     ''' </summary>
-    Private VV() As GCadPoint = New GCadPoint(3 - 1) {}
+    Private vertices() As GCadPoint = New GCadPoint(3 - 1) {}
 
     Public Sub New()
         MyBase.New(EnumObjectType.EArc)
@@ -137,17 +137,15 @@ Public Class GCadArc
 
         If ShowGrips Then
             SetVertex()
-            For gr As Integer = 0 To Me.VV.Length - 1
-                Me.VV(gr).Width = 4
-                Me.VV(gr).Color = Color.Black
-                Me.VV(gr).DrawGrip()
+            For i As Integer = 0 To Me.vertices.Length - 1
+                Me.vertices(i).Width = 4
+                Me.vertices(i).Color = Color.Black
+                Me.vertices(i).DrawGrip()
             Next
         End If
 
         If CAD.DebugOn Then
-            Using GrBrush As New SolidBrush(Color.FromArgb(50, Color.Red))
-                DrawBoundingBox(g)
-            End Using
+            DrawBoundingBox(g)
         End If
         pendraw.Dispose()
         ' The print graphics is only taken from CAD, so only the bitmap graphics created here is
@@ -184,9 +182,9 @@ Public Class GCadArc
         SetVertex()
         ' The first vertex whose grip is hit wins. If none is hit, the result of the last test is
         ' returned unchanged.
-        For n = 0 To VV.Length - 1
-            Me.VV(n).ShowGrips = True
-            OnGrip = Me.VV(n).OnGrip(x, y)
+        For n = 0 To vertices.Length - 1
+            Me.vertices(n).ShowGrips = True
+            OnGrip = Me.vertices(n).OnGrip(x, y)
             If OnGrip.Valid Then
                 'punto
                 OnGrip.ObjID = ID
@@ -248,23 +246,23 @@ Public Class GCadArc
         If Me.ArcType = EnumArcType.EMeasure Then
             ' The angles are negated here as in Draw.
             GeoMath.ComputeArcPoints(Me.Center.x, Me.Center.y, Me.Radius, -Me.StartAngle, -Me.SweepAngle, p1, p2, p3, p4, alfap, alfa)
-            Me.VV(0) = New GCadPoint
-            Me.VV(0).x = p1.X
-            Me.VV(0).y = p1.Y
-            Me.VV(1) = New GCadPoint
+            Me.vertices(0) = New GCadPoint
+            Me.vertices(0).x = p1.X
+            Me.vertices(0).y = p1.Y
+            Me.vertices(1) = New GCadPoint
             ' Index 1 takes p3 and index 2 takes p2.
-            Me.VV(1).x = p3.X
-            Me.VV(1).y = p3.Y
-            Me.VV(2) = New GCadPoint
-            Me.VV(2).x = p2.X
-            Me.VV(2).y = p2.Y
+            Me.vertices(1).x = p3.X
+            Me.vertices(1).y = p3.Y
+            Me.vertices(2) = New GCadPoint
+            Me.vertices(2).x = p2.X
+            Me.vertices(2).y = p2.Y
 
         Else
             ' These are the same point objects as P1 to P3, so moving a grip moves the arc's own
             ' points.
-            Me.VV(0) = Me.P1
-            Me.VV(1) = Me.P2
-            Me.VV(2) = Me.P3
+            Me.vertices(0) = Me.P1
+            Me.vertices(1) = Me.P2
+            Me.vertices(2) = Me.P3
         End If
 
     End Sub
@@ -299,7 +297,7 @@ Public Class GCadArc
     Public Overrides ReadOnly Property Vertex() As GCadPoint()
         Get
             SetVertex()
-            Return VV
+            Return vertices
         End Get
     End Property
 
@@ -328,7 +326,7 @@ Public Class GCadArc
                 ang1 = ang1 + dang
             Next i
 
-            Return ret.Clone
+            Return ret
         End Get
     End Property
 
