@@ -37,7 +37,7 @@ Namespace DormeToCad.Objects
         ''' width 8, height 4.
         ''' </summary>
         Public Overrides Function Rectangle() As System.Drawing.RectangleF
-            Dim tmp As New GCadPoint
+            Dim tmp As GCadPoint
             Dim first As GCadPoint = _StartAnchor
             Dim last As GCadPoint = _EndAnchor
             If last.x < first.x Then

@@ -212,13 +212,13 @@ Public Class GCadPoint
         ' DrawGrip reads Width and Color, so both are swapped for a 4 pixel black box and restored
         ' afterwards.
         If ShowGrips Then
-            Dim w As Single = Width
+            Dim savedWidth As Single = Width
             Width = 4
-            Dim cb As Drawing.Color = Color
+            Dim savedColor As Drawing.Color = Color
             Color = Drawing.Color.Black
             DrawGrip()
-            Color = cb
-            Width = w
+            Color = savedColor
+            Width = savedWidth
         End If
 
         ' Disposing here only on screen keeps PrintGr usable for the rest of the preview.

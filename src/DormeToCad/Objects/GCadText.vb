@@ -373,8 +373,8 @@ Namespace DormeToCad.Objects
         ''' </summary>
 
         Private Sub DrawText(ByVal g As Graphics, ByRef Stringa As String, ByRef xStart As Integer, ByRef yStart As Integer, ByRef XDiff As Integer, ByRef YDiff As Integer, ByRef Scala As Single, ByRef Angolo As Single)
-            Dim cAdd As Int16
-            Dim numd As Integer
+            Dim charCode As Int16
+            Dim pointCount As Integer
             Dim xPrec As Single
             Dim YPrec As Single
             Dim seno As Single
@@ -384,24 +384,24 @@ Namespace DormeToCad.Objects
             Dim AltY As Single
 
             ' Only the first character's code is used; Asc throws on an empty string.
-            cAdd = Asc(Stringa)
+            charCode = Asc(Stringa)
 
             AltX = 230
             AltY = 200
-            numd = GeometryHelper.Instance.GetAdvance(cAdd)
+            pointCount = GeometryHelper.Instance.GetAdvance(charCode)
 
-            If numd >= 1 Then
+            If pointCount >= 1 Then
                 ' disegna ogni valore
                 ' Using pen da usare con il ciclo
                 Using penLine As New System.Drawing.Pen(Me.Color)
 
                     ' cont is Short, so a stroke count above 32767 overflows on this assignment.
-                    Dim cont As Short = numd
+                    Dim cont As Short = pointCount
                     Dim z As Short = 1
                     While z <= cont
 
                         ' rileva le coordinate del punto successivo
-                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.Instance.GetPointAt(cAdd, z)
+                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.Instance.GetPointAt(charCode, z)
                         Dim xSingle As Single = myPoint.X
                         Dim ySingle As Single = myPoint.Y
 
