@@ -268,30 +268,30 @@ Public Class GCadArc
     End Sub
 
     Public Overrides Function Clone() As Object
-        Dim a As GCadArc
-        a = New GCadArc
-        a.Center = New GCadPoint
-        a.Center.x = Me.Center.x
-        a.Center.y = Me.Center.y
-        a.Center.z = Me.Center.z
-        a.Radius = Me.Radius
-        a.BorderColor = Me.BorderColor
-        a.FillColor = Me.FillColor
-        a.Name = Me.Name
-        a.Tag = Me.Tag
-        a.FillTexture = Me.FillTexture
-        a.FillMode = Me.FillMode
-        a.BorderWidth = Me.BorderWidth
-        a.StartAngle = Me.StartAngle
-        a.SweepAngle = Me.SweepAngle
-        a.LayerName = Me.LayerName
-        a.ArcType = Me.ArcType
-        a.P1 = CType(Me.P1.Clone, GCadPoint)
-        a.P2 = CType(Me.P2.Clone, GCadPoint)
-        a.P3 = CType(Me.P3.Clone, GCadPoint)
-        a.Visible = Me.Visible
-        a.ColorByLayer = Me.ColorByLayer
-        Return a
+        Dim arc As GCadArc
+        arc = New GCadArc
+        arc.Center = New GCadPoint
+        arc.Center.x = Me.Center.x
+        arc.Center.y = Me.Center.y
+        arc.Center.z = Me.Center.z
+        arc.Radius = Me.Radius
+        arc.BorderColor = Me.BorderColor
+        arc.FillColor = Me.FillColor
+        arc.Name = Me.Name
+        arc.Tag = Me.Tag
+        arc.FillTexture = Me.FillTexture
+        arc.FillMode = Me.FillMode
+        arc.BorderWidth = Me.BorderWidth
+        arc.StartAngle = Me.StartAngle
+        arc.SweepAngle = Me.SweepAngle
+        arc.LayerName = Me.LayerName
+        arc.ArcType = Me.ArcType
+        arc.P1 = CType(Me.P1.Clone, GCadPoint)
+        arc.P2 = CType(Me.P2.Clone, GCadPoint)
+        arc.P3 = CType(Me.P3.Clone, GCadPoint)
+        arc.Visible = Me.Visible
+        arc.ColorByLayer = Me.ColorByLayer
+        Return arc
     End Function
 
     Public Overrides ReadOnly Property Vertex() As GCadPoint()

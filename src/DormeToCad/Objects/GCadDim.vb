@@ -524,8 +524,8 @@ segV:
     End Sub
 
     ''' <summary>
-    ''' Segment given in pixels: drawn on targetGraphics, or written as a DXF LINE in drawing units, with y
-    ''' negated when AppUtilities.IsActive as in the other writers.
+    ''' Segment given in pixels: drawn on targetGraphics, or written as a DXF LINE in drawing
+    ''' units, with y negated when AppUtilities.IsActive as in the other writers.
     ''' </summary>
     Private Sub DisegnaLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, isDXF As Boolean)
         If isDXF Then
@@ -906,9 +906,10 @@ segV:
                     ' and a vertical base horizontal ones in the branches below.
                     If p_1PixCoord.Y <> p_0PixCoord.Y AndAlso p_1PixCoord.X <> p_0PixCoord.X Then
                         ' mPerp is the slope perpendicular to the base in pixel space, and dx2 =
-                        ' overshoot² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly overshoot long.
-                        ' Example: base slope 1 gives mPerp = -1; with overshoot = 3, dx2 = 4.5 and dxs ≈
-                        ' 2.12, so each stub reaches 3 px to either side of the dimension end.
+                        ' overshoot² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly
+                        ' overshoot long. Example: base slope 1 gives mPerp = -1; with overshoot = 3,
+                        ' dx2 = 4.5 and dxs ≈ 2.12, so each stub reaches 3 px to either side of the
+                        ' dimension end.
                         Dim mPerp As Single = -1 / ((p_1PixCoord.Y - p_0PixCoord.Y) / (p_1PixCoord.X - p_0PixCoord.X))
                         Dim dx2 As Single = overshoot * overshoot / (1 + mPerp * mPerp)
 
@@ -1049,8 +1050,9 @@ segV:
         MyFont = New Font(Font.Name, TextHeight, FontStyle.Regular, GraphicsUnit.Pixel)
 
         Dim ptSize As SizeF
-        ' DXF export never assigns targetGraphics, so the text is not measured here. length is zero and the
-        ' half-width correction is applied after the text is built, using CAD.TextWidth.
+        ' DXF export never assigns targetGraphics, so the text is not measured here. length is
+        ' zero and the half-width correction is applied after the text is built, using
+        ' CAD.TextWidth.
         If isDXF = False Then
             ptSize = targetGraphics.MeasureString(testo, MyFont)
         Else
@@ -1205,20 +1207,20 @@ segV:
     Private Sub DisegnaTagli(_P0 As Coord, _P1 As Coord, SymbolPos As EnumSymbolPos, SymbolType As EnumQuoteSymbol, Optional qSymbolSizes As Single = 0, Optional isDXF As Boolean = False)
         ' Both ends are shifted so their box starts at the origin and rotated by -Ang so the
         ' segment lies along x. Each symbol is built there in real units of size qSymbolSizes,
-        ' then rotated by Ang and shifted back. MyDim is the same size in pixels.
+        ' then rotated by Ang and shifted back. sizePix is the same size in pixels.
         Dim C As Coord
         Dim G As Coord
         Dim P3 As Coord
         Dim Dx As Double
         Dim Dy As Double
-        Dim Ip As Double
-        Dim MyDim As Double
+        Dim symbolSize As Double
+        Dim sizePix As Double
         Dim Ang As Single
         Dim n As Integer
         Dim Vertice(2) As Coord
         'triangolo che indica i tagli
 
-        MyDim = Math.Abs(CAD.xToPix(qSymbolSizes) - CAD.xToPix(0.0))
+        sizePix = Math.Abs(CAD.xToPix(qSymbolSizes) - CAD.xToPix(0.0))
 
         Dx = GeoMath.MinDouble(_P0.X, _P1.X)
         Dy = GeoMath.MinDouble(_P0.Y, _P1.Y)
@@ -1237,18 +1239,19 @@ segV:
         C = GeoMath.RotateCoord(C, -Ang)
         P3 = GeoMath.RotateCoord(P3, -Ang)
 
-        Ip = qSymbolSizes
+        symbolSize = qSymbolSizes
 
         If SymbolPos = EnumSymbolPos.EP0 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
-                ' Start arrow: tip on the start, base Ip further along the line and 2·Ip/3 wide.
-                ' Example: Ip = 3 puts the base corners 1 unit either side of the line.
+                ' Start arrow: tip on the start, base symbolSize further along the line and
+                ' 2·symbolSize/3 wide. Example: symbolSize = 3 puts the base corners 1 unit either
+                ' side of the line.
                 Vertice(0) = C
-                Vertice(1).X = C.X + Ip
-                Vertice(1).Y = C.Y - Ip / 3
-                Vertice(2).X = C.X + Ip
-                Vertice(2).Y = C.Y + Ip / 3
+                Vertice(1).X = C.X + symbolSize
+                Vertice(1).Y = C.Y - symbolSize / 3
+                Vertice(2).X = C.X + symbolSize
+                Vertice(2).Y = C.Y + symbolSize / 3
 
                 For n = 0 To 2
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1265,13 +1268,13 @@ segV:
 
             ElseIf SymbolType = EnumQuoteSymbol.ELine Then
 
-                ' Tick from (-Ip/2, -Ip/2) to (+Ip/2, +Ip/2) around the end in the aligned frame:
-                ' a 45 degree slash Ip·√2 long.
-                Vertice(0).X = C.X - Ip * 0.5
-                Vertice(0).Y = C.Y - Ip * 0.5
+                ' Tick from (-symbolSize/2, -symbolSize/2) to (+symbolSize/2, +symbolSize/2) around
+                ' the end in the aligned frame: a 45 degree slash symbolSize·√2 long.
+                Vertice(0).X = C.X - symbolSize * 0.5
+                Vertice(0).Y = C.Y - symbolSize * 0.5
 
-                Vertice(1).X = C.X + Ip * 0.5
-                Vertice(1).Y = C.Y + Ip * 0.5
+                Vertice(1).X = C.X + symbolSize * 0.5
+                Vertice(1).Y = C.Y + symbolSize * 0.5
 
                 For n = 0 To 1
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1280,18 +1283,19 @@ segV:
                 Next
             End If
 
-            DisegnaVertice(SymbolType, Vertice, MyDim, isDXF, qSymbolSizes)
+            DisegnaVertice(SymbolType, Vertice, sizePix, isDXF, qSymbolSizes)
         End If
 
         If SymbolPos = EnumSymbolPos.EP1 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
-                ' End arrow mirrors the start one: tip on the end, base Ip back toward the start.
+                ' End arrow mirrors the start one: tip on the end, base symbolSize back toward the
+                ' start.
                 Vertice(0) = P3
-                Vertice(1).X = P3.X - Ip
-                Vertice(1).Y = P3.Y - Ip / 3
-                Vertice(2).X = P3.X - Ip
-                Vertice(2).Y = P3.Y + Ip / 3
+                Vertice(1).X = P3.X - symbolSize
+                Vertice(1).Y = P3.Y - symbolSize / 3
+                Vertice(2).X = P3.X - symbolSize
+                Vertice(2).Y = P3.Y + symbolSize / 3
 
                 For n = 0 To 2
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1306,11 +1310,11 @@ segV:
                 Vertice(0).Y += Dy
 
             ElseIf SymbolType = EnumQuoteSymbol.ELine Then
-                Vertice(0).X = P3.X - Ip * 0.5
-                Vertice(0).Y = P3.Y - Ip * 0.5
+                Vertice(0).X = P3.X - symbolSize * 0.5
+                Vertice(0).Y = P3.Y - symbolSize * 0.5
 
-                Vertice(1).X = P3.X + Ip * 0.5
-                Vertice(1).Y = P3.Y + Ip * 0.5
+                Vertice(1).X = P3.X + symbolSize * 0.5
+                Vertice(1).Y = P3.Y + symbolSize * 0.5
 
                 For n = 0 To 1
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1320,7 +1324,7 @@ segV:
             End If
 
 
-            DisegnaVertice(SymbolType, Vertice, MyDim, isDXF, qSymbolSizes)
+            DisegnaVertice(SymbolType, Vertice, sizePix, isDXF, qSymbolSizes)
         End If
     End Sub
 

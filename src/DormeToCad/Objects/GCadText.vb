@@ -553,25 +553,25 @@ Namespace DormeToCad.Objects
         End Function
 
         Public Overrides Function Clone() As Object
-            Dim o As New GCadText
-            o.InsertPoint = CType(Me.InsertPoint.Clone, GCadPoint)
-            o.Height = Me.Height
+            Dim copy As New GCadText
+            copy.InsertPoint = CType(Me.InsertPoint.Clone, GCadPoint)
+            copy.Height = Me.Height
             ' Set through the property so the copy computes its own Seno and Coseno.
-            o.Angle = Me.Angle
-            o.Color = Me.Color
-            o.Text = Me.Text
+            copy.Angle = Me.Angle
+            copy.Color = Me.Color
+            copy.Text = Me.Text
             ' The font is cloned so the copy and the original never share one Font instance.
-            o.Font = CType(Me.Font.Clone, Font)
-            o.VectorialFont = Me.VectorialFont
-            o.IsPixelFixed = Me.IsPixelFixed
-            o.Name = Me.Name
-            o.Tag = Me.Tag
-            o.DXFRectangle = New RectangleF(Me.DXFRectangle.Left, Me.DXFRectangle.Top, Me.DXFRectangle.Width, Me.DXFRectangle.Height)
-            o.LayerName = Me.LayerName
-            o.Visible = Me.Visible
-            o.Label = Me.Label
-            o.ColorByLayer = Me.ColorByLayer
-            Return o
+            copy.Font = CType(Me.Font.Clone, Font)
+            copy.VectorialFont = Me.VectorialFont
+            copy.IsPixelFixed = Me.IsPixelFixed
+            copy.Name = Me.Name
+            copy.Tag = Me.Tag
+            copy.DXFRectangle = New RectangleF(Me.DXFRectangle.Left, Me.DXFRectangle.Top, Me.DXFRectangle.Width, Me.DXFRectangle.Height)
+            copy.LayerName = Me.LayerName
+            copy.Visible = Me.Visible
+            copy.Label = Me.Label
+            copy.ColorByLayer = Me.ColorByLayer
+            Return copy
         End Function
 
 End Class
