@@ -376,7 +376,7 @@ segV:
 
         Dim numV As Integer = 0
 
-        Dim VV(2) As Coord
+        Dim segments(2) As Coord
 
         P0 = CAD.GCadPointToCoord(Vertex(0))
         P1 = CAD.GCadPointToCoord(Vertex(1))
@@ -398,7 +398,7 @@ segV:
                     V0 = P0
                     V1.X = P0.X
                     V1.Y = P2.Y + overshoot
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'stabilisci se il segmento P0-P1 è al di sopra o al di sotto di P2
                     If P1.Y < P2.Y Then overshoot = Constants Else overshoot = -Constants
@@ -406,14 +406,14 @@ segV:
                     V0 = P1
                     V1.X = P1.X
                     V1.Y = P2.Y + overshoot
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'linea dimensionale
                     V0.X = P0.X
                     V0.Y = P2.Y
                     V1.X = P1.X
                     V1.Y = P2.Y
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                 Else 'caso 2, P2 è proiettato fuori dal segmento P0 - P1
 
@@ -430,7 +430,7 @@ segV:
                     V1.X = P2.X - overshoot
                     V1.Y = P0.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'stabilisci se il segmento P2 è a dx o sx 
                     If P1.X > P2.X Then
@@ -443,7 +443,7 @@ segV:
                     V1.X = P2.X - overshoot
                     V1.Y = P1.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'verticale della quota
                     V0.X = P2.X
@@ -451,7 +451,7 @@ segV:
                     V1.X = P2.X
                     V1.Y = P1.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
                 End If
 
 
@@ -470,13 +470,13 @@ segV:
 
                 V0 = P0
                 V1 = Vt
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
                 V0 = P1
                 V1 = Vt1
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
                 V0 = Vt
                 V1 = Vt1
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
 
             Case EnumQuoteType.EAngle
 
@@ -484,7 +484,7 @@ segV:
 
         End Select
 
-        Return VV
+        Return segments
     End Function
 
     ''' <summary>
@@ -643,27 +643,27 @@ segV:
 
     Public Overrides ReadOnly Property PerimeterPoits As GCadPoint()
         Get
-            Dim CV() As Coord
-            Dim VV() As GCadPoint
+            Dim segments() As Coord
+            Dim points() As GCadPoint
             Dim i As Integer
 
             'Prendi tutto il perimetro in due segmenti
-            CV = Quota2Linee()
+            segments = Quota2Linee()
 
             'Trasforma il tutto nel formato del programma
-            ReDim VV(CV.Length - 2)
+            ReDim points(segments.Length - 2)
 
             'per ogni vertice del segmento ... 
-            For i = 0 To CV.Length - 2
-                ' CV(0) is never written by CreaSegmentoDX, so copying starts at CV(1): seven
-                ' entries for three segments give six points. For EAngle and EDiameter CV holds
-                ' three default entries, and two default points come back.
-                VV(i) = New GCadPoint
-                VV(i).x = CV(i + 1).X
-                VV(i).y = CV(i + 1).Y
+            For i = 0 To segments.Length - 2
+                ' segments(0) is never written by CreaSegmentoDX, so copying starts at segments(1):
+                ' seven entries for three segments give six points. For EAngle and EDiameter segments
+                ' holds three default entries, and two default points come back.
+                points(i) = New GCadPoint
+                points(i).x = segments(i + 1).X
+                points(i).y = segments(i + 1).Y
             Next
 
-            Return VV
+            Return points
         End Get
     End Property
 
