@@ -79,7 +79,7 @@ Partial Public Class GCadDim
     ''' the helpers they call.
     ''' </summary>
     <NonSerialized()>
-    Private eq As Graphics
+    Private targetGraphics As Graphics
 
     Public ReadOnly Property Angle As Single
         Get
@@ -102,7 +102,6 @@ Partial Public Class GCadDim
         Dim temp As GCadPoint
         P0 = New GCadPoint
         P1 = New GCadPoint
-        temp = New GCadPoint
 
         P0.x = x0
         P0.y = y0
@@ -167,8 +166,6 @@ segV:
         P1 = New GCadPoint
         P2 = New GCadPoint
 
-        Dim temp As New GCadPoint
-
         Me.P0.x = x0
         Me.P0.y = y0
 
@@ -203,7 +200,7 @@ segV:
         decimalsToShow = 2
         distanceLinesHide = False
         ' One-element placeholder; the Vertex getter replaces it with three points on every read.
-        VV = New GCadPoint(0) {}
+        vertices = New GCadPoint(0) {}
 
         P0 = New GCadPoint
         P1 = New GCadPoint
@@ -256,11 +253,11 @@ segV:
         ' Preview draw: the label is hidden and a zero Constants is replaced by Height/3, so
         ' Height 6 gives 2. Both are restored afterwards, so neither value persists. The caller
         ' owns myGr.
-        eq = myGr
+        targetGraphics = myGr
 
         HideText = True
 
-        Dim z As Single = Constants
+        Dim savedConstants As Single = Constants
 
         If Constants = 0 Then
             Constants = Height / 3
@@ -268,7 +265,7 @@ segV:
 
         DisegnaQuota(Constants)
 
-        Constants = z
+        Constants = savedConstants
         HideText = False
     End Sub
 
@@ -277,18 +274,18 @@ segV:
     Public Overrides Sub Draw()
 
         Dim Temp_Height As Single = Height
-        Dim Temp_d As Single = Constants
+        Dim Temp_Constants As Single = Constants
         Dim Temp_Width As Single = Width
 
         If CAD.PrintPreview = False Then
             ' Screen drawing gets its own Graphics over the bitmap, which is disposed at the end.
             ' Print preview borrows PrintGr, which is not disposed here.
-            eq = Graphics.FromImage(CAD.BMP)
-            eq.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
+            targetGraphics = Graphics.FromImage(CAD.BMP)
+            targetGraphics.SmoothingMode = CAD.DrawingCanvas.DrawSmoothingMode
         Else
-            eq = CAD.PrintGr
-            Width = Width / eq.DpiX * CAD.PrinterScaleUser
-            Height = Height / eq.DpiX * CAD.PrinterScaleUser
+            targetGraphics = CAD.PrintGr
+            Width = Width / targetGraphics.DpiX * CAD.PrinterScaleUser
+            Height = Height / targetGraphics.DpiX * CAD.PrinterScaleUser
         End If
 
         ' The text keeps its own height: GCadText scales it for print. A zero Constants takes a
@@ -302,7 +299,7 @@ segV:
         'disegna
         DisegnaQuota(Constants)
 
-        Constants = Temp_d
+        Constants = Temp_Constants
         Width = Temp_Width
 
         If ShowGrips Then
@@ -316,11 +313,11 @@ segV:
 
         If CAD.DebugOn Then
             'disegna i ritagli se siamo in debug
-            DisegnaRitagli(eq)
+            DisegnaRitagli(targetGraphics)
         End If
 
         If CAD.PrintPreview = False Then
-            eq.Dispose()
+            targetGraphics.Dispose()
         End If
     End Sub
 
@@ -379,78 +376,74 @@ segV:
 
         Dim numV As Integer = 0
 
-        Dim CurrentQuoteType As EnumQuoteType
-
-        Dim VV(2) As Coord
+        Dim segments(2) As Coord
 
         P0 = CAD.GCadPointToCoord(Vertex(0))
         P1 = CAD.GCadPointToCoord(Vertex(1))
         P2 = CAD.GCadPointToCoord(Vertex(2))
 
-        CurrentQuoteType = QuoteType
-
-        Select Case CurrentQuoteType
+        Select Case QuoteType
             Case EnumQuoteType.ELinear
-                Dim InfP As Single
+                Dim overshoot As Single
 
                 If P2.X >= P0.X AndAlso P2.X <= P1.X OrElse
                     P2.X >= P1.X AndAlso P2.X <= P0.X Then 'caso 1, P2 è proiettato dentro al segmento P0 - P1
 
                     'stabilisci se il segmento P0-P1 è al di sopra 
                     'o al di sotto di P2 e se è al di sopra d diventa negativo
-                    If P0.Y < P2.Y Then InfP = Constants Else InfP = -Constants
+                    If P0.Y < P2.Y Then overshoot = Constants Else overshoot = -Constants
 
                     ' The extension line from P0 ends Constants past P2.Y, on the side away from
                     ' P0. Example: P0.Y = 0, P2.Y = 10 and Constants = 2 end it at 12.
                     V0 = P0
                     V1.X = P0.X
-                    V1.Y = P2.Y + InfP
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    V1.Y = P2.Y + overshoot
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'stabilisci se il segmento P0-P1 è al di sopra o al di sotto di P2
-                    If P1.Y < P2.Y Then InfP = Constants Else InfP = -Constants
+                    If P1.Y < P2.Y Then overshoot = Constants Else overshoot = -Constants
 
                     V0 = P1
                     V1.X = P1.X
-                    V1.Y = P2.Y + InfP
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    V1.Y = P2.Y + overshoot
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'linea dimensionale
                     V0.X = P0.X
                     V0.Y = P2.Y
                     V1.X = P1.X
                     V1.Y = P2.Y
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                 Else 'caso 2, P2 è proiettato fuori dal segmento P0 - P1
 
                     'stabilisci se il segmento P2 è a dx o sx del segmento P0-P1
                     If P0.X > P2.X Then
-                        InfP = Constants
+                        overshoot = Constants
                     Else
-                        InfP = -Constants
+                        overshoot = -Constants
                     End If
 
                     ' Horizontal extension lines end Constants beyond P2.X on the far side, and
                     ' the dimension line is vertical at P2.X.
                     V0 = P0
-                    V1.X = P2.X - InfP
+                    V1.X = P2.X - overshoot
                     V1.Y = P0.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'stabilisci se il segmento P2 è a dx o sx 
                     If P1.X > P2.X Then
-                        InfP = Constants
+                        overshoot = Constants
                     Else
-                        InfP = -Constants
+                        overshoot = -Constants
                     End If
 
                     V0 = P1
-                    V1.X = P2.X - InfP
+                    V1.X = P2.X - overshoot
                     V1.Y = P1.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
 
                     'verticale della quota
                     V0.X = P2.X
@@ -458,32 +451,32 @@ segV:
                     V1.X = P2.X
                     V1.Y = P1.Y
 
-                    CreaSegmentoDX(V0, V1, VV, numV)
+                    CreaSegmentoDX(V0, V1, segments, numV)
                 End If
 
 
             Case EnumQuoteType.EAligned
 
-                Dim DY As Single
+                Dim offX As Single
 
                 ' Translating the base by P2 - P1 gives a parallel copy whose second end is P2.
-                ' Example: P0 = (0,0), P1 = (10,0) and P2 = (10,5) give DY = 0 and offY = -5, so
+                ' Example: P0 = (0,0), P1 = (10,0) and P2 = (10,5) give offX = 0 and offY = -5, so
                 ' the copy runs from (0,5) to (10,5).
-                DY = P1.X - P2.X
+                offX = P1.X - P2.X
                 offY = P1.Y - P2.Y
 
-                Vt = GeoMath.PerpendicularFoot(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P0.X, P0.Y)
-                Vt1 = GeoMath.PerpendicularFoot(P0.X - DY, P0.Y - offY, P1.X - DY, P1.Y - offY, P1.X, P1.Y)
+                Vt = GeoMath.PerpendicularFoot(P0.X - offX, P0.Y - offY, P1.X - offX, P1.Y - offY, P0.X, P0.Y)
+                Vt1 = GeoMath.PerpendicularFoot(P0.X - offX, P0.Y - offY, P1.X - offX, P1.Y - offY, P1.X, P1.Y)
 
                 V0 = P0
                 V1 = Vt
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
                 V0 = P1
                 V1 = Vt1
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
                 V0 = Vt
                 V1 = Vt1
-                CreaSegmentoDX(V0, V1, VV, numV)
+                CreaSegmentoDX(V0, V1, segments, numV)
 
             Case EnumQuoteType.EAngle
 
@@ -491,7 +484,7 @@ segV:
 
         End Select
 
-        Return VV
+        Return segments
     End Function
 
     ''' <summary>
@@ -509,23 +502,20 @@ segV:
 #Region "DXF EXPORT"
 
     Private tmpDXF As DxfWriter
-    Private tmpACAD As Long
+    Private dxfColor As Long
 
     ''' <summary>
     ''' tmpDXF is valid only during this call. The text and symbol writers read it, so it is set
     ''' before DisegnaQuota and cleared after. With ColorByLayer the colour value is 0.
     ''' </summary>
     Public Overrides Sub ToDXT(ByRef DXFTarget As DxfWriter)
-        Dim rgb As Long = 0
         tmpDXF = DXFTarget
 
         If ColorByLayer Then
-            rgb = 0
+            dxfColor = 0
         Else
-            rgb = ClassDXF2.RGBToAcad(Color)
+            dxfColor = ClassDXF2.RGBToAcad(Color)
         End If
-
-        tmpACAD = rgb
 
         DisegnaQuota(Constants, True)
 
@@ -534,16 +524,16 @@ segV:
     End Sub
 
     ''' <summary>
-    ''' Segment given in pixels: drawn on eq, or written as a DXF LINE in drawing units, with y
-    ''' negated when AppUtilities.IsActive as in the other writers.
+    ''' Segment given in pixels: drawn on targetGraphics, or written as a DXF LINE in drawing
+    ''' units, with y negated when AppUtilities.IsActive as in the other writers.
     ''' </summary>
     Private Sub DisegnaLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, isDXF As Boolean)
         If isDXF Then
             Dim sign As Integer = If(AppUtilities.IsActive, -1, 1)
-            tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, tmpACAD)
+            tmpDXF.WriteLine_Renamed(CAD.xPixToPt(CSng(x1)), sign * CAD.yPixToPt(CSng(y1)), 0, CAD.xPixToPt(CSng(x2)), sign * CAD.yPixToPt(CSng(y2)), 0, LayerName, dxfColor)
         Else
             Using pen As New Pen(Me.Color, Me.Width)
-                eq.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
+                targetGraphics.DrawLine(pen, CSng(x1), CSng(y1), CSng(x2), CSng(y2))
             End Using
         End If
     End Sub
@@ -580,7 +570,7 @@ segV:
     End Function
 
 
-    Private VV() As GCadPoint
+    Private vertices() As GCadPoint
 
     ''' <summary>
     ''' Reading Vertex changes the object. When P2 is exactly (0,0) it counts as unset and is
@@ -594,10 +584,10 @@ segV:
             Dim Changed As Boolean
             Dim baseLine As GCadLine
 
-            ReDim VV(2)
+            ReDim vertices(2)
 
-            VV(0) = DirectCast(P0.Clone(), GCadPoint)
-            VV(1) = DirectCast(P1.Clone(), GCadPoint)
+            vertices(0) = DirectCast(P0.Clone(), GCadPoint)
+            vertices(1) = DirectCast(P1.Clone(), GCadPoint)
 
             If P2.x = 0 AndAlso P2.y = 0 Then
 
@@ -645,35 +635,35 @@ segV:
 
             End If
 
-            VV(2) = DirectCast(P2.Clone(), GCadPoint)
+            vertices(2) = DirectCast(P2.Clone(), GCadPoint)
 
-            Return VV
+            Return vertices
         End Get
     End Property
 
     Public Overrides ReadOnly Property PerimeterPoits As GCadPoint()
         Get
-            Dim CV() As Coord
-            Dim VV() As GCadPoint
+            Dim segments() As Coord
+            Dim points() As GCadPoint
             Dim i As Integer
 
             'Prendi tutto il perimetro in due segmenti
-            CV = Quota2Linee()
+            segments = Quota2Linee()
 
             'Trasforma il tutto nel formato del programma
-            ReDim VV(CV.Length - 2)
+            ReDim points(segments.Length - 2)
 
             'per ogni vertice del segmento ... 
-            For i = 0 To CV.Length - 2
-                ' CV(0) is never written by CreaSegmentoDX, so copying starts at CV(1): seven
-                ' entries for three segments give six points. For EAngle and EDiameter CV holds
-                ' three default entries, and two default points come back.
-                VV(i) = New GCadPoint
-                VV(i).x = CV(i + 1).X
-                VV(i).y = CV(i + 1).Y
+            For i = 0 To segments.Length - 2
+                ' segments(0) is never written by CreaSegmentoDX, so copying starts at segments(1):
+                ' seven entries for three segments give six points. For EAngle and EDiameter segments
+                ' holds three default entries, and two default points come back.
+                points(i) = New GCadPoint
+                points(i).x = segments(i + 1).X
+                points(i).y = segments(i + 1).Y
             Next
 
-            Return VV
+            Return points
         End Get
     End Property
 
@@ -728,23 +718,11 @@ segV:
         Dim InizioQuota As Coord
         Dim FineQuota As Coord
 
-        Dim CurrentQuoteType As EnumQuoteType
-        Dim CurrentSymbolType As EnumQuoteSymbol
-        Dim Arrow As EnumSymbolPos
         Dim XLen As Single
-
-        Dim TmpD As Single
-        Dim TmpY As Single
-
-        CurrentQuoteType = QuoteType
-        TmpD = Me.Constants
-        CurrentSymbolType = SymbolType
-        Arrow = DimSymbolPos
-        TmpY = Height
 
         ' XLen is Constants converted to a pixel length. Any value under 1 pixel, including zero
         ' or negative, becomes 3, so the extension overshoot stays visible.
-        XLen = CAD.xToPix(TmpD) - CAD.xToPix(0.0)
+        XLen = CAD.xToPix(Constants) - CAD.xToPix(0.0)
         If XLen < 1 Then XLen = 3
 
         X0 = GeometryHelper.PointToCoord(Vertex(0))
@@ -755,9 +733,9 @@ segV:
         p_1PixCoord = CAD.CoordRealToPixCoord(X1)
         p_2PixCoord = CAD.CoordRealToPixCoord(X2)
 
-        Dim mL As Single
+        Dim overshoot As Single
 
-        Select Case CurrentQuoteType
+        Select Case QuoteType
 
             ' ELinear: when X2 falls between the x values of X0 and X1, the dimension line is
             ' horizontal at X2's y and measures the x distance. Otherwise it is vertical at X2's x
@@ -773,11 +751,11 @@ segV:
 
                     'stabilisci se il segmento P0-P1 è al di sopra o al di sotto di X2
                     If p_0PixCoord.Y < p_2PixCoord.Y Then
-                        ' mL takes the sign that carries the extension line past X2's y on the
+                        ' overshoot takes the sign that carries the extension line past X2's y on the
                         ' side away from the measured point.
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
 
                     'linee sulla base
@@ -786,21 +764,21 @@ segV:
                         ' line. When the distance lines are hidden, ShowDelimiters draws only a
                         ' stub 2 × XLen long centred on the dimension line. With both off nothing
                         ' is drawn.
-                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_0PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_0PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_0PixCoord.X, p_2PixCoord.Y - mL, p_0PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_2PixCoord.Y - overshoot, p_0PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     End If
 
                     If p_1PixCoord.Y < p_2PixCoord.Y Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_1PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_1PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_1PixCoord.X, p_2PixCoord.Y - mL, p_1PixCoord.X, p_2PixCoord.Y + mL, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_2PixCoord.Y - overshoot, p_1PixCoord.X, p_2PixCoord.Y + overshoot, isDXF)
                     End If
 
                     'linea dimensionale, nel punto X2
@@ -838,28 +816,28 @@ segV:
 
                     'stabilisci se il segmento X2 è a dx o sx del segmento P0-P1
                     If p_0PixCoord.X > p_2PixCoord.X Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_2PixCoord.X - mL, p_0PixCoord.Y, isDXF)
+                        DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, p_2PixCoord.X - overshoot, p_0PixCoord.Y, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_2PixCoord.X + mL, p_0PixCoord.Y, p_2PixCoord.X - mL, p_0PixCoord.Y, isDXF)
+                        DisegnaLine(p_2PixCoord.X + overshoot, p_0PixCoord.Y, p_2PixCoord.X - overshoot, p_0PixCoord.Y, isDXF)
                     End If
 
                     'stabilisci se il segmento X2 è a dx o sx 
                     If p_1PixCoord.X > p_2PixCoord.X Then
-                        mL = XLen
+                        overshoot = XLen
                     Else
-                        mL = -XLen
+                        overshoot = -XLen
                     End If
                     'linee sulla base
                     If distanceLinesHide = False Then
-                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X - mL, p_1PixCoord.Y, isDXF)
+                        DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, p_2PixCoord.X - overshoot, p_1PixCoord.Y, isDXF)
                     ElseIf ShowDelimiters Then
-                        DisegnaLine(p_2PixCoord.X + mL, p_1PixCoord.Y, p_2PixCoord.X - mL, p_1PixCoord.Y, isDXF)
+                        DisegnaLine(p_2PixCoord.X + overshoot, p_1PixCoord.Y, p_2PixCoord.X - overshoot, p_1PixCoord.Y, isDXF)
                     End If
 
                     'verticale della quota
@@ -898,7 +876,7 @@ segV:
 
             Case EnumQuoteType.EAligned
 
-                Dim DY As Single = X1.X - X2.X
+                Dim offX As Single = X1.X - X2.X
                 Dim offY As Single
                 Dim InizioReale As Coord
                 Dim FineReale As Coord
@@ -906,8 +884,8 @@ segV:
                 offY = X1.Y - X2.Y
 
                 ' Same construction as in Quota2Linee, in real coordinates.
-                InizioQuota = GeoMath.PerpendicularFoot(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X0.X, X0.Y)
-                FineQuota = GeoMath.PerpendicularFoot(X0.X - DY, X0.Y - offY, X1.X - DY, X1.Y - offY, X1.X, X1.Y)
+                InizioQuota = GeoMath.PerpendicularFoot(X0.X - offX, X0.Y - offY, X1.X - offX, X1.Y - offY, X0.X, X0.Y)
+                FineQuota = GeoMath.PerpendicularFoot(X0.X - offX, X0.Y - offY, X1.X - offX, X1.Y - offY, X1.X, X1.Y)
 
                 MyDim = GeoMath.DistanceDouble(X0.X, X0.Y, X1.X, X1.Y)
 
@@ -921,18 +899,19 @@ segV:
                     DisegnaLine(p_0PixCoord.X, p_0PixCoord.Y, InizioQuota.X, InizioQuota.Y, isDXF)
                     DisegnaLine(p_1PixCoord.X, p_1PixCoord.Y, FineQuota.X, FineQuota.Y, isDXF)
                 ElseIf ShowDelimiters Then
-                    mL = Math.Abs(XLen)
+                    overshoot = Math.Abs(XLen)
 
                     ' Both differences are nonzero here, so neither the base slope nor its
                     ' negative reciprocal divides by zero. A horizontal base gets vertical stubs
                     ' and a vertical base horizontal ones in the branches below.
                     If p_1PixCoord.Y <> p_0PixCoord.Y AndAlso p_1PixCoord.X <> p_0PixCoord.X Then
                         ' mPerp is the slope perpendicular to the base in pixel space, and dx2 =
-                        ' mL² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly mL long.
-                        ' Example: base slope 1 gives mPerp = -1; with mL = 3, dx2 = 4.5 and dxs ≈
-                        ' 2.12, so each stub reaches 3 px to either side of the dimension end.
+                        ' overshoot² / (1 + mPerp²) makes the offset (dxs, mPerp × dxs) exactly
+                        ' overshoot long. Example: base slope 1 gives mPerp = -1; with overshoot = 3,
+                        ' dx2 = 4.5 and dxs ≈ 2.12, so each stub reaches 3 px to either side of the
+                        ' dimension end.
                         Dim mPerp As Single = -1 / ((p_1PixCoord.Y - p_0PixCoord.Y) / (p_1PixCoord.X - p_0PixCoord.X))
-                        Dim dx2 As Single = mL * mL / (1 + mPerp * mPerp)
+                        Dim dx2 As Single = overshoot * overshoot / (1 + mPerp * mPerp)
 
                         If dx2 > 0 Then
                             Dim dxs As Single = Math.Sqrt(dx2)
@@ -948,11 +927,11 @@ segV:
                         End If
 
                     ElseIf p_1PixCoord.Y = p_0PixCoord.Y Then
-                        DisegnaLine(InizioQuota.X, InizioQuota.Y - mL, InizioQuota.X, InizioQuota.Y + mL, isDXF)
-                        DisegnaLine(FineQuota.X, FineQuota.Y - mL, FineQuota.X, FineQuota.Y + mL, isDXF)
+                        DisegnaLine(InizioQuota.X, InizioQuota.Y - overshoot, InizioQuota.X, InizioQuota.Y + overshoot, isDXF)
+                        DisegnaLine(FineQuota.X, FineQuota.Y - overshoot, FineQuota.X, FineQuota.Y + overshoot, isDXF)
                     Else
-                        DisegnaLine(InizioQuota.X - mL, InizioQuota.Y, InizioQuota.X + mL, InizioQuota.Y, isDXF)
-                        DisegnaLine(FineQuota.X - mL, FineQuota.Y, FineQuota.X + mL, FineQuota.Y, isDXF)
+                        DisegnaLine(InizioQuota.X - overshoot, InizioQuota.Y, InizioQuota.X + overshoot, InizioQuota.Y, isDXF)
+                        DisegnaLine(FineQuota.X - overshoot, FineQuota.Y, FineQuota.X + overshoot, FineQuota.Y, isDXF)
                     End If
                 End If
 
@@ -1012,27 +991,19 @@ segV:
 
         Dim DimSTR As String = CreaStringaMisura(MyDim)
 
-        ScriviDim(DimSTR, InizioQuota, FineQuota, TmpY, isDXF)
+        ScriviDim(DimSTR, InizioQuota, FineQuota, Height, isDXF)
 
-        If CurrentQuoteType <> EnumQuoteType.EPoint Then
+        If QuoteType <> EnumQuoteType.EPoint Then
 
-            Dim x As Integer
-
-            x = 0
-
-            ' EBoth maps to 3, EP0 to 1 and EP1 to 2, and any other position draws no symbol. The
-            ' symbol size is Constants, the same value that sets the overshoot.
-            If Arrow = EnumSymbolPos.EBoth Then x = 3
-            If Arrow = EnumSymbolPos.EP0 Then x = 1
-            If Arrow = EnumSymbolPos.EP1 Then x = 2
-
-            If x > 0 Then
-                DisegnaTagli(InizioQuota, FineQuota, x, CurrentSymbolType, TmpD, isDXF)
+            ' ENone draws no symbol. The symbol size is Constants, the same value that sets the
+            ' overshoot.
+            If DimSymbolPos <> EnumSymbolPos.ENone Then
+                DisegnaTagli(InizioQuota, FineQuota, DimSymbolPos, SymbolType, Constants, isDXF)
             End If
 
         Else
             ' EPoint always gets one symbol at X0, oriented along X0 to X1.
-            DisegnaTagli(X0, X1, 1, CurrentSymbolType, TmpD, isDXF)
+            DisegnaTagli(X0, X1, EnumSymbolPos.EP0, SymbolType, Constants, isDXF)
         End If
 
     End Sub
@@ -1043,12 +1014,12 @@ segV:
     ''' The value is rounded with Math.Round's default to-even rule, so 0.125 at 2 decimals gives
     ''' 0.12, and the format repeats its digit entry decimalsToShow times.
     ''' </summary>
-    Private Function CreaStringaMisura(a As Double) As String
+    Private Function CreaStringaMisura(measure As Double) As String
         If Text Is Nothing Then Return ""
 
         If Text.Contains(StringTable.a(5414)) = False Then Return Text
 
-        Return Text.Replace(StringTable.a(5414), Math.Round(a, decimalsToShow).ToString(StringTable.a(5428) & StrDup(decimalsToShow, StringTable.a(5934))).Replace(StringTable.a(5948), StringTable.a(5983)))
+        Return Text.Replace(StringTable.a(5414), Math.Round(measure, decimalsToShow).ToString(StringTable.a(5428) & StrDup(decimalsToShow, StringTable.a(5934))).Replace(StringTable.a(5948), StringTable.a(5983)))
     End Function
 
 
@@ -1064,13 +1035,13 @@ segV:
         If HideText Then Exit Sub
         Dim C As New Coord 'Coordinata di Inserimento 
 
-        Dim P0_L As Double
-        Dim P0_DX As Double
+        Dim ShiftY As Double
+        Dim ShiftX As Double
         Dim Ox As Double, Oy As Double
         Dim sinA As Double, cosA As Double
         Dim tmpX As Double, tmpY As Double
 
-        Dim MoveOrigine As Coord, RotatedP0 As Coord, RotatedP1 As Coord, VGBP0 As Coord
+        Dim MoveOrigine As Coord, RotatedP0 As Coord, RotatedP1 As Coord, AlignedP0 As Coord
         Dim WriteAngle As Single
 
         'scrittura
@@ -1079,10 +1050,11 @@ segV:
         MyFont = New Font(Font.Name, TextHeight, FontStyle.Regular, GraphicsUnit.Pixel)
 
         Dim ptSize As SizeF
-        ' DXF export never assigns eq, so the text is not measured here. length is zero and the
-        ' half-width correction is applied after the text is built, using CAD.TextWidth.
+        ' DXF export never assigns targetGraphics, so the text is not measured here. length is
+        ' zero and the half-width correction is applied after the text is built, using
+        ' CAD.TextWidth.
         If isDXF = False Then
-            ptSize = eq.MeasureString(testo, MyFont)
+            ptSize = targetGraphics.MeasureString(testo, MyFont)
         Else
             ptSize = New SizeF(0, 0)
         End If
@@ -1135,14 +1107,14 @@ segV:
             ' WriteAngle. The far end is pulled back by the text length, and by two text heights
             ' in y when active. Both are then rotated back and shifted. The insertion point is the
             ' midpoint of the start and that adjusted end.
-            P0_DX = GeoMath.MinDouble(P0.X, P1.X)
-            P0_L = GeoMath.MinDouble(P0.Y, P1.Y)
+            ShiftX = GeoMath.MinDouble(P0.X, P1.X)
+            ShiftY = GeoMath.MinDouble(P0.Y, P1.Y)
 
-            RotatedP0.X = P0.X - P0_DX
-            RotatedP0.Y = P0.Y - P0_L
+            RotatedP0.X = P0.X - ShiftX
+            RotatedP0.Y = P0.Y - ShiftY
 
-            RotatedP1.X = P1.X - P0_DX
-            RotatedP1.Y = P1.Y - P0_L
+            RotatedP1.X = P1.X - ShiftX
+            RotatedP1.Y = P1.Y - ShiftY
 
             If WriteAngle <> 0 Then
 
@@ -1151,8 +1123,8 @@ segV:
 
                 tmpX = cosA * RotatedP0.X - sinA * RotatedP0.Y
                 tmpY = sinA * RotatedP0.X + cosA * RotatedP0.Y
-                VGBP0.X = tmpX
-                VGBP0.Y = tmpY
+                AlignedP0.X = tmpX
+                AlignedP0.Y = tmpY
 
                 tmpX = cosA * RotatedP1.X - sinA * RotatedP1.Y
                 tmpY = sinA * RotatedP1.X + cosA * RotatedP1.Y
@@ -1176,20 +1148,20 @@ segV:
                 sinA = Math.Sin(GeoMath.DegreesToRadians(-WriteAngle))
                 cosA = Math.Cos(GeoMath.DegreesToRadians(-WriteAngle))
 
-                tmpX = cosA * VGBP0.X - sinA * VGBP0.Y
-                tmpY = sinA * VGBP0.X + cosA * VGBP0.Y
-                RotatedP0.X = tmpX + P0_DX
-                RotatedP0.Y = tmpY + P0_L
+                tmpX = cosA * AlignedP0.X - sinA * AlignedP0.Y
+                tmpY = sinA * AlignedP0.X + cosA * AlignedP0.Y
+                RotatedP0.X = tmpX + ShiftX
+                RotatedP0.Y = tmpY + ShiftY
 
                 tmpX = cosA * Ox - sinA * Oy
                 tmpY = sinA * Ox + cosA * Oy
-                RotatedP1.X = tmpX + P0_DX
-                RotatedP1.Y = tmpY + P0_L
+                RotatedP1.X = tmpX + ShiftX
+                RotatedP1.Y = tmpY + ShiftY
 
             Else
 
-                RotatedP1.X = Ox + P0_DX
-                RotatedP1.Y = Oy + P0_L
+                RotatedP1.X = Ox + ShiftX
+                RotatedP1.Y = Oy + ShiftY
 
             End If
 
@@ -1199,7 +1171,6 @@ segV:
         End If
 
         Dim DimensionText As New GCadText
-        DimensionText = New GCadText
 
         DimensionText.InsertPoint.x = C.X + SpostaTesto.x
         DimensionText.InsertPoint.y = C.Y + SpostaTesto.y
@@ -1230,26 +1201,26 @@ segV:
     ''' </summary>
     ''' <param name="_P0"></param>
     ''' <param name="_P1"></param>
-    ''' <param name="SymbolPos">1 = inizio, 2 = fine, 3 = entrambi</param>
+    ''' <param name="SymbolPos">EP0 = inizio, EP1 = fine, EBoth = entrambi</param>
     ''' <param name="SymbolType"></param>
     ''' <remarks></remarks>
-    Private Sub DisegnaTagli(_P0 As Coord, _P1 As Coord, SymbolPos As Integer, SymbolType As EnumQuoteSymbol, Optional qSymbolSizes As Single = 0, Optional isDXF As Boolean = False)
+    Private Sub DisegnaTagli(_P0 As Coord, _P1 As Coord, SymbolPos As EnumSymbolPos, SymbolType As EnumQuoteSymbol, Optional qSymbolSizes As Single = 0, Optional isDXF As Boolean = False)
         ' Both ends are shifted so their box starts at the origin and rotated by -Ang so the
         ' segment lies along x. Each symbol is built there in real units of size qSymbolSizes,
-        ' then rotated by Ang and shifted back. MyDim is the same size in pixels.
+        ' then rotated by Ang and shifted back. sizePix is the same size in pixels.
         Dim C As Coord
         Dim G As Coord
         Dim P3 As Coord
         Dim Dx As Double
         Dim Dy As Double
-        Dim Ip As Double
-        Dim MyDim As Double
+        Dim symbolSize As Double
+        Dim sizePix As Double
         Dim Ang As Single
         Dim n As Integer
         Dim Vertice(2) As Coord
         'triangolo che indica i tagli
 
-        MyDim = Math.Abs(CAD.xToPix(qSymbolSizes) - CAD.xToPix(0.0))
+        sizePix = Math.Abs(CAD.xToPix(qSymbolSizes) - CAD.xToPix(0.0))
 
         Dx = GeoMath.MinDouble(_P0.X, _P1.X)
         Dy = GeoMath.MinDouble(_P0.Y, _P1.Y)
@@ -1268,18 +1239,19 @@ segV:
         C = GeoMath.RotateCoord(C, -Ang)
         P3 = GeoMath.RotateCoord(P3, -Ang)
 
-        Ip = qSymbolSizes
+        symbolSize = qSymbolSizes
 
-        If SymbolPos = 1 OrElse SymbolPos = 3 Then
+        If SymbolPos = EnumSymbolPos.EP0 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
-                ' Start arrow: tip on the start, base Ip further along the line and 2·Ip/3 wide.
-                ' Example: Ip = 3 puts the base corners 1 unit either side of the line.
+                ' Start arrow: tip on the start, base symbolSize further along the line and
+                ' 2·symbolSize/3 wide. Example: symbolSize = 3 puts the base corners 1 unit either
+                ' side of the line.
                 Vertice(0) = C
-                Vertice(1).X = C.X + Ip
-                Vertice(1).Y = C.Y - Ip / 3
-                Vertice(2).X = C.X + Ip
-                Vertice(2).Y = C.Y + Ip / 3
+                Vertice(1).X = C.X + symbolSize
+                Vertice(1).Y = C.Y - symbolSize / 3
+                Vertice(2).X = C.X + symbolSize
+                Vertice(2).Y = C.Y + symbolSize / 3
 
                 For n = 0 To 2
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1296,13 +1268,13 @@ segV:
 
             ElseIf SymbolType = EnumQuoteSymbol.ELine Then
 
-                ' Tick from (-Ip/2, -Ip/2) to (+Ip/2, +Ip/2) around the end in the aligned frame:
-                ' a 45 degree slash Ip·√2 long.
-                Vertice(0).X = C.X - Ip * 0.5
-                Vertice(0).Y = C.Y - Ip * 0.5
+                ' Tick from (-symbolSize/2, -symbolSize/2) to (+symbolSize/2, +symbolSize/2) around
+                ' the end in the aligned frame: a 45 degree slash symbolSize·√2 long.
+                Vertice(0).X = C.X - symbolSize * 0.5
+                Vertice(0).Y = C.Y - symbolSize * 0.5
 
-                Vertice(1).X = C.X + Ip * 0.5
-                Vertice(1).Y = C.Y + Ip * 0.5
+                Vertice(1).X = C.X + symbolSize * 0.5
+                Vertice(1).Y = C.Y + symbolSize * 0.5
 
                 For n = 0 To 1
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1311,18 +1283,19 @@ segV:
                 Next
             End If
 
-            DisegnaVertice(SymbolType, Vertice, MyDim, isDXF, qSymbolSizes)
+            DisegnaVertice(SymbolType, Vertice, sizePix, isDXF, qSymbolSizes)
         End If
 
-        If SymbolPos = 2 OrElse SymbolPos = 3 Then
+        If SymbolPos = EnumSymbolPos.EP1 OrElse SymbolPos = EnumSymbolPos.EBoth Then
             If SymbolType = EnumQuoteSymbol.EArrow Then
 
-                ' End arrow mirrors the start one: tip on the end, base Ip back toward the start.
+                ' End arrow mirrors the start one: tip on the end, base symbolSize back toward the
+                ' start.
                 Vertice(0) = P3
-                Vertice(1).X = P3.X - Ip
-                Vertice(1).Y = P3.Y - Ip / 3
-                Vertice(2).X = P3.X - Ip
-                Vertice(2).Y = P3.Y + Ip / 3
+                Vertice(1).X = P3.X - symbolSize
+                Vertice(1).Y = P3.Y - symbolSize / 3
+                Vertice(2).X = P3.X - symbolSize
+                Vertice(2).Y = P3.Y + symbolSize / 3
 
                 For n = 0 To 2
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1337,11 +1310,11 @@ segV:
                 Vertice(0).Y += Dy
 
             ElseIf SymbolType = EnumQuoteSymbol.ELine Then
-                Vertice(0).X = P3.X - Ip * 0.5
-                Vertice(0).Y = P3.Y - Ip * 0.5
+                Vertice(0).X = P3.X - symbolSize * 0.5
+                Vertice(0).Y = P3.Y - symbolSize * 0.5
 
-                Vertice(1).X = P3.X + Ip * 0.5
-                Vertice(1).Y = P3.Y + Ip * 0.5
+                Vertice(1).X = P3.X + symbolSize * 0.5
+                Vertice(1).Y = P3.Y + symbolSize * 0.5
 
                 For n = 0 To 1
                     Vertice(n) = GeoMath.RotateCoord(Vertice(n), Ang)
@@ -1351,12 +1324,12 @@ segV:
             End If
 
 
-            DisegnaVertice(SymbolType, Vertice, MyDim, isDXF, qSymbolSizes)
+            DisegnaVertice(SymbolType, Vertice, sizePix, isDXF, qSymbolSizes)
         End If
     End Sub
 
 
-    Private Sub DisegnaVertice(symbolType As EnumQuoteSymbol, vertici() As Coord, s As Single,
+    Private Sub DisegnaVertice(symbolType As EnumQuoteSymbol, vertici() As Coord, sizePix As Single,
                                Optional isDXF As Boolean = False, Optional qSymbolSizes As Single = 0)
 
         Dim pts(vertici.Length - 1) As PointF
@@ -1371,7 +1344,7 @@ segV:
             Case EnumQuoteSymbol.EArrow
                 If Not isDXF Then
                     Using myBrush As New SolidBrush(System.Drawing.Color.FromArgb(255, Me.Color))
-                        eq.FillPolygon(myBrush, pts)
+                        targetGraphics.FillPolygon(myBrush, pts)
                     End Using
                 Else
                     Dim oPoligono As New GCadPoligon
@@ -1386,13 +1359,13 @@ segV:
                 End If
 
             Case EnumQuoteSymbol.ECircle
-                ' Screen and DXF give the same dot: diameter s/2 pixels on screen, radius
+                ' Screen and DXF give the same dot: diameter sizePix/2 pixels on screen, radius
                 ' qSymbolSizes/4 in DXF, so half the symbol size across either way. Example: size
                 ' 4 gives a dot 2 across.
-                Dim symbolDiametro As Single = If(isDXF, qSymbolSizes * 0.5, s * 0.5)
+                Dim symbolDiametro As Single = If(isDXF, qSymbolSizes * 0.5, sizePix * 0.5)
                 If Not isDXF Then
                     Using myBrush As New SolidBrush(System.Drawing.Color.FromArgb(255, Me.Color))
-                        eq.FillEllipse(myBrush, CSng(pts(0).X - (symbolDiametro * 0.5)), CSng(pts(0).Y - (symbolDiametro * 0.5)), symbolDiametro, symbolDiametro)
+                        targetGraphics.FillEllipse(myBrush, CSng(pts(0).X - (symbolDiametro * 0.5)), CSng(pts(0).Y - (symbolDiametro * 0.5)), symbolDiametro, symbolDiametro)
                     End Using
                 Else
                     Dim oCircle As New GCadCircle

@@ -373,8 +373,8 @@ Namespace DormeToCad.Objects
         ''' </summary>
 
         Private Sub DrawText(ByVal g As Graphics, ByRef Stringa As String, ByRef xStart As Integer, ByRef yStart As Integer, ByRef XDiff As Integer, ByRef YDiff As Integer, ByRef Scala As Single, ByRef Angolo As Single)
-            Dim cAdd As Int16
-            Dim numd As Integer
+            Dim charCode As Int16
+            Dim pointCount As Integer
             Dim xPrec As Single
             Dim YPrec As Single
             Dim seno As Single
@@ -384,24 +384,24 @@ Namespace DormeToCad.Objects
             Dim AltY As Single
 
             ' Only the first character's code is used; Asc throws on an empty string.
-            cAdd = Asc(Stringa)
+            charCode = Asc(Stringa)
 
             AltX = 230
             AltY = 200
-            numd = GeometryHelper.DefaultStrokeFont.GetAdvance(cAdd)
+            pointCount = GeometryHelper.DefaultStrokeFont.GetAdvance(charCode)
 
-            If numd >= 1 Then
+            If pointCount >= 1 Then
                 ' disegna ogni valore
                 ' Using pen da usare con il ciclo
                 Using penLine As New System.Drawing.Pen(Me.Color)
 
                     ' cont is Short, so a stroke count above 32767 overflows on this assignment.
-                    Dim cont As Short = numd
+                    Dim cont As Short = pointCount
                     Dim z As Short = 1
                     While z <= cont
 
                         ' rileva le coordinate del punto successivo
-                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.DefaultStrokeFont.GetPointAt(cAdd, z)
+                        Dim myPoint As StrokeFont.StrokePoint = GeometryHelper.DefaultStrokeFont.GetPointAt(charCode, z)
                         Dim xSingle As Single = myPoint.X
                         Dim ySingle As Single = myPoint.Y
 
@@ -553,25 +553,25 @@ Namespace DormeToCad.Objects
         End Function
 
         Public Overrides Function Clone() As Object
-            Dim o As New GCadText
-            o.InsertPoint = CType(Me.InsertPoint.Clone, GCadPoint)
-            o.Height = Me.Height
+            Dim copy As New GCadText
+            copy.InsertPoint = CType(Me.InsertPoint.Clone, GCadPoint)
+            copy.Height = Me.Height
             ' Set through the property so the copy computes its own Seno and Coseno.
-            o.Angle = Me.Angle
-            o.Color = Me.Color
-            o.Text = Me.Text
+            copy.Angle = Me.Angle
+            copy.Color = Me.Color
+            copy.Text = Me.Text
             ' The font is cloned so the copy and the original never share one Font instance.
-            o.Font = CType(Me.Font.Clone, Font)
-            o.VectorialFont = Me.VectorialFont
-            o.IsPixelFixed = Me.IsPixelFixed
-            o.Name = Me.Name
-            o.Tag = Me.Tag
-            o.DXFRectangle = New RectangleF(Me.DXFRectangle.Left, Me.DXFRectangle.Top, Me.DXFRectangle.Width, Me.DXFRectangle.Height)
-            o.LayerName = Me.LayerName
-            o.Visible = Me.Visible
-            o.Label = Me.Label
-            o.ColorByLayer = Me.ColorByLayer
-            Return o
+            copy.Font = CType(Me.Font.Clone, Font)
+            copy.VectorialFont = Me.VectorialFont
+            copy.IsPixelFixed = Me.IsPixelFixed
+            copy.Name = Me.Name
+            copy.Tag = Me.Tag
+            copy.DXFRectangle = New RectangleF(Me.DXFRectangle.Left, Me.DXFRectangle.Top, Me.DXFRectangle.Width, Me.DXFRectangle.Height)
+            copy.LayerName = Me.LayerName
+            copy.Visible = Me.Visible
+            copy.Label = Me.Label
+            copy.ColorByLayer = Me.ColorByLayer
+            Return copy
         End Function
 
 End Class
