@@ -40,7 +40,7 @@ Public Class Canvas
     Public Property AngleDistance As String
         Get
             ' Example output: "Angle: 12.346 Distance: 3.000".
-            Return "Angle: " & ango_x.ToString("0.000") & " Distance: " & dist_y.ToString("0.000")
+            Return "Angle: " & _angle.ToString("0.000") & " Distance: " & _distance.ToString("0.000")
         End Get
         Set(ByVal value As String)
             ' The comparison is case-insensitive. A Nothing value throws on ToUpper.
@@ -136,8 +136,8 @@ Public Class Canvas
     Private cad As DormeToCad.DirectCAD
     Protected Friend _Image As Image
     Private DrawingCount As Integer
-    Private ango_x As Single
-    Private dist_y As Single
+    Private _angle As Single
+    Private _distance As Single
 
     Friend _selectedEntity As Object
     Friend _selectedObjIndex As Integer
@@ -151,11 +151,11 @@ Public Class Canvas
     Private G As Graphics
     Private p As Pen
     Private b As Brush
-    Private m1 As DormeToCad.Objects.GCadPoligon
+    Private _shape As DormeToCad.Objects.GCadPoligon
     Private bmp As Bitmap
     Private Tool As DirectCAD.EnumTool
     Private dimObj As DormeToCad.Objects.GCadDim
-    Private simboloZ As System.Windows.Forms.Cursor
+    Private _savedCursor As System.Windows.Forms.Cursor
 #End Region
 
 #Region "TOOLS"
@@ -164,14 +164,14 @@ Public Class Canvas
     ''' progress is dropped and the document's shape is closed; a shape with vertices stays open.
     ''' </summary>
     Friend Sub ResetDrawState(Optional ByVal vertexCount As Integer = 0)
-        If vertexCount = 0 Then m1 = New DormeToCad.Objects.GCadPoligon
+        If vertexCount = 0 Then _shape = New DormeToCad.Objects.GCadPoligon
         If cad IsNot Nothing Then cad.ShapeOpen = vertexCount > 0
     End Sub
 
     <Obsolete("Do not use")> <EditorBrowsable(EditorBrowsableState.Never)> _
     Public Sub DrawDynamicPolygon()
         Tool = DirectCAD.EnumTool.EDynamicPolygon
-        m1 = New DormeToCad.Objects.GCadPoligon()
+        _shape = New DormeToCad.Objects.GCadPoligon()
         bmp = CType(_Image.Clone, Bitmap)
         Me.Cursor = Cursors.Cross
         ResetDrawState()
@@ -325,12 +325,12 @@ Public Class Canvas
     Public Sub SetPanMode(ByVal Enabled As Boolean)
         If Enabled Then
             ' The cursor is kept so SetPanMode(False) can restore it.
-            simboloZ = Me.Cursor
+            _savedCursor = Me.Cursor
             Tool = DirectCAD.EnumTool.EPan
             Me.Cursor = Cursors.NoMove2D
         Else
             Tool = DirectCAD.EnumTool.ENone
-            Me.Cursor = simboloZ
+            Me.Cursor = _savedCursor
             ActiveDocument.DrawAll()
         End If
         ResetDrawState()
@@ -401,7 +401,7 @@ Public Class Canvas
         AddHandler ActiveDocument.PaintComplete, AddressOf HandlePaint
         Me.DoubleBuffered = True
 
-        m1 = New DormeToCad.Objects.GCadPoligon
+        _shape = New DormeToCad.Objects.GCadPoligon
     End Sub
 
     Private Sub CanvasLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
@@ -461,10 +461,10 @@ Public Class Canvas
             vert = New DormeToCad.Objects.GCadPoint
             If Me.Tool = DirectCAD.EnumTool.EMoveVert Then
                 ' While a grip is dragged, the snap reference is the grabbed vertex of the
-                ' selected entity, not the last vertex of m1.
+                ' selected entity, not the last vertex of _shape.
                 vert = _selectedEntity.GetVertex(_selectedVertexIndex)
             Else
-                If Me.m1 IsNot Nothing Then vert = Me.m1.GetLastVertex
+                If Me._shape IsNot Nothing Then vert = Me._shape.GetLastVertex
             End If
 
             ' PointReal is passed ByRef as pw2, so from here on the click position is the value
@@ -479,85 +479,83 @@ Public Class Canvas
             Case DirectCAD.EnumTool.EPolyLine, DirectCAD.EnumTool.EDynamicPolygon, DirectCAD.EnumTool.EPolygon, DirectCAD.EnumTool.ESPLine
                 If e.Button = MouseButtons.Left Then
                     _panX = PointReal.X : _panY = PointReal.Y
-                    ' m1 is not added to the document on the first click. From the second click
-                    ' on, the previous copy is removed by ID and m1 is re-added, so the document
+                    ' _shape is not added to the document on the first click. From the second click
+                    ' on, the previous copy is removed by ID and _shape is re-added, so the document
                     ' shows the shape in progress.
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     If cad.ShapeOpen = False Then
                         cad.ShapeOpen = True
                         If Me.Tool = DirectCAD.EnumTool.ESPLine Then
-                            m1.IsBezier = True
-                            m1.BezierType = ActiveDocument.DefaultBezierType
-                            m1.BorderColor = cad.ForeColor
+                            _shape.IsBezier = True
+                            _shape.BezierType = ActiveDocument.DefaultBezierType
+                            _shape.BorderColor = cad.ForeColor
                         Else
-                            m1.IsPolyLine = True
+                            _shape.IsPolyLine = True
                         End If
                     Else
-                        Dim idpr As Int32 = m1.ID
-                        cad.RemoveObjectByID(idpr)
-                        cad.AddObject(m1)
+                        cad.RemoveObjectByID(_shape.ID)
+                        cad.AddObject(_shape)
                     End If
                     cad.DrawAll()
-                    ResetDrawState(m1.VertexCount)
+                    ResetDrawState(_shape.VertexCount)
                 ElseIf e.Button = MouseButtons.Right Then
                     'CLICK DEL TASTO DESTRO PER CHIUDERE POLY E PLINE
-                    Dim prima As Integer = m1.ID
                     ' A right click ends the shape. The in-progress copy is always removed first.
-                    ' A clone is added because m1 is replaced further down. EDynamicPolygon adds
+                    ' A clone is added because _shape is replaced further down. EDynamicPolygon adds
                     ' nothing.
-                    cad.RemoveObjectByID(prima)
+                    cad.RemoveObjectByID(_shape.ID)
                     If Me.Tool = DirectCAD.EnumTool.EPolyLine Then
-                        m1.IsPolyLine = True
-                        m1.BorderColor = cad.ForeColor
-                        cad.AddObject(m1.Clone)
+                        _shape.IsPolyLine = True
+                        _shape.BorderColor = cad.ForeColor
+                        cad.AddObject(_shape.Clone)
                     End If
 
                     If Me.Tool = DirectCAD.EnumTool.ESPLine Then
-                        cad.AddObject(m1.Clone)
+                        cad.AddObject(_shape.Clone)
                     End If
 
                     If Me.Tool = DirectCAD.EnumTool.EPolygon Then
-                        m1.IsBezier = False
-                        m1.IsPolyLine = False
+                        _shape.IsBezier = False
+                        _shape.IsPolyLine = False
 
                         ' UBound of 2 or more means at least three vertices. With fewer, the
                         ' polygon is discarded.
-                        If UBound(m1.Vertici) >= 2 Then
-                            m1.ClosePolygon()
-                            m1.BorderWidth = ActiveDocument.DrawWidth
+                        If UBound(_shape.Vertici) >= 2 Then
+                            _shape.ClosePolygon()
+                            _shape.BorderWidth = ActiveDocument.DrawWidth
                             ' FillMode codes: 0 none, 1 solid, 2 to 4 gradient vertical,
                             ' horizontal or forward diagonal, 10 bitmap texture from PathRetini
                             ' plus FillRetino. Any other value leaves the polygon's fill mode
                             ' unchanged.
                             Select Case ActiveDocument.FillMode
                                 Case 0
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.None
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.None
                                 Case 1
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Color
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Color
                                 Case 2
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
-                                    m1.GradientMode = LinearGradientMode.Vertical
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
+                                    _shape.GradientMode = LinearGradientMode.Vertical
                                 Case 3
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
-                                    m1.GradientMode = LinearGradientMode.Horizontal
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
+                                    _shape.GradientMode = LinearGradientMode.Horizontal
                                 Case 4
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
-                                    m1.GradientMode = LinearGradientMode.ForwardDiagonal
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Gradient
+                                    _shape.GradientMode = LinearGradientMode.ForwardDiagonal
                                 Case 10
-                                    m1.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Bitmap
-                                    m1.FillTexture = ActiveDocument.PathRetini & ActiveDocument.FillRetino
+                                    _shape.FillMode = DormeToCad.Objects.ClassEnum.EnumFill.Bitmap
+                                    _shape.FillTexture = ActiveDocument.PathRetini & ActiveDocument.FillRetino
                             End Select
-                            m1.BorderColor = ActiveDocument.ForeColor
-                            m1.FillColor = ActiveDocument.FillStartColor
-                            m1.GradientColor1 = ActiveDocument.FillStartColor
-                            m1.GradientColor2 = ActiveDocument.FillEndColor
-                            m1.Transparency = ActiveDocument.FillOpacity
+                            _shape.BorderColor = ActiveDocument.ForeColor
+                            _shape.FillColor = ActiveDocument.FillStartColor
+                            _shape.GradientColor1 = ActiveDocument.FillStartColor
+                            _shape.GradientColor2 = ActiveDocument.FillEndColor
+                            _shape.Transparency = ActiveDocument.FillOpacity
 
-                            cad.AddObject(m1.Clone)
+                            cad.AddObject(_shape.Clone)
                         End If
                     End If
 
-                    m1 = New DormeToCad.Objects.GCadPoligon
+                    _shape = New DormeToCad.Objects.GCadPoligon
                     cad.ShapeOpen = False
                     ActiveDocument.DrawAll()
                     ResetDrawState()
@@ -664,15 +662,14 @@ Public Class Canvas
                 '-----------------------------------------------------
                 ' PUNTO
                 '-----------------------------------------------------
-                Dim punto As New DormeToCad.Objects.GCadPoint
                 ActiveDocument.AddPoint(realPoint.x, realPoint.y, DrawColor, ActiveDocument.DrawWidth)
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.ELine, DirectCAD.EnumTool.EGuideLine, DirectCAD.EnumTool.EMove
                 If cad.ShapeOpen = False Then
                     _panX = PointReal.X : _panY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
@@ -680,26 +677,25 @@ Public Class Canvas
                 If Me.Tool = DirectCAD.EnumTool.ELine Then
                     If cad.ShapeOpen Then
                         If e.Button = MouseButtons.Right Then
-                            m1 = New DormeToCad.Objects.GCadPoligon
+                            _shape = New DormeToCad.Objects.GCadPoligon
                             cad.ShapeOpen = False
                             ActiveDocument.DrawAll()
                             Exit Sub
                         End If
                     End If
 
-                    Dim linea As New DormeToCad.Objects.GCadLine
-                    m1.AddVertex(realPoint)
-                    ActiveDocument.AddLine(m1.Vertex(0).x, m1.Vertex(0).y, m1.Vertex(1).x, m1.Vertex(1).y, DrawColor)
+                    _shape.AddVertex(realPoint)
+                    ActiveDocument.AddLine(_shape.Vertex(0).x, _shape.Vertex(0).y, _shape.Vertex(1).x, _shape.Vertex(1).y, DrawColor)
                 End If
 
                 If Me.Tool = DirectCAD.EnumTool.EGuideLine Then
                     Dim line1 As New DormeToCad.Objects.GCadLine
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     With line1
-                        .P0.x = m1.Vertex(0).x
-                        .P0.y = m1.Vertex(0).y
-                        .P1.x = m1.Vertex(1).x
-                        .P1.y = m1.Vertex(1).y
+                        .P0.x = _shape.Vertex(0).x
+                        .P0.y = _shape.Vertex(0).y
+                        .P1.x = _shape.Vertex(1).x
+                        .P1.y = _shape.Vertex(1).y
                         .Colore = DrawColor
                         .LineWidth = ActiveDocument.PenWidth
                         .DashStyle = ActiveDocument.DashStyle
@@ -717,7 +713,7 @@ Public Class Canvas
                     ToolSelect()
                 End If
 
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 cad.ShapeOpen = False
                 ActiveDocument.DrawAll()
 
@@ -755,7 +751,7 @@ Public Class Canvas
                     ActiveDocument.AddObject(text)
                 End If
 
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.ECircle 'midpoint
@@ -764,17 +760,17 @@ Public Class Canvas
                 '-----------------------------------------------------
                 If cad.ShapeOpen = False Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
 
-                m1.AddVertex(realPoint)
+                _shape.AddVertex(realPoint)
                 ' The radius is the world distance from the centre click to the second click.
-                Dim MyRadius As Double = ActiveDocument.GCadMath.Distance2D(m1.Vertex(0), m1.Vertex(1))
+                Dim MyRadius As Double = ActiveDocument.GCadMath.Distance2D(_shape.Vertex(0), _shape.Vertex(1))
 
-                ActiveDocument.AddCircle(m1.Vertex(0).x, m1.Vertex(0).y, MyRadius, DrawColor)
-                m1 = New DormeToCad.Objects.GCadPoligon
+                ActiveDocument.AddCircle(_shape.Vertex(0).x, _shape.Vertex(0).y, MyRadius, DrawColor)
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
                 cad.ShapeOpen = False
 
@@ -783,23 +779,23 @@ Public Class Canvas
                 ' ARC
                 '--------------------------------------------------
                 If cad.ShapeOpen = False Then
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
 
-                If m1.VertexCount = 1 Then
-                    m1.AddVertex(realPoint)
+                If _shape.VertexCount = 1 Then
+                    _shape.AddVertex(realPoint)
                     Exit Sub
                 End If
 
-                Dim vertexPoint1 As New DormeToCad.Objects.GCadPoint(m1.Vertex(0))
-                Dim vertexPoint2 As New DormeToCad.Objects.GCadPoint(m1.Vertex(1))
+                Dim vertexPoint1 As New DormeToCad.Objects.GCadPoint(_shape.Vertex(0))
+                Dim vertexPoint2 As New DormeToCad.Objects.GCadPoint(_shape.Vertex(1))
                 Dim vertexPoint3 As DormeToCad.Objects.GCadPoint = realPoint
                 ' Disegno dell'arco
                 cad.AddArc3P(vertexPoint1.x, vertexPoint1.y, vertexPoint2.x, vertexPoint2.y, vertexPoint3.x, vertexPoint3.y, ForeColor)
                 cad.ShapeOpen = False
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.ESelection
@@ -840,16 +836,16 @@ Public Class Canvas
                 '----------------------------------------------------------------------
                 If cad.ShapeOpen = False Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     ActiveDocument.ObjectsDeselect()
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
 
-                m1.AddVertex(realPoint)
-                ActiveDocument.ObjectsSelectByRect(m1.Rectangle())
+                _shape.AddVertex(realPoint)
+                ActiveDocument.ObjectsSelectByRect(_shape.Rectangle())
                 cad.ShapeOpen = False
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.EMoveVert
@@ -862,22 +858,22 @@ Public Class Canvas
             Case DirectCAD.EnumTool.ERotate
                 If cad.ShapeOpen = False Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
 
                 ' The first click sets the rotation centre and the second adds a vertex. The third
                 ' click applies the rotation.
-                If m1.Vertici.Length = 1 Then
+                If _shape.Vertici.Length = 1 Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     Exit Sub
                 End If
 
                 RotateSelection(True, realPoint)
                 cad.ShapeOpen = False
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.EDelete
@@ -894,16 +890,16 @@ Public Class Canvas
                 '--------------------------------------------------
                 If cad.ShapeOpen = False Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     cad.ShapeOpen = True
                     Exit Sub
                 End If
 
-                m1.AddVertex(realPoint)
-                Dim distance As Double = ActiveDocument.GCadMath.Distance2D(m1.Vertex(0), m1.Vertex(1))
+                _shape.AddVertex(realPoint)
+                Dim distance As Double = ActiveDocument.GCadMath.Distance2D(_shape.Vertex(0), _shape.Vertex(1))
                 MsgBox("" & distance, MsgBoxStyle.ApplicationModal)
                 cad.ShapeOpen = False
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.EDim, DirectCAD.EnumTool.EDimAlign
@@ -911,7 +907,7 @@ Public Class Canvas
                 ' second click sets P1 and the third sets P2 and adds it. EDimAlign makes it aligned.
                 If Not cad.ShapeOpen Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     dimObj = New DormeToCad.Objects.GCadDim
                     If Me.Tool = DirectCAD.EnumTool.EDimAlign Then
                         dimObj.AddDimAligned(realPoint.x, realPoint.y, realPoint.x, realPoint.y, realPoint.x, realPoint.y, 0, 1, ForeColor, ActiveDocument.DrawWidth)
@@ -936,15 +932,15 @@ Public Class Canvas
                     Exit Sub
                 End If
 
-                If m1.Vertici.Length = 1 Then
+                If _shape.Vertici.Length = 1 Then
                     _startX = PointReal.X : _startY = PointReal.Y
-                    m1.AddVertex(realPoint)
+                    _shape.AddVertex(realPoint)
                     dimObj.P1.x = realPoint.x
                     dimObj.P1.y = realPoint.y
                     Exit Sub
                 End If
 
-                m1.AddVertex(realPoint)
+                _shape.AddVertex(realPoint)
                 dimObj.P2.x = realPoint.x
                 dimObj.P2.y = realPoint.y
                 ' Only point-type dimensions prompt for their text.
@@ -953,13 +949,13 @@ Public Class Canvas
                 End If
                 ActiveDocument.AddObject(dimObj)
                 cad.ShapeOpen = False
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
             Case DirectCAD.EnumTool.EResizeCircle
                 cad.ShapeOpen = False
                 ToolSelect()
-                m1 = New DormeToCad.Objects.GCadPoligon
+                _shape = New DormeToCad.Objects.GCadPoligon
                 ActiveDocument.DrawAll()
 
         End Select
@@ -980,7 +976,7 @@ Public Class Canvas
             If Me.Tool = DirectCAD.EnumTool.EMoveVert Then
                 vert = _selectedEntity.GetVertex(_selectedVertexIndex)
             Else
-                If m1 IsNot Nothing Then vert = m1.GetLastVertex
+                If _shape IsNot Nothing Then vert = _shape.GetLastVertex
             End If
 
             ' mouse is passed ByRef, so every preview below, and MousePtReal, follows the snapped
@@ -1017,9 +1013,9 @@ Public Class Canvas
 
             If highlight Then
                 Dim pts As DormeToCad.Objects.GCadPoint = ActiveDocument.GetEntityByIndex(objIdx).GetVertex(vertIdx)
-                ' DrawRedDashRectangle also moves the system cursor onto the grip centre. This
+                ' DrawGripHighlight also moves the system cursor onto the grip centre. This
                 ' only happens when the pointer is not exactly on it (Dist not 0).
-                If grip.Dist <> 0 Then DrawRedDashRectangle(pts.xPix, pts.yPix)
+                If grip.Dist <> 0 Then DrawGripHighlight(pts.xPix, pts.yPix)
             End If
         End If
 
@@ -1035,33 +1031,28 @@ Public Class Canvas
                         '-------------------------------------------------------
                         ' SPOSTA TUTTI I VERTICI DEGLI ELEMENTI MODIFICATI
                         '-------------------------------------------------------
-                        Dim z1 As DormeToCad.Box
-                        ActiveDocument.GetBufferExtents(z1.Min.X, z1.Max.X, z1.Min.Y, z1.Max.Y, True)
+                        Dim extents As DormeToCad.Box
+                        ActiveDocument.GetBufferExtents(extents.Min.X, extents.Max.X, extents.Min.Y, extents.Max.Y, True)
 
-                        Dim pointMoveOn1 As Coord = ActiveDocument.GCadPointToCoord(MousePtReal)
+                        Dim mouseCoord As Coord = ActiveDocument.GCadPointToCoord(MousePtReal)
 
                         ' These two translations move the selection so its extents' minimum corner
                         ' lands on the mouse. For example, min (5,7) and mouse (20,30) give a net
                         ' shift of (15,23).
-                        ActiveDocument.Traslate(-z1.Min.X, -z1.Min.Y)
-                        ActiveDocument.Traslate(pointMoveOn1.X, pointMoveOn1.Y)
+                        ActiveDocument.Traslate(-extents.Min.X, -extents.Min.Y)
+                        ActiveDocument.Traslate(mouseCoord.X, mouseCoord.Y)
 
                         ActiveDocument.DrawAll()
                         Exit Sub
                     End If
 
-                    If m1.Vertici IsNot Nothing Then
-                        Dim lastVertex As DormeToCad.Objects.GCadPoint = m1.GetLastVertex
+                    If _shape.Vertici IsNot Nothing Then
+                        Dim lastVertex As DormeToCad.Objects.GCadPoint = _shape.GetLastVertex
 
                         ' Each move draws on a fresh clone of the document image, which is
                         ' disposed after it is blitted.
                         Dim previewBmp As Bitmap = cad.getImage.Clone
                         Dim gPreview As Graphics = Graphics.FromImage(previewBmp)
-
-                        Dim b As New SolidBrush(Color.FromArgb(50, Color.DodgerBlue))
-
-                        Dim p1 As New Pen(Color.Blue)
-                        p1.Width = 1.0F
 
                         gPreview.SmoothingMode = DrawSmoothingMode
 
@@ -1074,16 +1065,14 @@ Public Class Canvas
                         End If
 
                         'disegno sul control
-                        Dim par As Graphics
-                        par = Graphics.FromHwnd(Me.Handle)
+                        Dim screen As Graphics
+                        screen = Graphics.FromHwnd(Me.Handle)
 
-                        par.DrawImage(previewBmp, New Point(0, 0))
+                        screen.DrawImage(previewBmp, New Point(0, 0))
 
                         gPreview.Dispose()
-                        par.Dispose()
+                        screen.Dispose()
                         previewBmp.Dispose()
-
-                        p1.Dispose()
                     End If
 
                 Catch ex As Exception
@@ -1155,7 +1144,7 @@ Public Class Canvas
                 ' MISURA
                 '--------------------------------------------------
                 If e.Button = MouseButtons.Left Then
-                    cad.DrawLineDistance(CInt(mouse.X), CInt(mouse.Y), CInt(_startX), CInt(_startY), Me.dist_y, Me.ango_x)
+                    cad.DrawLineDistance(CInt(mouse.X), CInt(mouse.Y), CInt(_startX), CInt(_startY), Me._distance, Me._angle)
                 End If
 
             Case DirectCAD.EnumTool.ECircle
@@ -1175,15 +1164,15 @@ Public Class Canvas
                 '--------------------------------------------------
                 If cad.ShapeOpen = False Then Exit Sub
 
-                If m1.VertexCount = 1 Then
-                    DrawLine(CInt(m1.Vertex(0).xPix), CInt(m1.Vertex(0).yPix), CInt(mouse.X), CInt(mouse.Y))
+                If _shape.VertexCount = 1 Then
+                    DrawLine(CInt(_shape.Vertex(0).xPix), CInt(_shape.Vertex(0).yPix), CInt(mouse.X), CInt(mouse.Y))
                     Exit Sub
                 End If
 
-                Dim p1_ As New DormeToCad.Objects.GCadPoint(m1.Vertex(0))
-                Dim p2_ As New DormeToCad.Objects.GCadPoint(m1.Vertex(1))
+                Dim firstPoint As New DormeToCad.Objects.GCadPoint(_shape.Vertex(0))
+                Dim secondPoint As New DormeToCad.Objects.GCadPoint(_shape.Vertex(1))
 
-                cad.AddArc3P(p1_.x, p1_.y, p2_.x, p2_.y, MousePtReal.x, MousePtReal.y, ForeColor)
+                cad.AddArc3P(firstPoint.x, firstPoint.y, secondPoint.x, secondPoint.y, MousePtReal.x, MousePtReal.y, ForeColor)
                 ActiveDocument.DrawAll()
                 ' The arc preview is a real document object added for one redraw and then removed.
                 ' Nothing may be added between AddArc3P and RemoveLastObject, or the wrong object
@@ -1214,12 +1203,12 @@ Public Class Canvas
             Case DirectCAD.EnumTool.ERotate
                 If cad.ShapeOpen = False Then Exit Sub
 
-                If m1.Vertici.Length < 2 Then
+                If _shape.Vertici.Length < 2 Then
                     ' The same temporary-vertex pattern applies here: the added vertex is removed
                     ' right after the guide line is drawn.
-                    m1.AddVertex(MousePtReal)
-                    DrawLine(CInt(m1.Vertici(0).xPix), CInt(m1.Vertici(0).yPix), CInt(mouse.X), CInt(mouse.Y))
-                    m1.RemoveLastVertex()
+                    _shape.AddVertex(MousePtReal)
+                    DrawLine(CInt(_shape.Vertici(0).xPix), CInt(_shape.Vertici(0).yPix), CInt(mouse.X), CInt(mouse.Y))
+                    _shape.RemoveLastVertex()
                     Exit Sub
                 End If
 
@@ -1229,12 +1218,12 @@ Public Class Canvas
                 If cad.ShapeOpen = False Then Exit Sub
 
                 ' The mouse point is appended only to draw the curve through it, then removed at
-                ' the end, so m1 keeps only clicked vertices.
-                m1.AddVertex(MousePtReal)
+                ' the end, so _shape keeps only clicked vertices.
+                _shape.AddVertex(MousePtReal)
                 CreateDrawSurface()
-                m1.DrawBezier(G)
+                _shape.DrawBezier(G)
                 PresentDrawSurface()
-                m1.RemoveLastVertex()
+                _shape.RemoveLastVertex()
 
             Case DirectCAD.EnumTool.EDim, DirectCAD.EnumTool.EDimAlign
                 If cad.ShapeOpen = False Then Exit Sub
@@ -1242,7 +1231,7 @@ Public Class Canvas
                 CreateDrawSurface()
                 ' With one vertex, P1 follows the mouse and a line from P0 is drawn. After that,
                 ' P2 follows the mouse and the whole dimension is animated.
-                If m1.Vertex.Length = 1 Then
+                If _shape.Vertex.Length = 1 Then
                     dimObj.P1.x = MousePtReal.x
                     dimObj.P1.y = MousePtReal.y
 
@@ -1274,12 +1263,12 @@ Public Class Canvas
     End Sub
 
     ''' <summary>
-    ''' Rotates the document about m1.Vertici(0) by translating that point to the origin, rotating,
+    ''' Rotates the document about _shape.Vertici(0) by translating that point to the origin, rotating,
     ''' and translating back. The angle is that of the line from the first vertex to eReal. Only a
     ''' MouseDown call leaves the rotation applied.
     ''' </summary>
     Public Sub RotateSelection(ByVal MouseDown As Boolean, ByVal eReal As DormeToCad.Objects.GCadPoint)
-        Dim center As DormeToCad.Objects.GCadPoint = m1.Vertici(0)
+        Dim center As DormeToCad.Objects.GCadPoint = _shape.Vertici(0)
         Dim endPt As DormeToCad.Objects.GCadPoint
         Dim line As DormeToCad.Objects.GCadLine
         Dim angle As Single
@@ -1287,7 +1276,7 @@ Public Class Canvas
         endPt = eReal
         cad.Traslate(-center.x, -center.y)
         line = New DormeToCad.Objects.GCadLine
-        line.P0 = m1.Vertici(0)
+        line.P0 = _shape.Vertici(0)
         line.P1 = endPt
         angle = cad.GCadMath.GetAngle(line)
         cad.Rotate(angle)
@@ -1317,21 +1306,21 @@ Public Class Canvas
         Dim pr2 As DormeToCad.Coord
 
         If CTRL Then
-            Dim PrecP1 As Coord = ActiveDocument.GCadPointToCoord(P0)
+            Dim reference As Coord = ActiveDocument.GCadPointToCoord(P0)
             pr2 = ActiveDocument.XYPixToRealCoord(pw2.X, pw2.Y)
 
             Dim diff As Coord
-            diff.X = Math.Abs(pr2.X - PrecP1.X)
-            diff.Y = Math.Abs(pr2.Y - PrecP1.Y)
+            diff.X = Math.Abs(pr2.X - reference.X)
+            diff.Y = Math.Abs(pr2.Y - reference.Y)
             ' When the two differences are equal, the Else branch runs and the line snaps
             ' horizontal.
             If diff.X < diff.Y Then
-                pr2.X = PrecP1.X
+                pr2.X = reference.X
             Else
-                pr2.Y = PrecP1.Y
+                pr2.Y = reference.Y
             End If
 
-            pr1 = PrecP1
+            pr1 = reference
         Else
             pr1 = ActiveDocument.GCadPointToCoord(P0)
             pr2 = ActiveDocument.XYPixToRealCoord(pw2.X, pw2.Y)
@@ -1415,8 +1404,8 @@ Public Class Canvas
         Try
             AppUtilities.LogMemoryUsage()
 
-            Using g00 As Graphics = Graphics.FromHwnd(Me.Handle)
-                g00.DrawImage(Me._Image, 0, 0)
+            Using screen As Graphics = Graphics.FromHwnd(Me.Handle)
+                screen.DrawImage(Me._Image, 0, 0)
             End Using
 
         Catch ex As Exception
@@ -1462,10 +1451,10 @@ Public Class Canvas
     ''' everything CreateDrawSurface created. The next OnPaint shows only the document image again.
     ''' </summary>
     Private Sub PresentDrawSurface()
-        Dim g00 As Graphics = Graphics.FromHwnd(Me.Handle)
-        g00.DrawImage(_surfaceBitmap, New Point(0, 0))
+        Dim screen As Graphics = Graphics.FromHwnd(Me.Handle)
+        screen.DrawImage(_surfaceBitmap, New Point(0, 0))
         G.Dispose()
-        g00.Dispose()
+        screen.Dispose()
         _surfaceBitmap.Dispose()
         If p IsNot Nothing Then p.Dispose()
         If b IsNot Nothing Then b.Dispose()
@@ -1483,7 +1472,7 @@ Public Class Canvas
         PresentDrawSurface()
     End Sub
 
-    Private Sub DrawRedDashRectangle(ByVal x As Single, ByVal y As Single)
+    Private Sub DrawGripHighlight(ByVal x As Single, ByVal y As Single)
         Dim rd As Size
         CreateDrawSurface()
         p = New Pen(Color.Cyan)
@@ -1508,7 +1497,7 @@ Public Class Canvas
             Throw New ArgumentException(String.Format("Bitmap dimension cannot be negative. {0}x{1}", w, h))
         End If
 
-        Dim bckup As Bitmap = cad.BMP
+        Dim savedBmp As Bitmap = cad.BMP
 
         Dim W0 As Integer = cad._clientWidth
         Dim H0 As Integer = cad._clientHeight
@@ -1531,7 +1520,7 @@ Public Class Canvas
         ' ZoomAll changed the view rectangle, so it is put back along with the size, so the
         ' on-screen view is not disturbed.
         cad._viewRect = bckupRect
-        cad.BMP = bckup
+        cad.BMP = savedBmp
         cad.IsDirty = False
         Return outBmp
 
@@ -1616,33 +1605,30 @@ Public Class Canvas
                 ' At least two perimeter points are needed. Polylines are drawn as open segments
                 ' and anything else as a closed outline.
                 If pl.PerimeterPoits.Length > 1 Then
-                    Dim valoriPl1(pl.PerimeterPoits.Length - 1) As Point
+                    Dim points(pl.PerimeterPoits.Length - 1) As Point
                     For i As Integer = 0 To pl.PerimeterPoits.Length - 1
-                        valoriPl1(i) = New Point(CInt(pl.PerimeterPoits(i).xPix), CInt(pl.PerimeterPoits(i).yPix))
+                        points(i) = New Point(CInt(pl.PerimeterPoits(i).xPix), CInt(pl.PerimeterPoits(i).yPix))
                     Next
                     If pl.IsPolyLine Then
-                        For i As Integer = 0 To valoriPl1.Length - 2
-                            G.DrawLine(p, valoriPl1(i), valoriPl1(i + 1))
+                        For i As Integer = 0 To points.Length - 2
+                            G.DrawLine(p, points(i), points(i + 1))
                         Next
                     Else
-                        G.DrawPolygon(p, valoriPl1)
+                        G.DrawPolygon(p, points)
                     End If
                 End If
 
             Case GetType(DormeToCad.Objects.GCadArc)
                 Dim LArc As DormeToCad.Objects.GCadArc = obj
                 Dim radius As Single
-                Dim p_ As DormeToCad.Objects.GCadArc
 
-                p_ = LArc
-                radius = Math.Abs(ActiveDocument.xToPix(p_.Radius) - ActiveDocument.xToPix(0))
+                radius = Math.Abs(ActiveDocument.xToPix(LArc.Radius) - ActiveDocument.xToPix(0))
 
-                G.DrawArc(p, p_.Center.xPix - radius, _
-                             p_.Center.yPix - radius, _
+                G.DrawArc(p, LArc.Center.xPix - radius, _
+                             LArc.Center.yPix - radius, _
                              radius * 2, _
                              radius * 2, _
                              -LArc.StartAngle, -LArc.SweepAngle)
-                p_ = Nothing
 
         End Select
 
