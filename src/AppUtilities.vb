@@ -155,18 +155,18 @@ Module AppUtilities
 
     Public Function FormatNumber(value As Double, Optional decimals As Integer = 2, Optional flag As Byte = 1) As String
         ' Values of decimals above 32767 overflow here, and zero builds no decimal zeros.
-        Dim n1 As Short = CShort(decimals)
+        Dim digits As Short = CShort(decimals)
 
-        Dim ss As Double
+        Dim number As Double
 
 
         If flag = 0 Then
 
-            ss = Math.Abs(value)
+            number = Math.Abs(value)
 
         Else
 
-            ss = value
+            number = value
 
         End If
 
@@ -174,7 +174,7 @@ Module AppUtilities
         ' Adding 0.00001 in the direction of the sign pushes values stored just below a halfway
         ' point past it before Format$ rounds. For example, 2.345 becomes 2.35.
         FormatNumber = GeoMath.FormatDecimal(
-               CDbl(Format$(ss + (0.00001 * Math.Sign(ss)), ResourceStrings.GetString(5090) & New String("0"c, n1))), 0)
+               CDbl(Format$(number + (0.00001 * Math.Sign(number)), ResourceStrings.GetString(5090) & New String("0"c, digits))), 0)
 
 
         ' Togliamo l'ultimo carattere
@@ -187,7 +187,7 @@ Module AppUtilities
     End Function
 
     Public Function FindColorIndex(ByRef color As Integer) As Short
-        Dim i As Object
+        Dim i As Integer
         Dim target As Vector3
         Dim candidate As Vector3
         Dim c1 As Integer
@@ -203,7 +203,7 @@ Module AppUtilities
 
         ' Exact palette colours return their own index before any distance is computed.
         For i = 0 To 15
-            If QBColor(CInt(i)) = color Then
+            If QBColor(i) = color Then
                 Return CShort(i)
             End If
         Next
@@ -213,7 +213,7 @@ Module AppUtilities
         minDistance = 1.0E+30
 
         For i = 0 To 15
-            Dim qb As Integer = QBColor(CInt(i))
+            Dim qb As Integer = QBColor(i)
             GeoMath.SplitBytes24(qb, c1, c2, c3)
             candidate = ComputeWeightedVector(CShort(c1), CShort(c2), CShort(c3))
             Dim distance As Double = GeoMath.Distance3D(candidate.X, candidate.Y, candidate.Z, target.X, target.Y, target.Z)
@@ -221,7 +221,7 @@ Module AppUtilities
             ' distant.
             If distance < minDistance Then
                 minDistance = distance
-                bestIndex = CInt(i)
+                bestIndex = i
             End If
         Next
 
@@ -240,7 +240,7 @@ Module AppUtilities
         Return result
     End Function
 
-    Public Function MapCodeToValue(ByRef code As Short) As Short
+    Public Function QBIndexToAcadColor(ByRef code As Short) As Short
         Dim result As Short
         Select Case code
             Case 0
@@ -282,7 +282,7 @@ Module AppUtilities
         Return result
     End Function
 
-    Public Function MapIntCode(ByRef code As Integer) As Integer
+    Public Function AcadColorToQBIndex(ByRef code As Integer) As Integer
         Dim result As Integer
         ' Ranges are inclusive. Any code not listed, including negatives and values above 255,
         ' returns 0.

@@ -7,9 +7,9 @@ Imports Dormeto.xDirectCad.DormeToCad.Objects
 Module CoordHelper
     Public DefaultStrokeFont As StrokeFont = New StrokeFont()
 
-    Public Function SinglToRadian(a As Single) As Single
+    Public Function RadianToDegree(radians As Single) As Single
         ' Multiplies by 180/π, so an input of 1 gives about 57.2958.
-        Return CSng(a * 57.295779513082323)
+        Return CSng(radians * 57.295779513082323)
     End Function
 
     Public Function MmToHundredthsInch(a As Single) As Single
@@ -32,26 +32,26 @@ Module CoordHelper
         Return a * 2.54!
     End Function
 
-    Public Function GCadPntToCoord(a As GCadPoint) As Coord
-        Dim b As Coord
-        ' A null point returns b as declared, with no fields set.
-        If a Is Nothing Then Return b
+    Public Function GCadPntToCoord(point As GCadPoint) As Coord
+        Dim result As Coord
+        ' A null point returns result as declared, with no fields set.
+        If point Is Nothing Then Return result
 
-        b.X = a.x
-        b.Xs = a.xPix
-        b.Y = a.y
-        b.Ys = a.yPix
+        result.X = point.x
+        result.Xs = point.xPix
+        result.Y = point.y
+        result.Ys = point.yPix
 
-        Return b
+        Return result
     End Function
 
-    Public Function CoordToGCadPnt(a As Coord) As GCadPoint
-        Dim b As GCadPoint
-        b = New GCadPoint()
+    Public Function CoordToGCadPnt(point As Coord) As GCadPoint
+        Dim result As GCadPoint
+        result = New GCadPoint()
         ' Only X and Y are copied, narrowed to Single, so Xs and Ys are not carried over.
-        b.x = CSng(a.X)
-        b.y = CSng(a.Y)
-        Return b
+        result.x = CSng(point.X)
+        result.y = CSng(point.Y)
+        Return result
     End Function
 
     Public Function CalcGPolygonCentroid(pp() As PointF) As PointF

@@ -139,9 +139,9 @@ Public Class DxfWriter
             ' A layer is stored only when the next group 0 arrives, so this check must stay ahead
             ' of the group 2 and 62 handling. Otherwise the pending layer would pick up the next
             ' record's name or colour. A layer with no group 62 keeps the colour of the layer read
-            ' before it. QBColor accepts only 0 to 15, so MapIntCode must map into that range or
+            ' before it. QBColor accepts only 0 to 15, so AcadColorToQBIndex must map into that range or
             ' QBColor throws.
-            If Group = 62 Then i = Value : c = QBColor(AppUtilities.MapIntCode(i))
+            If Group = 62 Then i = Value : c = QBColor(AppUtilities.AcadColorToQBIndex(i))
 
             If Group = 0 Then
                 If Value = StringTable.a(5861) Then Exit Do
@@ -268,7 +268,7 @@ Block20:
         ' The colour is converted in two steps: first to an index, then that index to the value
         ' returned.
         icolor = AppUtilities.FindColorIndex(Color)
-        QBColorToAutoCADColor = AppUtilities.MapCodeToValue(icolor)
+        QBColorToAutoCADColor = AppUtilities.QBIndexToAcadColor(icolor)
 
     End Function
 

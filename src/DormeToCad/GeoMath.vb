@@ -384,7 +384,7 @@ Namespace DormeToCad
         ''' Radians to degrees.
         ''' </summary>
         Public Shared Function a(radians As Double) As Single
-            Return CoordHelper.SinglToRadian(CSng(radians))
+            Return CoordHelper.RadianToDegree(CSng(radians))
         End Function
 
         Public Shared Function e(p As GCadPoint) As Coord
