@@ -152,12 +152,12 @@ Partial Public Class GCadPrint
 #Region "DATE MEMBRI O VARIABILI"
 
     ''' <summary>
-    ''' Combo indexes are cast straight to DrawMeasureUnits (1226, 1357), so the entries must stay
+    ''' Combo indexes are cast straight to DrawMeasureUnits, so the entries must stay
     ''' in the enum's order. CUSTOM must be the value right after the last one, matching the extra
-    ''' item added at 1224. Two keys resolving to the same text would throw when the dictionary is
+    ''' item added after them. Two keys resolving to the same text would throw when the dictionary is
     ''' built.
     ''' </summary>
-    Private ReadOnly Dircm As Dictionary(Of String, Single)
+    Private ReadOnly unitMillimeters As Dictionary(Of String, Single)
 
     Private ReadOnly currentCad As DirectCAD
     ''' <summary>
@@ -172,8 +172,8 @@ Partial Public Class GCadPrint
     Private modalita As Boolean = False
 
     ''' <summary>
-    ''' select_color also serves as the invalid-input flag. Printing (1486) and range navigation
-    ''' (1532, 1567) test a box's BackColor against it, so a box shown in this colour is treated as
+    ''' select_color also serves as the invalid-input flag. Printing and range navigation
+    ''' test a box's BackColor against it, so a box shown in this colour is treated as
     ''' holding a rejected value.
     ''' </summary>
     Private ReadOnly select_color As Color = System.Drawing.Color.Tomato
@@ -189,7 +189,7 @@ Partial Public Class GCadPrint
     ''' index into cad. Example: range 3 to 5 gives the queue 2, 3, 4, and position 1 shows cad(3).
     ''' </summary>
     Private pagina_attuale As Short = 0
-    Private costr_zoom As String = ResourceStrings.GetString(126)
+    Private pageRangePattern As String = ResourceStrings.GetString(126)
     ''' <summary>
     ''' Zero-based page indexes to print, in print order. Created only by the constructor that takes
     ''' page lists; Nothing otherwise.
@@ -224,7 +224,7 @@ Partial Public Class GCadPrint
     ''' <param name="settings">Print settings</param>
     Public Sub New(cad As DirectCAD, ByRef settings As GCadPrintSettings)
 
-        Me.Dircm = New Dictionary(Of String, Single) From {
+        Me.unitMillimeters = New Dictionary(Of String, Single) From {
             {ResourceStrings.GetString(103), PrintValues.GetMillimetersPerUnit(PrintValues.DrawMeasureUnits.METERS)},
             {ResourceStrings.GetString(106), PrintValues.GetMillimetersPerUnit(PrintValues.DrawMeasureUnits.DECIMETERS)},
             {ResourceStrings.GetString(115), PrintValues.GetMillimetersPerUnit(PrintValues.DrawMeasureUnits.CENTIMETERS)},
@@ -405,7 +405,7 @@ Partial Public Class GCadPrint
             Me.PageRangeRadio.Enabled = True
             ' AllDocumentsRadio starts checked, so the counter uses cad.Count. _codePage is still
             ' Nothing at this point and is only created below.
-            Me.aggContLblPgC()
+            Me.UpdatePageCounter()
         End If
         Me._codePage = New Queue(Of Short)
     End Sub
@@ -421,9 +421,9 @@ Partial Public Class GCadPrint
         Dim bckColor As Color
         Dim show_rulers As Boolean
         Dim margini As Single
-        Dim point_right As Single
-        Dim point_left As Single
-        Dim equal_scale As Boolean
+        Dim extentWidth As Single
+        Dim extentHeight As Single
+        Dim isWide As Boolean
         Dim extent As RectangleF
         Dim pageSettings As PageSettings
         Dim paperWidth As Single
@@ -436,7 +436,7 @@ Partial Public Class GCadPrint
 
         Me.PreviewCanvas.AllowMouseFunct = False
         ' Rulers and background of the caller's CAD are switched to print values around the copy
-        ' below and restored at 1146 and 1147.
+        ' below and restored after it.
         bckColor = Me.currentCad.BackColor
         show_rulers = Me.currentCad.ShowRulers
         Me.currentCad.ShowRulers = False
@@ -470,28 +470,28 @@ Partial Public Class GCadPrint
         Me.drawPrinterValues(Me.PrinterComboBox)
         Me.drawMeasureUnitValues(Me.MeasureUnitComboBox)
         Me.drawZoomValues(Me.ZoomComboBox)
-        Me.DrawRotazValue(Me.PositionComboBox)
+        Me.drawPositionValues(Me.PositionComboBox)
 
         'Without a scale ratio, the drawing extent is fitted to the page
         If Me.setting.ScaleRatio = 0 Then
             margini = 0.0F
             extent = Me.tmpCad.MaxExtendRect
-            point_right = extent.Width
-            point_left = extent.Height
+            extentWidth = extent.Width
+            extentHeight = extent.Height
             ' True when the drawing is wider than tall. In portrait a wider drawing fits by width,
             ' and in landscape a taller one fits by height. Otherwise the side whose
             ' drawing-to-paper proportion is larger decides.
-            equal_scale = point_left < point_right
-            ' An empty or flat extent skips the fit and leaves the ratio at 0, which 1188 turns
+            isWide = extentHeight < extentWidth
+            ' An empty or flat extent skips the fit and leaves the ratio at 0, which is then turned
             ' into 1.
-            If point_right > 0 AndAlso point_left > 0 Then
+            If extentWidth > 0 AndAlso extentHeight > 0 Then
                 pageSettings = Me.setting.PrintDoc.DefaultPageSettings
                 If Not pageSettings.Landscape Then
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
-                    If equal_scale Then
+                    If isWide Then
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
-                    ElseIf point_left / point_right > paperHeight / paperWidth Then
+                    ElseIf extentHeight / extentWidth > paperHeight / paperWidth Then
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
                     Else
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
@@ -501,9 +501,9 @@ Partial Public Class GCadPrint
                     ' width and height are swapped for landscape.
                     paperWidth = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Height)
                     paperHeight = CoordHelper.InchHundredthsToMm(pageSettings.PaperSize.Width)
-                    If Not equal_scale Then
+                    If Not isWide Then
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
-                    ElseIf point_right / point_left > paperWidth / paperHeight Then
+                    ElseIf extentWidth / extentHeight > paperWidth / paperHeight Then
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Width * Me.setting.ConversionK / (paperWidth - margini)))
                     Else
                         Me.setting.ScaleRatio = CSng(Math.Ceiling(Me.tmpCad.MaxExtendRect.Height * Me.setting.ConversionK / (paperHeight - margini)))
@@ -550,12 +550,12 @@ Partial Public Class GCadPrint
     ''' <param name="combo"></param>
     Private Sub drawMeasureUnitValues(combo As ComboBox)
         Dim k As String
-        For Each k In Me.Dircm.Keys
+        For Each k In Me.unitMillimeters.Keys
             combo.Items.Add(k)
         Next k
         combo.Items.Add(Me.lbl_dict(11))
 
-        ' The custom item is selected only if CUSTOM equals the number of Dircm entries; a value
+        ' The custom item is selected only if CUSTOM equals the number of unitMillimeters entries; a value
         ' beyond the item count throws ArgumentOutOfRangeException.
         combo.SelectedIndex = CInt(Me.setting.MeasureUnit)
         If Me.setting.MeasureUnit = PrintValues.DrawMeasureUnits.CUSTOM Then
@@ -608,10 +608,10 @@ Partial Public Class GCadPrint
     ''' Manages drawing controls related to Position
     ''' </summary>
     ''' <param name="combo">Passing by parameter the combobox the drawing insertion choice</param>
-    Private Sub DrawRotazValue(combo As ComboBox)
+    Private Sub drawPositionValues(combo As ComboBox)
         combo.Items.Add(Me.lbl_dict(21))
         combo.Items.Add(Me.lbl_dict(22))
-        ' The handler at 1780 maps index 1 to STANDARD and anything else to CENTER, so CENTER and
+        ' cboPosizioneDisegnoChiusoEsc maps index 1 to STANDARD and anything else to CENTER, so CENTER and
         ' STANDARD must be 0 and 1. Setting this index also raises that handler, which is what
         ' first pushes the positioning to tmpCad.
         combo.SelectedIndex = CInt(Me.setting.DrawPositioning)
@@ -621,7 +621,7 @@ Partial Public Class GCadPrint
     ''' Calculates the size of the print preview based on the page settings
     ''' and on the size of the preview panel
     ''' </summary>
-    Private Sub DrawSetc()
+    Private Sub LayoutPreview()
         With Me.MainSplit.Panel2
             ' SizeChanged can fire before Load has set tmpCad.
             If Me.tmpCad Is Nothing Then
@@ -711,7 +711,7 @@ Partial Public Class GCadPrint
 
                     ' Writing this text raises txtPremiCambiato, which stores the unit's
                     ' millimetres per unit in setting.ConversionK.
-                    Me.ConversionTextBox.Text = CStr(Dircm(CStr(Me.MeasureUnitComboBox.SelectedItem)))
+                    Me.ConversionTextBox.Text = CStr(unitMillimeters(CStr(Me.MeasureUnitComboBox.SelectedItem)))
                 End If
 
                 Me.zoom_cambiato()
@@ -745,7 +745,7 @@ Partial Public Class GCadPrint
         ' Page settings are replaced by the new printer's defaults, so paper and orientation
         ' chosen in page setup do not survive a printer change.
         Me.setting.PrintDoc.DefaultPageSettings = Me.setting.PrintDoc.PrinterSettings.DefaultPageSettings
-        Me.DrawSetc()
+        Me.LayoutPreview()
     End Sub
 
     ''' <summary>
@@ -765,7 +765,7 @@ Partial Public Class GCadPrint
             Single.TryParse(box.Text.Replace(ResourceStrings.GetString(2353), ResourceStrings.GetString(2357)), NumberStyles.Any, CultureInfo.InvariantCulture, value)
 
             If value <= 0 OrElse (box Is Me.CopiesTextBox AndAlso value > Short.MaxValue) Then
-                ' The cleared, disabled zoom box (1377) is not marked, while any other box with a
+                ' The cleared, disabled zoom box is not marked, while any other box with a
                 ' value of 0 or less, or copies past 32767, is.
                 If box IsNot Me.ZoomTextBox OrElse Me.ZoomComboBox.SelectedIndex = Me.ZoomComboBox.Items.Count - 1 Then
                     box.BackColor = Me.select_color
@@ -840,7 +840,7 @@ Partial Public Class GCadPrint
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub GCadPrint_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
-        Me.DrawSetc()
+        Me.LayoutPreview()
     End Sub
 
     ''' <summary>
@@ -862,7 +862,7 @@ Partial Public Class GCadPrint
             MessageBox.Show(Me, Me.lbl_dict(14), Me.lbl_dict(13), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
-        ' Printing uses a copy of PrintDoc, so disposing it at 1508 leaves the caller's PrintDoc
+        ' Printing uses a copy of PrintDoc, so disposing it after printing leaves the caller's PrintDoc
         ' usable.
         Me.tmpCad.PrintDocument = Me.setting.CreatePrintDocument()
         Me.tmpCad.PrintDocument.PrinterSettings.Copies = Me.setting.Copies
@@ -910,7 +910,7 @@ Partial Public Class GCadPrint
             printDiag.AllowMargins = False
             printDiag.ShowDialog()
         End Using
-        Me.DrawSetc()
+        Me.LayoutPreview()
     End Sub
 
     Private Sub btnPrev_Click(sender As Object, e As EventArgs) Handles PreviousButton.Click
@@ -932,7 +932,7 @@ Partial Public Class GCadPrint
                 End If
                 Me.tmpCad.DrawAll()
 
-                Me.aggContLblPgC()
+                Me.UpdatePageCounter()
 
                 If Me.pagina_attuale = 0 Then
                     Me.PreviousButton.BackColor = Color.DimGray
@@ -977,7 +977,7 @@ Partial Public Class GCadPrint
                 End If
                 Me.tmpCad.DrawAll()
 
-                Me.aggContLblPgC()
+                Me.UpdatePageCounter()
 
                 If Me.AllDocumentsRadio.Checked Then
                     condition = Me.pagina_attuale = Me.cad.Count - 1
@@ -999,7 +999,7 @@ Partial Public Class GCadPrint
         End If
     End Sub
 
-    Private Sub aggContLblPgC()
+    Private Sub UpdatePageCounter()
         If Me.AllDocumentsRadio.Checked Then
             ' Shows the position and the list length; in range mode it also shows the one-based
             ' drawing page the position maps to.
@@ -1070,30 +1070,30 @@ Partial Public Class GCadPrint
     ''' <summary>
     ''' Coordinates are in the form's client space; the hint appears 30 px below the mouse.
     ''' </summary>
-    Private Sub spostaAlCentro(sender As Object, e As EventArgs) Handles HelpPictureBox.MouseHover
+    Private Sub HelpPictureBox_MouseHover(sender As Object, e As EventArgs) Handles HelpPictureBox.MouseHover
         'shows the page range hint below the mouse position
         Dim pt As Point = Me.PointToClient(Control.MousePosition)
         Me.HintToolTip.Show(Me.lbl_dict(18), Me, pt.X, pt.Y + 30)
     End Sub
 
-    Private Sub l_dataLeave(sender As Object, e As EventArgs) Handles HelpPictureBox.MouseLeave
+    Private Sub HelpPictureBox_MouseLeave(sender As Object, e As EventArgs) Handles HelpPictureBox.MouseLeave
         Me.HintToolTip.Hide(Me)
     End Sub
 
-    Private Sub txtZoomLostFocus(sender As Object, e As EventArgs) Handles PageRangeTextBox.TextChanged
-        Dim _val As String
-        Dim f As Boolean
+    Private Sub PageRangeTextChanged(sender As Object, e As EventArgs) Handles PageRangeTextBox.TextChanged
+        Dim range As String
+        Dim valid As Boolean
         If Me.isLoaded Then
-            _val = Regex.Replace(Me.PageRangeTextBox.Text, ResourceStrings.GetString(2790), "")
+            range = Regex.Replace(Me.PageRangeTextBox.Text, ResourceStrings.GetString(2790), "")
             ' Characters matched by the first pattern are removed, then the rest must match
-            ' costr_zoom. Empty text skips the pattern check and is rejected by ValidatePageRange,
+            ' pageRangePattern. Empty text skips the pattern check and is rejected by ValidatePageRange,
             ' so an empty range blocks printing.
-            If Me.PageRangeTextBox.Text.Length <> 0 AndAlso Not Regex.IsMatch(_val, Me.costr_zoom) Then
-                f = False
+            If Me.PageRangeTextBox.Text.Length <> 0 AndAlso Not Regex.IsMatch(range, Me.pageRangePattern) Then
+                valid = False
             Else
-                f = Me.ValidatePageRange(_val)
+                valid = Me.ValidatePageRange(range)
             End If
-            If f Then
+            If valid Then
                 Me.PageRangeTextBox.BackColor = Color.FromKnownColor(KnownColor.Window)
                 If Me.modalita Then
                     Me.pagina_attuale = 1
@@ -1184,7 +1184,7 @@ Partial Public Class GCadPrint
             End If
             ' Re-enabling revalidates the current text, so the queue and the colour match it
             ' again.
-            Me.txtZoomLostFocus(Nothing, Nothing)
+            Me.PageRangeTextChanged(Nothing, Nothing)
         End If
     End Sub
 
