@@ -7,15 +7,15 @@ Public Class GCadGridAndRulers
     Private _ColorLinea As Color
     Private _ColorBK As Color
     Private _Spessore As Integer
-    Private _SpessoreLinea As Integer
-    Private _SelezioneSpessore As Integer
+    Private _MinorTickCount As Integer
+    Private _MinorTickLength As Integer
     Private _TacchePrinc As Integer
     Private _Color As Color
     Public RiferimentiOrizzontali As List(Of Single)
     Public RiferimentiVerticali As List(Of Single)
     Private _PixelApprossimativiQuadrato As Integer
     Private _ColoreRiferimenti As Color
-    Private liValuesD() As Single
+    Private _Steps() As Single
     Private _FattoreAmplificazione As Single
     Private ColonneRiga As List(Of Single)
     Private RigheColonna As List(Of Single)
@@ -56,8 +56,8 @@ Public Class GCadGridAndRulers
     Public Sub New(directCAD As DormeToCad.DirectCAD)
         _Cad = directCAD
         _Spessore = 20
-        _SpessoreLinea = 3
-        _SelezioneSpessore = 3
+        _MinorTickCount = 3
+        _MinorTickLength = 3
         _TacchePrinc = 6
         _Color = Color.FromArgb(230, 230, 230)
         ColonneRiga = New List(Of Single)
@@ -92,7 +92,7 @@ Public Class GCadGridAndRulers
             liValues.Add(2 * Math.Pow(10, i) * FattoreAmplificazione)
             liValues.Add(1 * Math.Pow(10, i) * FattoreAmplificazione)
         Next
-        liValuesD = liValues.ToArray
+        _Steps = liValues.ToArray
     End Sub
 
     Friend Sub DrawGrid()
@@ -122,7 +122,7 @@ Public Class GCadGridAndRulers
             If (y2 < _Cad.PixelRect.Height) Then g.FillRectangle(LucidoA, 0, Math.Max(_Spessore, y2), _Spessore, _Cad.PixelRect.Height - Math.Max(_Spessore, y2))
 
         End Using
-        Using PennaLinee As New Pen(_ColorLinea), BNNmr As New SolidBrush(_ColorLinea)
+        Using PennaLinee As New Pen(_ColorLinea), numberBrush As New SolidBrush(_ColorLinea)
 
             g.DrawRectangle(PennaLinee, _Spessore, _Spessore, _Cad.PixelRect.Width - _Spessore, _Cad.PixelRect.Height - _Spessore)
             ' Converts the target spacing of PixelApprossimativiQuadrato pixels into drawing
@@ -140,7 +140,7 @@ Public Class GCadGridAndRulers
 
                     For Each x As Double In GetNumbersBetween(_Cad.xPixToPt(_Spessore), _Cad.xPixToPt(_Cad.PixelRect.Width), GridDist)
                         If (_Cad.xToPix(x) > _Spessore) Then
-                            g.DrawString(Math.Round(x, 2), _Font, BNNmr, _Cad.xToPix(x), 0)
+                            g.DrawString(Math.Round(x, 2), _Font, numberBrush, _Cad.xToPix(x), 0)
                             g.DrawLine(PennaLinee, _Cad.xToPix(x), _Spessore - _TacchePrinc, _Cad.xToPix(x), _Spessore)
                             If (_Cad.ShowGrid) Then
                                 g.DrawLine(liPen, _Cad.xToPix(x), _Spessore, _Cad.xToPix(x), _Cad.PixelRect.Height)
@@ -148,17 +148,17 @@ Public Class GCadGridAndRulers
                             ColonneRiga.Add(x)
                         End If
 
-                        ' _SpessoreLinea minor ticks split each step into _SpessoreLinea + 1
+                        ' _MinorTickCount minor ticks split each step into _MinorTickCount + 1
                         ' parts. With GridDist 100 they fall at +25, +50 and +75.
-                        For i As Integer = 1 To _SpessoreLinea
+                        For i As Integer = 1 To _MinorTickCount
 
-                            If (_Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)) > _Spessore) Then
-                                If (_Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)) >= _Cad.PixelRect.Width) Then Exit For
-                                g.DrawLine(PennaLinee, _Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)), _Spessore - _SelezioneSpessore, _Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)), _Spessore)
+                            If (_Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)) > _Spessore) Then
+                                If (_Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)) >= _Cad.PixelRect.Width) Then Exit For
+                                g.DrawLine(PennaLinee, _Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)), _Spessore - _MinorTickLength, _Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)), _Spessore)
                                 If (_Cad.ShowGrid) Then
-                                    g.DrawLine(exPen, _Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)), _Spessore, _Cad.xToPix(x + (GridDist / (_SpessoreLinea + 1) * i)), _Cad.PixelRect.Height)
+                                    g.DrawLine(exPen, _Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)), _Spessore, _Cad.xToPix(x + (GridDist / (_MinorTickCount + 1) * i)), _Cad.PixelRect.Height)
                                 End If
-                                ColonneRiga.Add(x + (GridDist / (_SpessoreLinea + 1) * i))
+                                ColonneRiga.Add(x + (GridDist / (_MinorTickCount + 1) * i))
                             End If
 
                         Next
@@ -172,7 +172,7 @@ Public Class GCadGridAndRulers
                             Dim oldState As Drawing2D.GraphicsState = g.Save()
                             g.TranslateTransform(0, _Cad.yToPix(y))
                             g.RotateTransform(-90)
-                            g.DrawString(Math.Round(y, 2), _Font, BNNmr, 0, 0)
+                            g.DrawString(Math.Round(y, 2), _Font, numberBrush, 0, 0)
                             g.Restore(oldState)
 
                             g.DrawLine(PennaLinee, _Spessore - _TacchePrinc, _Cad.yToPix(y), _Spessore, _Cad.yToPix(y))
@@ -184,15 +184,15 @@ Public Class GCadGridAndRulers
 
                         ' Minor ticks go toward larger y and stop once they pass under the top
                         ' ruler, because larger y maps to a smaller pixel row.
-                        For i As Integer = 1 To _SpessoreLinea
+                        For i As Integer = 1 To _MinorTickCount
 
-                            If (_Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)) < _Spessore) Then Exit For
-                            If (_Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)) < _Cad.PixelRect.Height) Then
-                                g.DrawLine(PennaLinee, _Spessore - _SelezioneSpessore, _Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)), _Spessore, _Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)))
+                            If (_Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)) < _Spessore) Then Exit For
+                            If (_Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)) < _Cad.PixelRect.Height) Then
+                                g.DrawLine(PennaLinee, _Spessore - _MinorTickLength, _Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)), _Spessore, _Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)))
                                 If (_Cad.ShowGrid) Then
-                                    g.DrawLine(exPen, _Spessore, _Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)), _Cad.PixelRect.Width, _Cad.yToPix(y + (GridDist / (_SpessoreLinea + 1) * i)))
+                                    g.DrawLine(exPen, _Spessore, _Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)), _Cad.PixelRect.Width, _Cad.yToPix(y + (GridDist / (_MinorTickCount + 1) * i)))
                                 End If
-                                RigheColonna.Add(y + (GridDist / (_SpessoreLinea + 1) * i))
+                                RigheColonna.Add(y + (GridDist / (_MinorTickCount + 1) * i))
                             End If
                         Next
 
@@ -252,9 +252,9 @@ Public Class GCadGridAndRulers
 
                     ' Commas become dots so both decimal separators parse. Unparsable text adds
                     ' nothing.
-                    Dim x As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
+                    Dim parsed As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
                     ' Duplicates are rejected by exact Single equality.
-                    If x AndAlso Not RiferimentiOrizzontali.Contains(distanza) Then RiferimentiOrizzontali.Add(distanza)
+                    If parsed AndAlso Not RiferimentiOrizzontali.Contains(distanza) Then RiferimentiOrizzontali.Add(distanza)
 
                 End If
             Else
@@ -269,8 +269,8 @@ Public Class GCadGridAndRulers
                     Dim risp As String = InputBox("Riferimento verticale", "Distanza dal bordo visibile", Math.Round(_Cad.xPixToPt(e.X), 2))
                     If (String.IsNullOrWhiteSpace(risp)) Then Return
 
-                    Dim x As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
-                    If x AndAlso Not RiferimentiVerticali.Contains(distanza) Then RiferimentiVerticali.Add(distanza)
+                    Dim parsed As Boolean = Single.TryParse(risp.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, distanza)
+                    If parsed AndAlso Not RiferimentiVerticali.Contains(distanza) Then RiferimentiVerticali.Add(distanza)
                 End If
             End If
             ' Any removal or addition redraws everything, so the new reference appears at once.
@@ -283,18 +283,18 @@ Public Class GCadGridAndRulers
     ''' larger entry wins because the comparison is strict.
     ''' </summary>
     Public Function RoundToNearestMultiple(value As Double) As Double
-        Dim mm As Double = liValuesD(0)
-        Dim minDist As Double = Math.Abs(value - liValuesD(0))
-        For Each a In liValuesD
-            Dim nnew As Double = Math.Abs(value - a)
-            If nnew < minDist Then
-                minDist = nnew
-                mm = a
+        Dim nearest As Double = _Steps(0)
+        Dim minDist As Double = Math.Abs(value - _Steps(0))
+        For Each stepValue In _Steps
+            Dim distance As Double = Math.Abs(value - stepValue)
+            If distance < minDist Then
+                minDist = distance
+                nearest = stepValue
             End If
 
         Next
 
-        Return mm
+        Return nearest
     End Function
 
     ''' <summary>
