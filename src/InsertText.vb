@@ -12,7 +12,7 @@ Public Class InsertText
         TextObj.Tag = "INSERTING"
     End Sub
 
-    Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles OkButton.Click
+    Private Sub OkButton_Click(sender As System.Object, e As System.EventArgs) Handles OkButton.Click
         TextObj.Text = TextInput.Text
         ' Val reads only the leading number, always with a period as the decimal separator, so
         ' "12.5abc" gives 12.5 and an empty box gives 0.
@@ -21,24 +21,24 @@ Public Class InsertText
         Me.Close()
     End Sub
 
-    Private Sub btnOrdinaPunti_Click(sender As System.Object, e As System.EventArgs) Handles CancelButton.Click
+    Private Sub CancelButton_Click(sender As System.Object, e As System.EventArgs) Handles CancelButton.Click
         ' This leaves Tag as "INSERTING" and does not change Text or Angle.
         Me.Close()
     End Sub
 
-    Private Sub btnClear_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle1Button.Click
+    Private Sub QuickAngle1Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle1Button.Click
         AngleTextBox.Text = "0"
     End Sub
 
-    Private Sub btnS_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle2Button.Click
+    Private Sub QuickAngle2Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle2Button.Click
         AngleTextBox.Text = "270"
     End Sub
 
-    Private Sub btnK_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle3Button.Click
+    Private Sub QuickAngle3Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle3Button.Click
         AngleTextBox.Text = "90"
     End Sub
 
-    Private Sub btnL_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle4Button.Click
+    Private Sub QuickAngle4Button_Click(sender As System.Object, e As System.EventArgs) Handles QuickAngle4Button.Click
         AngleTextBox.Text = "180"
     End Sub
 
