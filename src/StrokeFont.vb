@@ -16,7 +16,7 @@ Friend Class StrokeFont
     ''' Set to True only at the start of Costruzione, which New always calls, and never cleared.
     ''' Every getter guard therefore passes on a constructed instance.
     ''' </summary>
-    Private _TipoDocum As Boolean
+    Private _IsBuilt As Boolean
 
     Sub New()
         ' An upper bound of 256 makes slots 0 to 256. The array must exist before Costruzione
@@ -42,7 +42,7 @@ Friend Class StrokeFont
         ' NullReferenceException, because its Points is Nothing. CB = 0 is accepted and gives
         ' (0,0), the unused slot. If the flag were False, CX and CY would keep the values the
         ' caller passed in.
-        If _TipoDocum Then
+        If _IsBuilt Then
             CX = Disegno(CA).Points(CB).X
             CY = Disegno(CA).Points(CB).Y
         End If
@@ -59,7 +59,7 @@ Friend Class StrokeFont
         ' without Return, so Visual Basic returns the default StrokePoint with X = 0 and Y = 0.
         ' That result looks the same as a real point at the origin. The constructor always sets
         ' the flag, so this path is not taken on a built instance.
-        If _TipoDocum Then
+        If _IsBuilt Then
             ' StrokePoint is a structure, so the caller gets its own copy. Changing the returned
             ' point does not alter the table.
             Dim pt As StrokePoint
@@ -79,7 +79,7 @@ Friend Class StrokeFont
         ' The range 33 to 249 holds every glyph Costruzione builds. Codes below 33 or above 249
         ' return 0 without touching the table. Or evaluates all three operands, which does no harm
         ' here because none has side effects.
-        If Not _TipoDocum Or (CA < 33) Or (CA > 249) Then
+        If Not _IsBuilt Or (CA < 33) Or (CA > 249) Then
             GetAdvance = 0
             Exit Function
         End If
@@ -116,7 +116,7 @@ Friend Class StrokeFont
         ' stroke runs through several segments, the shared point is stored twice: in glyph 36,
         ' points 2 and 3 are both (80,140). The flag is set first, although nothing reads it until
         ' the constructor has returned.
-        _TipoDocum = True
+        _IsBuilt = True
         'Qui disegno il simbolo
         Disegno(33).Advance = 4
         ' Every glyph uses the same layout. ReDim Points(N) makes slots 0 to N, and slot 0 is
