@@ -117,7 +117,7 @@ Public Class DxfWriter
         Dim Group As Integer
         Dim Value As String
         Dim i As Integer
-        Dim c As Integer
+        Dim color As Integer
         Dim currlayer As String
         Dim currpos As Integer
 
@@ -133,7 +133,7 @@ Public Class DxfWriter
                 ' A group 0 with no layer name pending returns at once, skipping the reopen below.
                 ' The file is then left positioned inside the layer table.
                 If Len(currlayer) = 0 Then Exit Sub
-                AddLayer(currlayer, c)
+                AddLayer(currlayer, color)
             End If
             If Group = 2 Then currlayer = Value
             ' A layer is stored only when the next group 0 arrives, so this check must stay ahead
@@ -141,7 +141,7 @@ Public Class DxfWriter
             ' record's name or colour. A layer with no group 62 keeps the colour of the layer read
             ' before it. QBColor accepts only 0 to 15, so AcadColorToQBIndex must map into that range or
             ' QBColor throws.
-            If Group = 62 Then i = Value : c = QBColor(AppUtilities.AcadColorToQBIndex(i))
+            If Group = 62 Then i = Value : color = QBColor(AppUtilities.AcadColorToQBIndex(i))
 
             If Group = 0 Then
                 If Value = StringTable.a(5861) Then Exit Do
@@ -151,7 +151,7 @@ Public Class DxfWriter
 
         'aggiungo l'ultimo layer se presente...
         If Len(currlayer) Then
-            AddLayer(currlayer, c)
+            AddLayer(currlayer, color)
             ' Reopening and skipping to the saved line puts the reader back where the caller left
             ' it. This relies on CurLine counting every line consumed since the file was opened.
             OpenForInput(CurFileName)
@@ -176,17 +176,17 @@ Public Class DxfWriter
 
     Public Function GetLayers() As String
         Dim i As Integer
-        Dim curkey As String
+        Dim names As String
 
-        curkey = ""
+        names = ""
 
         For i = 1 To LayerCount
             ' The separator goes before every name, so a non-empty result starts with it. With no
             ' layers the result is "".
-            curkey = curkey & StringTable.a(4915) & Layers(i).Name
+            names = names & StringTable.a(4915) & Layers(i).Name
         Next i
 
-        GetLayers = curkey
+        GetLayers = names
 
     End Function
 
@@ -194,7 +194,6 @@ Public Class DxfWriter
         Dim Group As Integer
         Dim Value As String
         Dim NValue As Double
-        Dim igroup As Integer
         Dim ValidValue As Boolean
 
         ' The limits start inverted so that the first accepted value replaces both min and max. If
@@ -225,9 +224,7 @@ Public Class DxfWriter
             ' ValidValue is set only by a group 0 record and holds for all of that record's later
             ' groups. Groups read before the first group 0 are never counted.
             If ValidValue Then
-                igroup = Group
-
-                Select Case igroup
+                Select Case Group
                     ' Every code from 10 to 19 counts as X, so both endpoints of an entity widen
                     ' the range. For example, codes 10=5 and 11=-3 give xmin -3 and xmax 5.
                     Case 10 To 19
@@ -235,24 +232,24 @@ Public Class DxfWriter
 
                         ' Values outside plus or minus 1E+10 are skipped and do not move the
                         ' extents.
-                        If NValue < -10.0E+09 Then GoTo Block22
-                        If NValue > +10.0E+09 Then GoTo Block22
+                        If NValue < -10.0E+09 Then GoTo SkipX
+                        If NValue > +10.0E+09 Then GoTo SkipX
                         xmin = GeoMath.MinDouble(xmin, NValue) : xmax = GeoMath.MaxDouble(xmax, NValue)
-Block22:
+SkipX:
                     Case 20 To 29
                         NValue = AppUtilities.ParseNumber(Value)
 
-                        If NValue < -10.0E+09 Then GoTo Block23
-                        If NValue > +10.0E+09 Then GoTo Block23
+                        If NValue < -10.0E+09 Then GoTo SkipY
+                        If NValue > +10.0E+09 Then GoTo SkipY
                         ymin = GeoMath.MinDouble(ymin, NValue) : ymax = GeoMath.MaxDouble(ymax, NValue)
-Block23:
+SkipY:
                     Case 30 To 39
                         NValue = AppUtilities.ParseNumber(Value)
 
-                        If NValue < -10.0E+09 Then GoTo Block20
-                        If NValue > +10.0E+09 Then GoTo Block20
+                        If NValue < -10.0E+09 Then GoTo SkipZ
+                        If NValue > +10.0E+09 Then GoTo SkipZ
                         zmin = GeoMath.MinDouble(zmin, NValue) : zmax = GeoMath.MaxDouble(zmax, NValue)
-Block20:
+SkipZ:
                 End Select
 
             End If
@@ -275,13 +272,13 @@ Block20:
     Public Sub dxRead(ByRef Group As Integer, ByRef Value As String)
         If hFile = 0 Then Exit Sub
 
-        Dim a As String
+        Dim codeLine As String
 
         ' Each record takes two lines, a group code then its value, so CurLine stays even. CInt
         ' throws on a non-numeric code line, and LineInput throws past the end of the file.
-        a = LineInput(hFile)
+        codeLine = LineInput(hFile)
         Value = LineInput(hFile)
-        Group = CInt(a)
+        Group = CInt(codeLine)
 
         CurLine = CurLine + 2
 
