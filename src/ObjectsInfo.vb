@@ -67,7 +67,7 @@ Public Class ObjectsInfo
     ''' Handles the Load event of the form <see cref="ObjectsInfo"/>.
     ''' Populates the treeview with all the objects from the current object list.
     ''' </summary>
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ObjectsInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Create the components arrays
         ReDim panels(propertyCount)
         ' ReDim discards the 21-element arrays from the field declarations. Bounds are 0 To
@@ -151,7 +151,7 @@ Public Class ObjectsInfo
     ''' <param name="idx">The index of the object in the list.</param>
     ''' <remarks>
     ''' Loading objects (<see cref="Dormeto.xDirectCad.DormeToCad.Objects.GCadObjBase"/>) into the tree of the ObjectsInfo form is performed in the 
-    ''' <see cref="Form1_Load"/> method. This method is called when the user selects an object from the TreeView and 
+    ''' <see cref="ObjectsInfo_Load"/> method. This method is called when the user selects an object from the TreeView and 
     ''' loads the selected object's properties into the form's controls, with rows that depend on the object type.
     ''' </remarks>
     Sub LoadProperties(obj As Dormeto.xDirectCad.DormeToCad.Objects.GCadObjBase, idx As Integer)
@@ -353,10 +353,10 @@ Public Class ObjectsInfo
         ' drawn with (lines in the border colour, background in the fill colour, as dwHatchRect
         ' sets them); these objects have no hatch angle.
         Dim ipnl As Integer = i
-        Dim y_gradtype As Integer
+        Dim sharedRow As Integer
         Dim List As New Collection
-        Dim v As String = ""
-        Dim vc As String = ""
+        Dim gradientChoice As String = ""
+        Dim fillChoice As String = ""
 
         List.Clear()
         List.Add("normal")
@@ -372,49 +372,49 @@ Public Class ObjectsInfo
         Next
         Select Case t.FillMode.ToString
             Case "Gradient"
-                vc = "gradiant"
+                fillChoice = "gradiant"
             Case "Color"
-                vc = "normal"
+                fillChoice = "normal"
             Case "Hatch"
-                vc = "Hatch: " & t.FillTexture.ToString
+                fillChoice = "Hatch: " & t.FillTexture.ToString
             ' FillMode has no "Pattern" value, so this case does not occur for circles and
             ' polygons. "Pattern" has no list entry of its own. It is shown as "Hatch" or "Hat"
-            ' depending on the gradient direction, and only in this case v gets the direction that
-            ' preselects the GradientType drop-down. In every other case v stays empty and that
-            ' drop-down shows no selection.
+            ' depending on the gradient direction, and only in this case gradientChoice gets the
+            ' direction that preselects the GradientType drop-down. In every other case
+            ' gradientChoice stays empty and that drop-down shows no selection.
             Case "Pattern"
                 If t.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Horizontal Then
-                    vc = "Hatch"
-                    v = t.GradientMode.ToString
+                    fillChoice = "Hatch"
+                    gradientChoice = t.GradientMode.ToString
                 End If
                 If t.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical Then
-                    vc = "Hat"
-                    v = t.GradientMode.ToString
+                    fillChoice = "Hat"
+                    gradientChoice = t.GradientMode.ToString
                 End If
         End Select
         ' GradType starts at row i, the first free row passed in by the caller.
-        ipnl = SetDropDown(ipnl, "GradType", List, vc, True) + 1
+        ipnl = SetDropDown(ipnl, "GradType", List, fillChoice, True) + 1
         ' This row holds Color, Transparency and Color2 on one panel. The offsets below move the
         ' Color button and the Transparency pair right of the default positions so they sit side
         ' by side.
-        y_gradtype = ipnl
-        ipnl = SetButtonColor(y_gradtype, ipnl, "Color", t.FillColor) + 1
+        sharedRow = ipnl
+        ipnl = SetButtonColor(sharedRow, ipnl, "Color", t.FillColor) + 1
         buttons(ipnl - 1).Left = 120
-        ipnl = SetText2(y_gradtype, ipnl, "Transparency", t.Transparency, True) + 1
+        ipnl = SetText2(sharedRow, ipnl, "Transparency", t.Transparency, True) + 1
         labels(ipnl - 1).Left = 150
         textBoxes(ipnl - 1).Left = 250
-        ipnl = SetButtonColor(y_gradtype, ipnl, "Color2", t.GradientColor2) + 1
+        ipnl = SetButtonColor(sharedRow, ipnl, "Color2", t.GradientColor2) + 1
         ' HatchName is read-only here; it changes through the GradType selection.
         ipnl = SetText(ipnl, "HatchName", t.FillTexture, False) + 1
         List.Clear()
         List.Add(System.Drawing.Drawing2D.LinearGradientMode.Horizontal.ToString)
         List.Add(System.Drawing.Drawing2D.LinearGradientMode.Vertical.ToString)
-        ipnl = SetDropDown(ipnl, "GradientType", List, v, True) + 1
+        ipnl = SetDropDown(ipnl, "GradientType", List, gradientChoice, True) + 1
         ' A second shared row follows for the two hatch colours. The second label and button are
         ' shifted to 250 and 350 to clear the first pair.
-        y_gradtype = ipnl
-        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchsColor", t.BorderColor) + 1
-        ipnl = SetButtonColor(y_gradtype, ipnl, "HatchColor2", t.FillColor) + 1
+        sharedRow = ipnl
+        ipnl = SetButtonColor(sharedRow, ipnl, "HatchsColor", t.BorderColor) + 1
+        ipnl = SetButtonColor(sharedRow, ipnl, "HatchColor2", t.FillColor) + 1
         labels(ipnl - 1).Left = 250
         buttons(ipnl - 1).Left = 350
 
