@@ -1035,7 +1035,7 @@ Partial Public Class GCadPrint
             If Me.PageRangeRadio.Checked Then
                 Me.PageRangeTextBox.Enabled = True
                 Me.HelpPictureBox.Enabled = True
-                Me.HelpPictureBox.Image = My.Resources.ThirdBitmap
+                Me.HelpPictureBox.Image = My.Resources.selectAll
                 ' The two radio buttons sit in different containers, so Windows Forms does not
                 ' make them exclusive; each handler unchecks the other.
                 Me.AllDocumentsRadio.Checked = False
@@ -1057,7 +1057,7 @@ Partial Public Class GCadPrint
                 Me.PageRangeRadio.Checked = False
                 Me.PageRangeTextBox.Enabled = False
                 Me.HelpPictureBox.Enabled = False
-                Me.HelpPictureBox.Image = My.Resources.FourthBitmap
+                Me.HelpPictureBox.Image = My.Resources.Unselect
 
                 If Me.modalita Then
                     Me.pagina_attuale = 1

@@ -40,35 +40,35 @@ Namespace My.Resources
             End Set
         End Property
         
-        Friend ReadOnly Property PrimaryBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property open() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManagerInstance.GetObject("open", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
         
-        Friend ReadOnly Property SecondaryBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property rectangle() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManagerInstance.GetObject("rectangle", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
         
-        Friend ReadOnly Property ThirdBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property selectAll() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManagerInstance.GetObject("selectAll", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
         
-        Friend ReadOnly Property FourthBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property Unselect() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManagerInstance.GetObject("Unselect", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
         
-        Friend ReadOnly Property FifthBitmap() As System.Drawing.Bitmap
+        Friend ReadOnly Property EngrTools() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManagerInstance.GetObject("EngrTools", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
