@@ -182,11 +182,11 @@ Partial Public Class GCadPrint
     ''' throws KeyNotFoundException for a missing key.
     ''' </summary>
     Private lbl_dict As New Dictionary(Of Integer, String)
-    Private cad As List(Of List(Of GCadObjBase))
+    Private pages As List(Of List(Of GCadObjBase))
 
     ''' <summary>
-    ''' In all-pages mode this indexes cad. In range mode it indexes _codePage, whose element is the
-    ''' index into cad. Example: range 3 to 5 gives the queue 2, 3, 4, and position 1 shows cad(3).
+    ''' In all-pages mode this indexes pages. In range mode it indexes _codePage, whose element is the
+    ''' index into pages. Example: range 3 to 5 gives the queue 2, 3, 4, and position 1 shows pages(3).
     ''' </summary>
     Private pagina_attuale As Short = 0
     Private pageRangePattern As String = ResourceStrings.GetString(126)
@@ -395,15 +395,15 @@ Partial Public Class GCadPrint
         If Not Me.isLoaded Then Return
         If cadObjs Is Nothing Then Throw (New ArgumentException(ResourceStrings.GetString(2120)))
         If cadObjs.Count = 0 Then Throw (New ArgumentException(ResourceStrings.GetString(2491)))
-        Me.cad = cadObjs
+        Me.pages = cadObjs
         ' With a single page the navigation controls stay hidden and the page range option stays
         ' disabled.
-        If Me.cad.Count > 1 Then
+        If Me.pages.Count > 1 Then
             Me.NextButton.Visible = True
             Me.PreviousButton.Visible = True
             Me.PageCounterLabel.Visible = True
             Me.PageRangeRadio.Enabled = True
-            ' AllDocumentsRadio starts checked, so the counter uses cad.Count. _codePage is still
+            ' AllDocumentsRadio starts checked, so the counter uses pages.Count. _codePage is still
             ' Nothing at this point and is only created below.
             Me.UpdatePageCounter()
         End If
@@ -448,13 +448,13 @@ Partial Public Class GCadPrint
         ' The preview document becomes the default CAD while the dialog is open; gcadPrint_Closing
         ' makes currentCad the default again.
         Me.tmpCad.SetAsDefaultCad()
-        If Me.cad Is Nothing Then
+        If Me.pages Is Nothing Then
             Me.tmpCad.CloneObjects(Me.currentCad, False)
         Else
             ' Only the current page, the first at load, is imported; the others are imported on
             ' navigation.
-            Me.tmpCad.ImportObjects(Me.cad.Item(Me.pagina_attuale), False)
-            Me.tmpCadObjs = Me.cad.Item(Me.pagina_attuale)
+            Me.tmpCad.ImportObjects(Me.pages.Item(Me.pagina_attuale), False)
+            Me.tmpCadObjs = Me.pages.Item(Me.pagina_attuale)
         End If
         Me.tmpCad.ShowRulers = False
         Me.tmpCad.PrintPreview = False
@@ -872,16 +872,16 @@ Partial Public Class GCadPrint
         Me.tmpCad.SetViewPort()
 
         If Me.tmpCad.PrintDocument.PrinterSettings.IsValid Then
-            If Me.cad IsNot Nothing Then
+            If Me.pages IsNot Nothing Then
                 If Me.AllDocumentsRadio.Checked Then
                     ' In all-pages mode the queue is rebuilt with every page in order; in range
                     ' mode it holds what ValidatePageRange queued.
                     Me._codePage.Clear()
-                    For pageIndex = 0 To CShort(Me.cad.Count - 1)
+                    For pageIndex = 0 To CShort(Me.pages.Count - 1)
                         Me._codePage.Enqueue(pageIndex)
                     Next
                 End If
-                Me.tmpCad.StartPrint(Me.cad, Me._codePage)
+                Me.tmpCad.StartPrint(Me.pages, Me._codePage)
             Else
                 ' Without page lists the whole drawing cloned in Load is printed.
                 Me.tmpCad.ConfigurePrint(False, 0, 0)
@@ -920,14 +920,14 @@ Partial Public Class GCadPrint
                 Me.pagina_attuale -= 1
 
                 If Me.AllDocumentsRadio.Checked Then
-                    If Me.cad.Item(Me.pagina_attuale) IsNot Me.tmpCadObjs Then
-                        Me.tmpCad.ImportObjects(Me.cad.Item(Me.pagina_attuale), False)
-                        Me.tmpCadObjs = Me.cad.Item(Me.pagina_attuale)
+                    If Me.pages.Item(Me.pagina_attuale) IsNot Me.tmpCadObjs Then
+                        Me.tmpCad.ImportObjects(Me.pages.Item(Me.pagina_attuale), False)
+                        Me.tmpCadObjs = Me.pages.Item(Me.pagina_attuale)
                     End If
                 Else
-                    If Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)) IsNot Me.tmpCadObjs Then
-                        Me.tmpCad.ImportObjects(Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
-                        Me.tmpCadObjs = Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale))
+                    If Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)) IsNot Me.tmpCadObjs Then
+                        Me.tmpCad.ImportObjects(Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
+                        Me.tmpCadObjs = Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale))
                     End If
                 End If
                 Me.tmpCad.DrawAll()
@@ -956,7 +956,7 @@ Partial Public Class GCadPrint
             Dim condition As Boolean
             'Increase counter if it is less than the total number of pages
             If Me.AllDocumentsRadio.Checked Then
-                condition = Me.pagina_attuale + 1 < Me.cad.Count
+                condition = Me.pagina_attuale + 1 < Me.pages.Count
             Else
                 condition = Me.pagina_attuale + 1 < Me._codePage.Count
             End If
@@ -964,23 +964,23 @@ Partial Public Class GCadPrint
             If condition Then
                 Me.pagina_attuale += 1
                 If Me.AllDocumentsRadio.Checked Then
-                    If Me.cad.Item(Me.pagina_attuale) IsNot Me.tmpCadObjs Then
-                        Me.tmpCad.ImportObjects(Me.cad.Item(Me.pagina_attuale), False)
-                        Me.tmpCadObjs = Me.cad.Item(Me.pagina_attuale)
+                    If Me.pages.Item(Me.pagina_attuale) IsNot Me.tmpCadObjs Then
+                        Me.tmpCad.ImportObjects(Me.pages.Item(Me.pagina_attuale), False)
+                        Me.tmpCadObjs = Me.pages.Item(Me.pagina_attuale)
                     End If
                 Else
-                    If Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)) IsNot Me.tmpCadObjs Then
-                        Me.tmpCad.ImportObjects(Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
-                        Me.tmpCadObjs = Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale))
+                    If Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)) IsNot Me.tmpCadObjs Then
+                        Me.tmpCad.ImportObjects(Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
+                        Me.tmpCadObjs = Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale))
                     End If
-                    Me.tmpCad.ImportObjects(Me.cad.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
+                    Me.tmpCad.ImportObjects(Me.pages.Item(Me._codePage.ElementAtOrDefault(Me.pagina_attuale)), False)
                 End If
                 Me.tmpCad.DrawAll()
 
                 Me.UpdatePageCounter()
 
                 If Me.AllDocumentsRadio.Checked Then
-                    condition = Me.pagina_attuale = Me.cad.Count - 1
+                    condition = Me.pagina_attuale = Me.pages.Count - 1
                 Else
                     condition = Me.pagina_attuale = Me._codePage.Count - 1
                 End If
@@ -1003,7 +1003,7 @@ Partial Public Class GCadPrint
         If Me.AllDocumentsRadio.Checked Then
             ' Shows the position and the list length; in range mode it also shows the one-based
             ' drawing page the position maps to.
-            Me.PageCounterLabel.Text = (Me.pagina_attuale + 1).ToString() & ResourceStrings.GetString(2719) & Me.cad.Count.ToString()
+            Me.PageCounterLabel.Text = (Me.pagina_attuale + 1).ToString() & ResourceStrings.GetString(2719) & Me.pages.Count.ToString()
             Return
         End If
         Me.PageCounterLabel.Text = (Me.pagina_attuale + 1).ToString() & ResourceStrings.GetString(2719) & Me._codePage.Count.ToString() & ResourceStrings.GetString(2787) & (Me._codePage.ElementAtOrDefault(Me.pagina_attuale) + 1).ToString() & ResourceStrings.GetString(2784)
@@ -1012,7 +1012,7 @@ Partial Public Class GCadPrint
     Private Sub mainSplitContainerPanel2_Resize(sender As Object, e As EventArgs) Handles MainSplit.Panel2.Resize
         ' Load positions the buttons once in every case; later resizes reposition them only when
         ' page lists exist.
-        If Me.cad IsNot Nothing AndAlso Me.cad.Count >= 1 Then
+        If Me.pages IsNot Nothing AndAlso Me.pages.Count >= 1 Then
             Me.PositionNavigationButtons()
         End If
     End Sub
@@ -1147,7 +1147,7 @@ Partial Public Class GCadPrint
         If Not Short.TryParse(parts(1), last) Then Return False
         ' Page numbers are one-based. 0 and numbers above the page count are rejected, and text
         ' that is not a Short already failed TryParse above.
-        If first = 0 OrElse last = 0 OrElse first > Me.cad.Count OrElse last > Me.cad.Count Then Return False
+        If first = 0 OrElse last = 0 OrElse first > Me.pages.Count OrElse last > Me.pages.Count Then Return False
 
         stepValue = 1
         ' A reversed range is queued backwards: 5 to 3 queues indexes 4, 3, 2.
@@ -1167,7 +1167,7 @@ Partial Public Class GCadPrint
         Dim page As Short
         If Short.TryParse(value, page) Then
             ' Same one-based rule as ParseRange: page 3 is queued as index 2.
-            If page <> 0 AndAlso page <= Me.cad.Count Then
+            If page <> 0 AndAlso page <= Me.pages.Count Then
                 Me._codePage.Enqueue(CShort(page - 1))
                 Return True
             End If
