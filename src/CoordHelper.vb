@@ -12,24 +12,24 @@ Module CoordHelper
         Return CSng(radians * 57.295779513082323)
     End Function
 
-    Public Function MmToHundredthsInch(a As Single) As Single
+    Public Function MmToHundredthsInch(mm As Single) As Single
         ' 25.4 mm gives 100.
-        Return CSng(a * 100.0F / 25.4)
+        Return CSng(mm * 100.0F / 25.4)
     End Function
 
-    Public Function InchHundredthsToMm(a As Single) As Single
+    Public Function InchHundredthsToMm(hundredths As Single) As Single
         ' 100 gives 25.4 mm.
-        Return CSng(a * 25.4 / 100.0F)
+        Return CSng(hundredths * 25.4 / 100.0F)
     End Function
 
-    Public Function Cm2Inc(a As Single) As Single
+    Public Function Cm2Inc(cm As Single) As Single
         ' 2.54 cm give 1 inch.
-        Return a / 2.54!
+        Return cm / 2.54!
     End Function
 
-    Public Function Inc2Cm(a As Single) As Single
+    Public Function Inc2Cm(inches As Single) As Single
         ' 1 inch gives 2.54 cm.
-        Return a * 2.54!
+        Return inches * 2.54!
     End Function
 
     Public Function GCadPntToCoord(point As GCadPoint) As Coord
