@@ -67,12 +67,12 @@ Module AppUtilities
         Dim result As Box
         ' Min starts above Max, so the first point merged sets both corners. An untouched box
         ' still has Min greater than Max.
-        result.Max.x = -1.0E+30
-        result.Max.y = -1.0E+30
-        result.Max.z = -1.0E+30
-        result.Min.x = 1.0E+30
-        result.Min.y = 1.0E+30
-        result.Min.z = 1.0E+30
+        result.Max.x = -Unbounded
+        result.Max.y = -Unbounded
+        result.Max.z = -Unbounded
+        result.Min.x = Unbounded
+        result.Min.y = Unbounded
+        result.Min.z = Unbounded
         Return result
     End Function
 
@@ -210,7 +210,7 @@ Module AppUtilities
 
         GeoMath.SplitBytes24(color, c1, c2, c3)
         target = ComputeWeightedVector(CShort(c1), CShort(c2), CShort(c3))
-        minDistance = 1.0E+30
+        minDistance = Unbounded
 
         For i = 0 To 15
             Dim qb As Integer = QBColor(i)

@@ -198,12 +198,12 @@ Public Class DxfWriter
 
         ' The limits start inverted so that the first accepted value replaces both min and max. If
         ' no coordinate is accepted, each min stays at 1E+30, above its max.
-        xmin = 1.0E+30
-        ymin = 1.0E+30
-        zmin = 1.0E+30
-        xmax = -1.0E+30
-        ymax = -1.0E+30
-        zmax = -1.0E+30
+        xmin = AppUtilities.Unbounded
+        ymin = AppUtilities.Unbounded
+        zmin = AppUtilities.Unbounded
+        xmax = -AppUtilities.Unbounded
+        ymax = -AppUtilities.Unbounded
+        zmax = -AppUtilities.Unbounded
         dxSeek(2, StringTable.a(4879))
 
         Do While Not dxEOF()
