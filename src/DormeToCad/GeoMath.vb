@@ -384,7 +384,7 @@ Namespace DormeToCad
         ''' Radians to degrees.
         ''' </summary>
         Public Shared Function RadiansToDegrees(radians As Double) As Single
-            Return CoordHelper.SinglToRadian(CSng(radians))
+            Return CoordHelper.RadianToDegree(CSng(radians))
         End Function
 
         Public Shared Function PointToCoord(p As GCadPoint) As Coord
